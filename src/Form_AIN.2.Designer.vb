@@ -1,0 +1,53 @@
+Partial Class Form_AIN
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuSession As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_CréerSession As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_OuvrirPlanning As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_1_4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Print As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_1_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Exit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFenêtres As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Tâches As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Personnel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Prestations As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_VoirLeModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPlanning As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_About As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAIN As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents TSMI_ClonageNonPlanifiés As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInitialisations As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_CalendrierOTT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MonPrintDialog As System.Windows.Forms.PrintDialog
+    Friend WithEvents MaPageSetupDialog As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents TSMI_ClonageLiés As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_EnregistrerLeModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_EnregistrerLePlann As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Aide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_FaireUneCopiePlann As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_CapturPlann As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_FaireUneCopieModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_ImporterUnModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_CapturCycle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_ImporterUnPlann As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_1_6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_ModVersExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_PlanVersExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_4_5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSS_3_7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_ChangerDePériode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_VoirLePlann As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_2_1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Agencer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMS_MAIN As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents PAL1_TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PAL2_TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_3_8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_ImportPartiel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_4_6 As System.Windows.Forms.ToolStripSeparator
+End Class

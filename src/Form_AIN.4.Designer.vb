@@ -1,0 +1,55 @@
+Partial Class Form_AIN
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TSMI_RépDuBackUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Rescue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_9_5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSS_8_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_CoulControl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_2_2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuAffichage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_TailleCellule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Thème As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_7_1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Stats As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_2_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Archives As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_PagePréc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_PageSuiv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_TaillePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_SautDePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_9_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSS_9_1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSS_7_2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator28 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Consec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_7_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_FormRéduct As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_PlanFromModèle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_3_6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_ObjMens As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_ZonFromTransMod As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_9_4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_TypeCyclique As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_ColorBttn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_AmplitudHor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_TravailDuWE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_3_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_EffacerZoneselect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_PermutLin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_3_2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_PeriodPréc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_PeriodSuiv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_4_1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Planif_ModGénéral As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_ParamRec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_BAgencer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Recentrer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSS_2_5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMI_Licence As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_EtatEnreg As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_TailleModule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_MAJ As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,50 @@
+Partial Class Morf_Dgt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BttnRenomDgt As System.Windows.Forms.Button
+    Friend WithEvents BttnAjoutDgt As System.Windows.Forms.Button
+    Friend WithEvents BttnSupprDgt As System.Windows.Forms.Button
+    Friend WithEvents Lbl_Compétences As System.Windows.Forms.Label
+    Friend WithEvents CheckRenfort As System.Windows.Forms.CheckBox
+    Friend WithEvents BttnPlanifPart As System.Windows.Forms.Button
+    Friend WithEvents ComboNomDgt As System.Windows.Forms.ComboBox
+    Friend WithEvents TxtPrenomDgt As System.Windows.Forms.TextBox
+    Friend WithEvents ComboNom As System.Windows.Forms.ComboBox
+    Friend WithEvents BttnDgtSuiv As System.Windows.Forms.Button
+    Friend WithEvents BttnDgtPréc As System.Windows.Forms.Button
+    Friend WithEvents BttnRajoutTot As Button
+    Friend WithEvents BttnRetraitTot As Button
+    Friend WithEvents LblMinDay As Label
+    Friend WithEvents LblOttHr As Label
+    Friend WithEvents UpDoOttHr As NumericUpDown
+    Friend WithEvents UpDoOttMn As NumericUpDown
+    Friend WithEvents PanelVisOtt As Panel
+    Friend WithEvents LblMaxDay As Label
+    Friend WithEvents BttnEtendMin As Button
+    Friend WithEvents BttnEtendMax As Button
+    Friend WithEvents ComboWeekOtt As ComboBox
+    Friend WithEvents BttnAttribuées As Button
+    Friend WithEvents ContextMS_DGT As ContextMenuStrip
+    Friend WithEvents PAL1_TSMI As ToolStripMenuItem
+    Friend WithEvents PAL2_TSMI As ToolStripMenuItem
+    Friend WithEvents PanelDepend As Panel
+    Friend WithEvents PanelJour As Panel
+    Friend WithEvents BttnSupprDepend As Button
+    Friend WithEvents BttnAjoutDepend As Button
+    Friend WithEvents ComboDep As ComboBox
+    Friend WithEvents LblDepend As Label
+    Friend WithEvents ComboDayMin As ComboBox
+    Friend WithEvents ComboDayMax As ComboBox
+    Friend WithEvents BttnVADActiver As Button
+    Friend WithEvents Chart1 As DataVisualization.Charting.Chart
+    Friend WithEvents BttnCalerVAD As Button
+    Friend WithEvents Bttn_ImporDuModèle As Button
+    Friend WithEvents BttnExtensH As Button
+    Friend WithEvents BttnExtensV As Button
+    Friend WithEvents Bttn_Glob As Button
+    Friend WithEvents BttnRedim As Button
+    Friend WithEvents LstFlèches As ImageList
+    Friend WithEvents LstRedim As ImageList
+    Friend WithEvents BttnDeficit As Button
+    Friend WithEvents BttnSurPlus As Button
+End Class
