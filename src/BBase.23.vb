@@ -11,29 +11,18 @@ Partial Module BBase
     Partial Public Class Kls_ALL
 #Region "Arbo_Kol"
         Public _
-            StopCombi,
-            PrepAbrege,
-            StopReChe As Boolean
+            StopCombi As Boolean
 
         Public _
-            LLcPln(,) As Stk_LLc,
-            LLcNoDisp(,) As Integer,
-            IdDgt_Lin() As Integer,
-            TaskEstAcq(,) As Boolean,
-            VacAdispo(,) As Integer,
-            VADonc() As Boolean
+            LLcPln(,) As Stk_LLc
 
-        Public IdGnt_Col() As Integer,
-            PrsPln() As List(Of Integer),
-            Hrs_Pln() As Date
+        Public IdGnt_Col() As Integer
 
         Public _
-            PreColRet,
-            DerColRet As Integer
+            PreColRet As Integer
 
         Dim _
-            SolRetAtteint(),
-            SolRetEnTout() As Integer
+            SolRetAtteint() As Integer
 
 #End Region
 

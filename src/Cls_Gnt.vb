@@ -1,4 +1,7 @@
 Partial Module OBase
+    ' Widths of the service records' names (Stc_Prs, Stc_Req: 10, Stc_Gnt: 13, Stc_OldPrs, Stc_OldReq: 4) and their slot count.
+    Public Const iCstZero As Integer = 0, iCst1 As Integer = 1, iCst2 As Integer = 2, iCst4 As Integer = 4, iCst8 As Integer = 8, iCst9 As Integer = 9
+    Public Const TAI_MaxitMaxit As Integer = 20
 #Region "STRUCT GNT"
     '************************* DEBUT SEC STRUCTURE GENTI *****************************
     '#############       STRUCTURE GENTI    ###################

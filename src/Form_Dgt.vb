@@ -36,18 +36,8 @@ Partial Public Class Form_Dgt
     Private Lbl_ParfEcar_X As Label
     Private Lbl_ParfEcart As Label
 
-    Private LblCompétences_Lar As Integer
-    Private LblCompétences_Hau As Integer
-    Private HauCheckV As Integer
-    Private LarUpDoV As Integer
-    Private Lar_BttnVADActiver As Integer
     Private Lar_Cpt_MAD As Integer
     Private LarVAttrib As Integer
-    Private LocX_Nom As Integer
-    Private LocY_Nom As Integer
-    Private LocX_CheckV As Integer
-    Private Lar_BttnDepend As Integer
-    Private LocX_LblCptAttribués As Integer
 
 
     Private BordDroit As Integer

@@ -1,8 +1,6 @@
 Partial Public Class Form_LLa
     Inherits System.Windows.Forms.Form
 
-    Declare Function GetWindowDC Lib "user32.dll" (hWnd As IntPtr) As IntPtr
-    Declare Function ReleaseDC Lib "user32.dll" (hWnd As IntPtr, hDc As IntPtr) As Integer
 
     ''' <summary>
     ''' Each array holds 20 entries (indices 0 to 19), created in New by the Creer_* calls.

@@ -75,12 +75,9 @@ Partial Public Class Form_PAR
 
     ''' <summary>
     ''' Only names written with parentheses are arrays. LblTotal has none, so it is a single Label,
-    ''' while every other name in this declaration is an array of Label. LblRepDeTask is
-    ''' two-dimensional and takes two indices.
+    ''' while LegPartTask is an array of Label.
     ''' </summary>
-    Private LblTotal, LblVacTot(), LblMaxHeb(), LblConsec(),
-                                            TitRepDeTask(), LblRepDeTask(,), LegPartTask(),
-                                            LblTotRep(), LblCptTot(), LblMaxTol(), LblMinReq() As Label
+    Private LblTotal, LegPartTask() As Label
 
     ''' <summary>
     ''' ComboDYll and ComboDYll_Name are separate arrays. Nothing here ties their lengths together,
@@ -112,8 +109,7 @@ Partial Public Class Form_PAR
     Private BlcEnCours As OBase.Stc_Blc
     Private LblJrs() As Label
 
-    Private Lar_TitVac, Ecart_CptTot, Lar_CptTot, Ecart_TitrMaxHeb, Lar_MaxHeb, MargeHauThèmes,
-            EcarTitRepart, Inter_LblDgt, Marge_Fond, Taille_Page, Trans_Page As Integer
+    Private Lar_TitVac, MargeHauThèmes, Taille_Page, Trans_Page As Integer
 
     ''' <summary>
     ''' Stays Nothing until a list is assigned. Calling Add or Count on it before then throws

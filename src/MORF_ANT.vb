@@ -22,7 +22,6 @@ Partial Public Class Morf_ANT
     ''' </summary>
     Private BullAide As ToolTip = Nothing
     Private Bttn_Res, Bttn_Fin, Bttn_Che, Bttn_Blo, Bttn_BackUpPrec, Bttn_BackUpSuiv, Bttn_SupprBackUp As System.Windows.Forms.Button
-    Private Bttn_SolSuiv As System.Windows.Forms.Button
     Private Bttn_BloqAll As System.Windows.Forms.Button
     Private Bttn_FreeCell As System.Windows.Forms.Button
     Private Bttn_FullCell As System.Windows.Forms.Button

@@ -1,10 +1,9 @@
 Partial Public Class Morf_YNT
     Inherits System.Windows.Forms.Form
 
-    Dim Bttn_SolPrec, Bttn_SolSuiv,
-        Bttn_BloqAll, Bttn_FreeCell, Bttn_FullCell As Button
+    Dim Bttn_SolPrec As Button
 
-    Friend WithEvents LstIcones, LstGrosCad As System.Windows.Forms.ImageList
+    Friend WithEvents LstIcones As System.Windows.Forms.ImageList
 
     ''' <summary>
     ''' Builds one row's option controls; each NumericUpDown accepts 0 to EcarKren, and its name is

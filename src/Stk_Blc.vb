@@ -49,10 +49,6 @@ Partial Module BBase
     End Structure
 
     Partial Structure Stk_Blc
-        <VBFixedString(19)> Dim NomBlc As String             ' ex: 09/04/2011
-        <VBFixedArray(23, 32)> Dim TabCll As Stk_Cll(,)      ' Tab Des Cell Control
-        <VBFixedArray(32)> Dim MinMnsJournalier As Integer() ' Durée Minimale d'intervention Annuel Par Dgt au Bloc
-        <VBFixedArray(32)> Dim MaxMnsJournalier As Integer() ' Durée Maximale d'intervention Annuel Par Dgt au Bloc
         ''' <summary>
         ''' Builds an empty day RangBlc days after DateDeRef: 24 hour columns by 33 staff rows, with
         ''' no names and limits of 0 and 480 per row. On a Saturday or Sunday that is not worked,

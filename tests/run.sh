@@ -1,0 +1,13 @@
+#!/usr/bin/env bash
+# Builds the program and its tests, then runs the tests under Mono on a virtual display.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build Tests.vbproj -nologo -v q
+if [ -z "${DISPLAY:-}" ]; then
+  Xvfb :99 -screen 0 1600x1200x24 >/dev/null 2>&1 &
+  trap 'kill $! 2>/dev/null || true' EXIT
+  export DISPLAY=:99
+  sleep 1
+fi
+export MONO_IOMAP=all
+mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe bin/Debug/net48/Tests.dll -parallel none "$@"
