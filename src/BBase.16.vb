@@ -1,3 +1,4 @@
+Imports Microsoft.Office.Interop.Excel
 Imports WindowsApplication.MBase
 Imports WindowsApplication.LBase
 Imports WindowsApplication.BBase
