@@ -26,10 +26,10 @@ Partial Module BBase
             ' cas qui bloque les clicks après la cellule en cours
             For s = i To Col - 1
                 With LLcPln(s, Lin)
-                    If .IdTask <> Id_TouVa Then
+                    If .IdTask <> Klsvac.Id_TouVa Then
                         ' A shift starting earlier in the zone that still reaches Col blocks when
                         ' NouVid excludes it or its cell is not DDispo.
-                        If s + LstVak(.IdTask).NCren > Col Then
+                        If s + Klsvac.LstVak(.IdTask).NCren > Col Then
                             If ExcluDessus(.IdTask, NouVid) Or Not .DDispo Then
                                 Return True      '' une contradiction est trouvée, on arrete de tester
                             End If
@@ -39,11 +39,11 @@ Partial Module BBase
             Next s
 
             ' créneaux couverts par la nouvelle vacation après col
-            For s = 1 To LstVak(NouVid).NCren - 1
+            For s = 1 To Klsvac.LstVak(NouVid).NCren - 1
                 With LLcPln(Col + s, Lin)
                     ' Any cell that is not DDispo blocks; a DDispo cell blocks only when it holds
                     ' a shift that NouVid excludes.
-                    If .IdTask <> Id_TouVa Or Not .DDispo Then
+                    If .IdTask <> Klsvac.Id_TouVa Or Not .DDispo Then
                         If .DDispo Then
                             If ExcluDessus(.IdTask, NouVid) Then
                                 Return True
@@ -63,10 +63,10 @@ Partial Module BBase
             ' cherche le premier créneau de la conjonction de vacations 
             j = Col
             ' Walking left from Col, j moves one column before each column where
-            ' CrenOccu_PourCrenExclu holds and stops at the first where it does not; if it fails
+            ' CrenOccu_PourConsec holds and stops at the first where it does not; if it fails
             ' at Col, j stays Col.
             For s = Col To i Step -1
-                If CrenOccu_PourCrenExclu(i, s, Lin) Then
+                If CrenOccu_PourConsec(s, Lin) Then
                     j = s - 1
                 Else
                     Exit For
@@ -79,9 +79,9 @@ Partial Module BBase
             For s = j To dercren    ' reconstituer la conjonction de vacation
                 If s > q Then Exit For
                 With LLcPln(s, Lin)
-                    If .IdTask <> Id_TouVa And .DDispo Then    ''premiére occupée
-                        If s + LstVak(.IdTask).NCren - 1 > q Then
-                            q = s + LstVak(.IdTask).NCren - 1
+                    If .IdTask <> Klsvac.Id_TouVa And .DDispo Then    ''premiére occupée
+                        If s + Klsvac.LstVak(.IdTask).NCren - 1 > q Then
+                            q = s + Klsvac.LstVak(.IdTask).NCren - 1
                         End If
                     End If
                 End With ' LLcPln
@@ -91,19 +91,19 @@ Partial Module BBase
             If q > j Then
                 ' dercren is reused as the HTCompta accumulator, seeded with NouVid; the loops
                 ' skip Col so NouVid is not counted twice.
-                dercren = LstVak(NouVid).HTCompta
+                dercren = Klsvac.LstVak(NouVid).HTCompta
                 For s = j To Col - 1
                     With LLcPln(s, Lin)
-                        If .IdTask <> Id_TouVa Then
-                            dercren = dercren + LstVak(.IdTask).HTCompta
+                        If .IdTask <> Klsvac.Id_TouVa Then
+                            dercren = dercren + Klsvac.LstVak(.IdTask).HTCompta
                         End If
                     End With  ' LLcPln
                 Next s
 
                 For s = Col + 1 To q
                     With LLcPln(s, Lin)
-                        If .IdTask <> Id_TouVa Then
-                            dercren = dercren + LstVak(.IdTask).HTCompta
+                        If .IdTask <> Klsvac.Id_TouVa Then
+                            dercren = dercren + Klsvac.LstVak(.IdTask).HTCompta
                         End If
                     End With ' LLcPln
                 Next s
@@ -129,21 +129,21 @@ Partial Module BBase
 
             i = Col - (Col Mod EcarKren)    ' zone : le créneau d'id i comprend col
 
-            If NouVid <> Id_TouVa Then
+            If NouVid <> Klsvac.Id_TouVa Then
                 ' creneaux à gauche pendant ou avant col
                 For j = Col - 1 To i Step -1
                     ' Only the nearest occupied cell to the left is tested (Exit For below); e.g.
                     ' a 3-slot shift at Col-2 covers Col-2 to Col and blocks.
-                    If LLcPln(j, Lin).IdTask <> Id_TouVa Then
-                        VacApp = LstVak(LLcPln(j, Lin).IdTask)
+                    If LLcPln(j, Lin).IdTask <> Klsvac.Id_TouVa Then
+                        VacApp = Klsvac.LstVak(LLcPln(j, Lin).IdTask)
                         If VacApp.NCren > Col - j Then
                             MonDial_Ok_Sign("", "[ " & VacApp.NomVac & " ]" & Lbl__du__Txt &
                Hrs_Pln(j).ToString("dddd dd MMMM") & "  { " &
-                    lstGnt(IdGnt_Col(j)).NomGnt & " }" & vbCrLf & vbCrLf &
+                    Klsgnt.lstGnt(IdGnt_Col(j)).NomGnt & " }" & vbCrLf & vbCrLf &
                                         Empêche_Txt & vbCrLf & vbCrLf &
-                 "[ " & LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt &
+                 "[ " & Klsvac.LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt &
                 Hrs_Pln(Col).ToString("dddd dd MMMM") & "  { " &
-                lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
+                Klsgnt.lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
 
                             Return True
                         End If
@@ -151,27 +151,27 @@ Partial Module BBase
                     End If
                 Next j
                 ' creneaux à droite 
-                For j = 1 To LstVak(NouVid).NCren - 1
+                For j = 1 To Klsvac.LstVak(NouVid).NCren - 1
                     With LLcPln(Col + j, Lin)
                         ' Each further slot the new shift covers must hold Id_TouVa and be DDispo,
                         ' LLibre and not Forced.
-                        If .IdTask <> Id_TouVa Or Not .DDispo Or Not .LLibre Or .Forced Then
-                            If .IdTask = Id_TouVa Then
+                        If .IdTask <> Klsvac.Id_TouVa Or Not .DDispo Or Not .LLibre Or .Forced Then
+                            If .IdTask = Klsvac.Id_TouVa Then
                                 MonDial_Ok_Sign("", MorfPar_LeCren_Txt & " " & Lbl__du__Txt &
                            Hrs_Pln(Col + j).ToString("dddd dd MMMM") & "  { " &
-                           lstGnt(IdGnt_Col(Col + j)).NomGnt & " }" & vbCrLf & vbCrLf &
+                           Klsgnt.lstGnt(IdGnt_Col(Col + j)).NomGnt & " }" & vbCrLf & vbCrLf &
                            Empêche_Txt & vbCrLf & vbCrLf &
-                           "[ " & LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(Col).ToString("dddd dd MMMM") & "  { " & lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
+                           "[ " & Klsvac.LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(Col).ToString("dddd dd MMMM") & "  { " & Klsgnt.lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
 
 
                             Else
-                                MonDial_Ok_Sign("", "[ " & LstVak(.IdTask).NomVac & " ]" & Lbl__du__Txt &
+                                MonDial_Ok_Sign("", "[ " & Klsvac.LstVak(.IdTask).NomVac & " ]" & Lbl__du__Txt &
                            Hrs_Pln(Col + j).ToString("dddd dd MMMM") & "  { " &
-                           lstGnt(IdGnt_Col(Col + j)).NomGnt & " }" & vbCrLf & vbCrLf &
+                           Klsgnt.lstGnt(IdGnt_Col(Col + j)).NomGnt & " }" & vbCrLf & vbCrLf &
                                             Empêche_Txt & vbCrLf & vbCrLf &
-                         "[ " & LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt &
+                         "[ " & Klsvac.LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt &
                         Hrs_Pln(Col).ToString("dddd dd MMMM") & "  { " &
-                        lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
+                        Klsgnt.lstGnt(IdGnt_Col(Col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
                             End If
 
                             Return True
@@ -192,7 +192,7 @@ Partial Module BBase
             ' The setting selects which placement test applies; only the CrenOccu path shown here
             ' reports to the user.
             If My_Settings_CrenEnCom Then
-                Return CrenExclu(Col, Lin, NouVid)
+                Return CrenExclu_r(Col, Lin, NouVid)
             Else
                 Return CrenOccu(Col, Lin, NouVid)
             End If
@@ -207,8 +207,8 @@ Partial Module BBase
             i = Col - (Col Mod EcarKren)
             For j = Col - 1 To i Step -1
                 With LLcPln(j, Lin)
-                    If .IdTask <> Id_TouVa Then
-                        If LstVak(.IdTask).NCren > Col - j Then
+                    If .IdTask <> Klsvac.Id_TouVa Then
+                        If Klsvac.LstVak(.IdTask).NCren > Col - j Then
                             Return True
                         End If
                     End If
@@ -235,13 +235,13 @@ Partial Module BBase
                 If Vid0 <> Vid1 And Not LLcPln(col, Lin0).Forced And Not LLcPln(col, Lin1).Forced And LLcPln(col, Lin0).DDispo And LLcPln(col, Lin1).DDispo Then
 
                     '_________________________________________________________ Vid0 
-                    If Vid0 = Id_TouVa Then bf0 = True
+                    If Vid0 = Klsvac.Id_TouVa Then bf0 = True
 
                     ' Moving Id_TouVa needs no checks, so bf0 is already True and this block is
                     ' skipped.
                     If Not bf0 Then
                         If LLcPln(col, Lin1).SanFiltre(Vid0) Then
-                            If lstDgt(IdDgt_Lin(Lin1)).AptEst_AcqForPln(Vid0) Or Not LLcPln(col, Lin1).CRespect Then
+                            If Klsdgt.lstDgt(IdDgt_Lin(Lin1)).AptEst_AcqForPln(Vid0) Or Not LLcPln(col, Lin1).CRespect Then
 
                                 If Not EstOffBan(col, Lin1, Vid0) Then
                                     If ComptColOk_m(col, Lin1, Vid0) Then
@@ -273,8 +273,8 @@ Partial Module BBase
                                 End If
 
                             Else
-                                With lstDgt(IdDgt_Lin(Lin1))
-                                    OBase.MonDial_Ok_Sign("", "[ " & LstVak(Vid0).NomVac & " ] " & Ne_convient_pas_pour_Txt &
+                                With Klsdgt.lstDgt(IdDgt_Lin(Lin1))
+                                    OBase.MonDial_Ok_Sign("", "[ " & Klsvac.LstVak(Vid0).NomVac & " ] " & Ne_convient_pas_pour_Txt &
                               .PrenomDgt & " " & .NomDgt & ".",
                               "💡", Ajouter_depuis_Mod_PERSO_Txt_Txt, OBase.EmOrang())
                                 End With
@@ -292,16 +292,16 @@ Partial Module BBase
 
                         Else
                             OBase.MonDial_Ok("", Le_filtre_Cellule_empêche_Txt & " [ " &
-                          LstVak(Vid0).NomVac & " ]", "", OBase.EmOrang())
+                          Klsvac.LstVak(Vid0).NomVac & " ]", "", OBase.EmOrang())
                         End If
                     End If
 
                     '_________________________________________________________ Vid1
-                    If Vid1 = Id_TouVa Then bf1 = True
+                    If Vid1 = Klsvac.Id_TouVa Then bf1 = True
 
                     If Not bf1 Then
                         If LLcPln(col, Lin0).SanFiltre(Vid1) Then
-                            If lstDgt(IdDgt_Lin(Lin0)).AptEst_AcqForPln(Vid1) Or Not LLcPln(col, Lin0).CRespect Then
+                            If Klsdgt.lstDgt(IdDgt_Lin(Lin0)).AptEst_AcqForPln(Vid1) Or Not LLcPln(col, Lin0).CRespect Then
 
                                 If Not EstOffBan(col, Lin0, Vid1) Then
                                     If ComptColOk_m(col, Lin0, Vid1) Then
@@ -329,8 +329,8 @@ Partial Module BBase
                                 End If
 
                             Else
-                                With lstDgt(IdDgt_Lin(Lin0))
-                                    OBase.MonDial_Ok_Sign("", "[ " & LstVak(Vid1).NomVac & " ] " & Ne_convient_pas_pour_Txt &
+                                With Klsdgt.lstDgt(IdDgt_Lin(Lin0))
+                                    OBase.MonDial_Ok_Sign("", "[ " & Klsvac.LstVak(Vid1).NomVac & " ] " & Ne_convient_pas_pour_Txt &
                                   .PrenomDgt & " " & .NomDgt & ".",
                                   "💡", Ajouter_depuis_Mod_PERSO_Txt_Txt, OBase.EmOrang())
                                 End With
@@ -347,7 +347,7 @@ Partial Module BBase
 
                         Else
                             OBase.MonDial_Ok("", Le_filtre_Cellule_empêche_Txt & " [ " &
-                      LstVak(Vid1).NomVac & " ]", "", OBase.EmOrang())
+                      Klsvac.LstVak(Vid1).NomVac & " ]", "", OBase.EmOrang())
                         End If
                     End If
 
@@ -356,7 +356,7 @@ Partial Module BBase
                         ' The user may keep a refused swap, but only when both cell filters accept
                         ' the incoming values; aptitude, EstOffBan, count and amplitude failures
                         ' can be overridden this way.
-                        If (LLcPln(col, Lin0).SanFiltre(Vid1) Or Vid1 = Id_TouVa) And (LLcPln(col, Lin1).SanFiltre(Vid0) Or Vid0 = Id_TouVa) Then
+                        If (LLcPln(col, Lin0).SanFiltre(Vid1) Or Vid1 = Klsvac.Id_TouVa) And (LLcPln(col, Lin1).SanFiltre(Vid0) Or Vid0 = Klsvac.Id_TouVa) Then
                             If OBase.MonDial_OuiNon("", VoulezVous_Maintenir_Txt, "", OBase.Ico_Question) Then
                                 bf1 = True
                                 bf0 = True
@@ -372,11 +372,11 @@ Partial Module BBase
                 If Not SolutEnCours And Not Plantempo Then
                     With LLcPln(col, Lin0).RefCll
                         'Inversion en lettres dans le Tableau de LLc pour sauvegarde vers la bonne cellule
-                        KlsBlq.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = LstVak(Vid1).NomVac
+                        KlsBlq.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid1).NomVac
                     End With
 
                     With LLcPln(col, Lin1).RefCll
-                        KlsBlq.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = LstVak(Vid0).NomVac
+                        KlsBlq.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid0).NomVac
                         'Sauvegarde des données
                         KlsBlq.Enreg_Bloc(.IdBlc)
                     End With
@@ -409,8 +409,8 @@ Partial Module BBase
             Dim k As Integer
             PrsPln(Col).Clear()
 
-            For k = 0 To lstGnt(IdGnt_Col(Col)).NbrDeReq - 1
-                PrsPln(Col).Add(Index_LstVak(lstGnt(IdGnt_Col(Col)).PrsReq(k).NomReq))
+            For k = 0 To Klsgnt.lstGnt(IdGnt_Col(Col)).NbrDeReq - 1
+                PrsPln(Col).Add(Klsvac.Index_LstVak(Klsgnt.lstGnt(IdGnt_Col(Col)).PrsReq(k).NomReq))
             Next k
         End Sub
 
@@ -424,9 +424,9 @@ Partial Module BBase
             c = 0
 
             For i = PremKoall To DernKoall
-                For j = 0 To RangDerAct
-                    If IdApt = Index_LstVak(lstGnt(IdGnt_Col(i)).VacPrs(j).NomPrs) Then
-                        c = c + lstGnt(IdGnt_Col(i)).VacPrs(j).Requis
+                For j = 0 To Klsvac.RangDerAct
+                    If IdApt = Klsvac.Index_LstVak(Klsgnt.lstGnt(IdGnt_Col(i)).VacPrs(j).NomPrs) Then
+                        c = c + Klsgnt.lstGnt(IdGnt_Col(i)).VacPrs(j).Requis
                         Exit For
                     End If
                 Next j
@@ -445,16 +445,16 @@ Partial Module BBase
 
             For i = PremKoall To DernKoall
                 IdReq = -1
-                For j = 0 To RangDerAct   ''Requis
-                    If IdApt = Index_LstVak(lstGnt(IdGnt_Col(i)).VacPrs(j).NomPrs) Then
-                        c = c + lstGnt(IdGnt_Col(i)).VacPrs(j).Requis
+                For j = 0 To Klsvac.RangDerAct   ''Requis
+                    If IdApt = Klsvac.Index_LstVak(Klsgnt.lstGnt(IdGnt_Col(i)).VacPrs(j).NomPrs) Then
+                        c = c + Klsgnt.lstGnt(IdGnt_Col(i)).VacPrs(j).Requis
                         IdReq = j
                         Exit For
                     End If
                 Next j
-                If IdReq > -1 And lstGnt(IdGnt_Col(i)).ModAVoW Then
+                If IdReq > -1 And Klsgnt.lstGnt(IdGnt_Col(i)).ModAVoW Then
 
-                    c = c - lstGnt(IdGnt_Col(i)).FacultatiMax
+                    c = c - Klsgnt.lstGnt(IdGnt_Col(i)).FacultatiMax
                 End If
             Next i
             ' Clamping happens only on the final total, so one column's FacultatiMax can cancel
@@ -467,8 +467,8 @@ Partial Module BBase
         Public Sub INIT_PrsTry(ByVal Col As Integer)
             Dim k As Integer
             PrsTry(Col).Clear()
-            For k = 0 To lstGnt(IdGnt_Col(Col)).NbrDeReq - 1
-                PrsTry(Col).Add(Index_LstVak(lstGnt(IdGnt_Col(Col)).PrsReq(k).NomReq))
+            For k = 0 To Klsgnt.lstGnt(IdGnt_Col(Col)).NbrDeReq - 1
+                PrsTry(Col).Add(Klsvac.Index_LstVak(Klsgnt.lstGnt(IdGnt_Col(Col)).PrsReq(k).NomReq))
             Next k
         End Sub
 
@@ -482,7 +482,7 @@ Partial Module BBase
             For Lin = 0 To LiDAllMax - 1
 
                 With LLcPln(Col, Lin)
-                    If .DDispo And SolTry.KolPln(Col, Lin) <> Id_TouVa Then
+                    If .DDispo And SolTry.KolPln(Col, Lin) <> Klsvac.Id_TouVa Then
                         If Not .Forced Then
                             PrsTry(Col).Remove(SolTry.KolPln(Col, Lin))
                         Else
@@ -503,16 +503,16 @@ Partial Module BBase
             Dim x As Integer
             For x = 0 To LiDAllMax - 1
                 With LLcPln(Col, x)
-                    If .Planif And .DDispo And .IdTask <> Id_TouVa Then
+                    If .Planif And .DDispo And .IdTask <> Klsvac.Id_TouVa Then
                         ' An IdTask outside LstVak is cleared rather than looked up.
-                        If .IdTask < LstVak.Count Then   ''expérimental pb à l'initialisation
-                            If lstGnt(IdGnt_Col(Col)).PrsEstReq(LstVak(.IdTask).NomVac) Then
+                        If .IdTask < Klsvac.LstVak.Count Then   ''expérimental pb à l'initialisation
+                            If Klsgnt.lstGnt(IdGnt_Col(Col)).PrsEstReq(Klsvac.LstVak(.IdTask).NomVac) Then
                                 ' List.Remove deletes one occurrence and returns False when none
                                 ' is left, which marks a surplus cell.
                                 If Not .Forced Then
                                     'Les titularisés partent prioritairement 
                                     If Not PrsPln(Col).Remove(.IdTask) And Not StillReq(Col, .IdTask) Then
-                                        .IdTask = Id_TouVa
+                                        .IdTask = Klsvac.Id_TouVa
                                     End If
                                 Else
                                     If Not .Externe Then
@@ -522,12 +522,12 @@ Partial Module BBase
                             Else
                                 'Prend la pas dispo
                                 If Not .Forced Then
-                                    .IdTask = Id_TouVa
+                                    .IdTask = Klsvac.Id_TouVa
                                 End If
                             End If
                         Else
                             'Prends la pas dispo
-                            .IdTask = Id_TouVa
+                            .IdTask = Klsvac.Id_TouVa
                         End If
                     End If
                 End With
@@ -576,7 +576,7 @@ Partial Module BBase
             Try
 
                 For i = PremKoall To DernKoall
-                    If lstGnt(IdGnt_Col(i)).ModAVoW Then
+                    If Klsgnt.lstGnt(IdGnt_Col(i)).ModAVoW Then
                         ' On an exception the method returns False and leaves both flags
                         ' untouched.
                         FlexInOneHasChanged = Not LastFlexInOne
@@ -602,7 +602,7 @@ Partial Module BBase
             Try
 
                 For i = PreColOtt To DerColOtt
-                    If lstGnt(IdGnt_Col(i)).ModAVoW Then
+                    If Klsgnt.lstGnt(IdGnt_Col(i)).ModAVoW Then
                         Return True
                     End If
                 Next
@@ -624,7 +624,7 @@ Partial Module BBase
                     For k = PreCaraKollSol To DerCaraKollSol
                         With LLcPln(k, lig)
                             If .LLibre And .DDispo And Not .Forced Then
-                                .IdTask = Id_TouVa
+                                .IdTask = Klsvac.Id_TouVa
                             End If
                         End With
                     Next
@@ -638,7 +638,7 @@ Partial Module BBase
         ''' </summary>
         Public Function ExcluDessus(ByVal SouVid As Integer, ByVal NouVid As Integer) As Boolean
 
-            For Each itm As Stk_Exc In MidlExc(NouVid)
+            For Each itm As Stk_Exc In Klsvac.MidlExc(NouVid)
                 If itm.VidExc = SouVid Then
                     Return True
                 End If
@@ -658,21 +658,21 @@ Partial Module BBase
             Dim s, m As Integer
             Dim Inex As Stk_Exc
 
-            If NouVid <> Id_TouVa Then
+            If NouVid <> Klsvac.Id_TouVa Then
 
-                For Each Inex In LeftExc(NouVid)
-                    s = LstVak(Inex.VidExc).NCren - 1
+                For Each Inex In Klsvac.LeftExc(NouVid)
+                    s = Klsvac.LstVak(Inex.VidExc).NCren - 1
                     ' Checks the slot where the excluded shift would sit, at col minus its length
                     ' plus SubCol, and only when its zone offset is below col's; e.g. EcarKren 4,
                     ' col 6, excluded length 2, SubCol 0 checks column 5.
                     If ((col - s + Inex.SubCol) Mod EcarKren) < (col Mod EcarKren) Then
-                        If LLcPln(col - s + Inex.SubCol, Lin).IdTask <> Id_TouVa Then
+                        If LLcPln(col - s + Inex.SubCol, Lin).IdTask <> Klsvac.Id_TouVa Then
 
                             If LLcPln(col - s + Inex.SubCol, Lin).IdTask = Inex.VidExc Then
-                                MonDial_Ok_Sign("", "[ " & LstVak(LLcPln(col - s + Inex.SubCol, Lin).IdTask).NomVac & " ]" & Lbl__du__Txt &
-                        Hrs_Pln(col - s + Inex.SubCol).ToString("dddd dd MMMM") & "  { " & lstGnt(IdGnt_Col(col - s + Inex.SubCol)).NomGnt & " } " & vbCrLf & vbCrLf &
+                                MonDial_Ok_Sign("", "[ " & Klsvac.LstVak(LLcPln(col - s + Inex.SubCol, Lin).IdTask).NomVac & " ]" & Lbl__du__Txt &
+                        Hrs_Pln(col - s + Inex.SubCol).ToString("dddd dd MMMM") & "  { " & Klsgnt.lstGnt(IdGnt_Col(col - s + Inex.SubCol)).NomGnt & " } " & vbCrLf & vbCrLf &
                     Empêche_Txt & vbCrLf & vbCrLf &
-                     "[ " & LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(col).ToString("dddd dd MMMM") & "  { " & lstGnt(IdGnt_Col(col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
+                     "[ " & Klsvac.LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(col).ToString("dddd dd MMMM") & "  { " & Klsgnt.lstGnt(IdGnt_Col(col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
                                 Return True
                             End If
 
@@ -680,18 +680,18 @@ Partial Module BBase
                     End If
                 Next
 
-                For Each Ext As Stk_Exc In RightExc(NouVid)
-                    s = LstVak(NouVid).NCren - 1
+                For Each Ext As Stk_Exc In Klsvac.RightExc(NouVid)
+                    s = Klsvac.LstVak(NouVid).NCren - 1
                     ' After col, the slot checked is past NouVid's own last slot plus SubCol, and
                     ' only when its zone offset is above col's.
                     If ((col + s + Ext.SubCol) Mod EcarKren) > (col Mod EcarKren) Then
-                        If LLcPln(col + s + Ext.SubCol, Lin).IdTask <> Id_TouVa Then
+                        If LLcPln(col + s + Ext.SubCol, Lin).IdTask <> Klsvac.Id_TouVa Then
 
                             If LLcPln(col + s + Ext.SubCol, Lin).IdTask = Ext.VidExc Then
-                                MonDial_Ok_Sign("", "[ " & LstVak(LLcPln(col + s + Ext.SubCol, Lin).IdTask).NomVac & " ]" & Lbl__du__Txt &
-                        Hrs_Pln(col + s + Ext.SubCol).ToString("dddd dd MMMM") & "  { " & lstGnt(IdGnt_Col(col + s + Ext.SubCol)).NomGnt & " }" & vbCrLf & vbCrLf &
+                                MonDial_Ok_Sign("", "[ " & Klsvac.LstVak(LLcPln(col + s + Ext.SubCol, Lin).IdTask).NomVac & " ]" & Lbl__du__Txt &
+                        Hrs_Pln(col + s + Ext.SubCol).ToString("dddd dd MMMM") & "  { " & Klsgnt.lstGnt(IdGnt_Col(col + s + Ext.SubCol)).NomGnt & " }" & vbCrLf & vbCrLf &
                     Empêche_Txt & vbCrLf & vbCrLf &
-                     "[ " & LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(col).ToString("dddd dd MMMM") & "  { " & lstGnt(IdGnt_Col(col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
+                     "[ " & Klsvac.LstVak(NouVid).NomVac & " ]" & Lbl__du__Txt & Hrs_Pln(col).ToString("dddd dd MMMM") & "  { " & Klsgnt.lstGnt(IdGnt_Col(col)).NomGnt & " }", "☝", Voir_les_règles_Txt, EmOrang())
                                 Return True
                             End If
 
@@ -712,22 +712,22 @@ Partial Module BBase
 
             ' This lookup runs even when the cell holds Id_TouVa, so that index must exist in
             ' LstVak.
-            s = LstVak(LLcPln(col, Lin).IdTask).NCren
+            s = Klsvac.LstVak(LLcPln(col, Lin).IdTask).NCren
 
             VacCour = LLcPln(col, Lin).IdTask
 
-            If VacCour <> Id_TouVa Then  ''NCren, HTCompta
+            If VacCour <> Klsvac.Id_TouVa Then  ''NCren, HTCompta
 
-                VacApp = LstVak(VacCour)
+                VacApp = Klsvac.LstVak(VacCour)
 
                 ' Interior columns use the zone-based exclusion lists; the two columns at each
                 ' edge use the Papos table instead.
                 If col >= 2 And col <= ColMaxAll - 2 Then
 
-                    For Each itm As Stk_Exc In LeftExc(VacCour)
-                        i = LstVak(itm.VidExc).NCren - 1
+                    For Each itm As Stk_Exc In Klsvac.LeftExc(VacCour)
+                        i = Klsvac.LstVak(itm.VidExc).NCren - 1
                         If ((col - i + itm.SubCol) Mod EcarKren) < (col Mod EcarKren) Then
-                            If LLcPln(col - i + itm.SubCol, Lin).IdTask <> Id_TouVa Then
+                            If LLcPln(col - i + itm.SubCol, Lin).IdTask <> Klsvac.Id_TouVa Then
 
                                 If LLcPln(col - i + itm.SubCol, Lin).IdTask = itm.VidExc Then
                                     Return True
@@ -737,10 +737,10 @@ Partial Module BBase
                         End If
                     Next
 
-                    For Each itm As Stk_Exc In RightExc(VacCour)
-                        i = LstVak(VacCour).NCren - 1
+                    For Each itm As Stk_Exc In Klsvac.RightExc(VacCour)
+                        i = Klsvac.LstVak(VacCour).NCren - 1
                         If ((col + i + itm.SubCol) Mod EcarKren) > (col Mod EcarKren) Then
-                            If LLcPln(col + i + itm.SubCol, Lin).IdTask <> Id_TouVa Then
+                            If LLcPln(col + i + itm.SubCol, Lin).IdTask <> Klsvac.Id_TouVa Then
 
                                 If LLcPln(col + i + itm.SubCol, Lin).IdTask = itm.VidExc Then
                                     Return True
@@ -757,8 +757,8 @@ Partial Module BBase
 
                             If ((col + s - 1 + (j - 2)) <= ColMaxAll) Then
                                 ' Table entries equal to "..." are skipped.
-                                If LLcPln(col + s - 1 + (j - 2), Lin).IdTask <> Id_TouVa And VacApp.Papos(i).AJmoins(j).CteVac <> "..." Then
-                                    If VacApp.Papos(i).AJmoins(j).CteVac = LstVak(LLcPln(col + (j - 2), Lin).IdTask).NomVac Then
+                                If LLcPln(col + s - 1 + (j - 2), Lin).IdTask <> Klsvac.Id_TouVa And VacApp.Papos(i).AJmoins(j).CteVac <> "..." Then
+                                    If VacApp.Papos(i).AJmoins(j).CteVac = Klsvac.LstVak(LLcPln(col + (j - 2), Lin).IdTask).NomVac Then
                                         Return True
                                     End If
                                 End If
@@ -772,9 +772,9 @@ Partial Module BBase
 
                         For j = 0 To 1
                             If (col + j - 2 >= 0) Then
-                                If LLcPln(col + (j - 2), Lin).IdTask <> Id_TouVa And VacApp.Papos(i).AJmoins(j).CteVac <> "..." Then
+                                If LLcPln(col + (j - 2), Lin).IdTask <> Klsvac.Id_TouVa And VacApp.Papos(i).AJmoins(j).CteVac <> "..." Then
 
-                                    If VacApp.Papos(i).AJmoins(j).CteVac = LstVak(LLcPln(col + (j - 2), Lin).IdTask).NomVac Then
+                                    If VacApp.Papos(i).AJmoins(j).CteVac = Klsvac.LstVak(LLcPln(col + (j - 2), Lin).IdTask).NomVac Then
                                         Return True
                                     End If
                                 End If
@@ -793,8 +793,8 @@ Partial Module BBase
                     'Vérifier qu'il n'y a pas une vacation inamovible juste avant
                     i = col - (col Mod EcarKren)
                     For j = col - 1 To i Step -1
-                        If LLcPln(j, Lin).IdTask <> Id_TouVa Then
-                            If LstVak(LLcPln(j, Lin).IdTask).NCren > col - j Then
+                        If LLcPln(j, Lin).IdTask <> Klsvac.Id_TouVa Then
+                            If Klsvac.LstVak(LLcPln(j, Lin).IdTask).NCren > col - j Then
                                 Return True
                             Else
                                 Exit For
@@ -812,7 +812,7 @@ Partial Module BBase
                                 With LLcPln(col + i, Lin)
                                     ' Unlike CrenOccu, LLibre matters here only on rows flagged in
                                     ' DgtLib.
-                                    If .IdTask <> Id_TouVa Or Not .DDispo Or (Not .LLibre And DgtLib(Lin)) Or .Forced Then
+                                    If .IdTask <> Klsvac.Id_TouVa Or Not .DDispo Or (Not .LLibre And DgtLib(Lin)) Or .Forced Then
                                         Return True
                                     End If
                                 End With

@@ -11,6 +11,7 @@ Partial Module OBase
         Public IdGnt_Col() As Int32
         Public PrsPln() As List(Of Integer)
         Public JrsPln() As Date
+        Public CAllDep As Boolean
         Private PreColExc_PourALL As Int32
         Private PreLinExc_PourAll As Int32
 

@@ -30,7 +30,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
     Private Sub BttnAPourv_MouseDown(sender As Object, e As MouseEventArgs) Handles BttnAPourv.MouseDown
         ' The Prs code depends only on whether the column's gnt is primary, so a click anywhere on
         ' the Prest row opens the same dialog as the button.
-        If EstGnt_Primaire(ColCellEC) Then
+        If ClsAll.EstGnt_Primaire(ColCellEC) Then
             ControlNameSelected = "PrsPrime"
         Else
             ControlNameSelected = "PrsSecon"
@@ -38,7 +38,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
     End Sub
 
     Private Sub PanelPrest_MouseDown(sender As Object, e As MouseEventArgs) Handles PanelPrest.MouseDown
-        If EstGnt_Primaire(ColCellEC) Then
+        If ClsAll.EstGnt_Primaire(ColCellEC) Then
             ControlNameSelected = "PrsPrime"
         Else
             ControlNameSelected = "PrsSecon"
@@ -46,7 +46,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
     End Sub
 
     Private Sub LblPrest_MouseDown(sender As Object, e As MouseEventArgs) Handles LblPrest.MouseDown
-        If EstGnt_Primaire(ColCellEC) Then
+        If ClsAll.EstGnt_Primaire(ColCellEC) Then
             ControlNameSelected = "PrsPrime"
         Else
             ControlNameSelected = "PrsSecon"
@@ -63,10 +63,10 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
     Private Sub LblAnn_MouseDown(sender As Object, e As MouseEventArgs) Handles LblAnnexe.MouseDown
         ' The three tests are exclusive, so exactly one code is set: zero gives AnnexNul, a
         ' positive counter gives AnnexPos and a negative one gives AnnexNeg.
-        If LLcPln(ColCellEC, LinCellEC).ComptAnn = 0 Then ControlNameSelected = "AnnexNul"
+        If ClsAll.LLcPln(ColCellEC, LinCellEC).ComptAnn = 0 Then ControlNameSelected = "AnnexNul"
 
-        If LLcPln(ColCellEC, LinCellEC).ComptAnn > 0 Then ControlNameSelected = "AnnexPos"
-        If LLcPln(ColCellEC, LinCellEC).ComptAnn < 0 Then ControlNameSelected = "AnnexNeg"
+        If ClsAll.LLcPln(ColCellEC, LinCellEC).ComptAnn > 0 Then ControlNameSelected = "AnnexPos"
+        If ClsAll.LLcPln(ColCellEC, LinCellEC).ComptAnn < 0 Then ControlNameSelected = "AnnexNeg"
     End Sub
 
 
@@ -78,46 +78,46 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
         If SaisieActive Then
 
-            If InTheSolEnCours(ColCellEC) Then                       'Check si cell est en zone en cours (donc pas atteignable par ses clicks)
+            If ClsAll.InTheSolEnCours(ColCellEC) Then                       'Check si cell est en zone en cours (donc pas atteignable par ses clicks)
                 'oui, alors
                 SaisieActive = False
                 ' CRespect has not been changed yet, so the box is put back to its inverse and the
                 ' click is cancelled. SaisieActive is off so this reset does not run the handler
                 ' again.
-                CheckPolyvac.Checked = Not LLcPln(ColCellEC, LinCellEC).CRespect                                                            'Annule la validation
+                CheckPolyvac.Checked = Not ClsAll.LLcPln(ColCellEC, LinCellEC).CRespect                                                            'Annule la validation
                 SaisieActive = True
                 MonDial_BigOk(Action_Cancelled_Txt, ZoneDeSolEnCours_Txt, "", Ico_Affichage)  'et le dialogue informatif l'affichera, rien d'autre à faire que quitter.
 
             Else
                 'non, alors
 
-                LLcPln(ColCellEC, LinCellEC).CRespect = Not CheckPolyvac.Checked
+                ClsAll.LLcPln(ColCellEC, LinCellEC).CRespect = Not CheckPolyvac.Checked
 
-                With LLcPln(ColCellEC, LinCellEC) 'Recréer les prescriptions si le respect est rétabli
+                With ClsAll.LLcPln(ColCellEC, LinCellEC) 'Recréer les prescriptions si le respect est rétabli
                     Dim TVac As Integer
                     If .CRespect = True Then
 
                         'Si la Task n'est pas TOUVA et que le dgt n'y est pas apte, elle est restituée et la cell repasse en TOUVA
-                        If Not .IdTask = Id_TouVa And Not lstDgt(IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(.IdTask) Then
+                        If Not .IdTask = ClsVac.Id_TouVa And Not ClsDgt.lstDgt(ClsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(.IdTask) Then
                              ' Restitution happens while IdTask still holds the old task. IdTask
                              ' is only switched to TOUVA afterwards.
-                             RestitAptAPrs(.Coll, .LLin)
-                            .IdTask = Id_TouVa
+                             ClsAll.RestitAptAPrs(.Coll, .LLin)
+                            .IdTask = ClsVac.Id_TouVa
 
 
                         End If
 
-                        With lstGnt(IdGnt_Col(ColCellEC))
+                        With ClsGnt.lstGnt(ClsAll.IdGnt_Col(ColCellEC))
                             For I = 0 To .NbrDeReq - 1 'Rétablit les prescriptions générales du gnt
-                                TVac = Index_LstVac(.PrsReq(I).NomReq)
+                                TVac = ClsVac.Index_LstVac(.PrsReq(I).NomReq)
 
                                 'Test si la vacation est filtrée sur la cell
-                                If LLcPln(ColCellEC, LinCellEC).Filtrée(TVac) Then
+                                If ClsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(TVac) Then
 
                                     ' Each formable vacation sets the bit at its aptitude rank.
                                     ' Ranks 0 and 3 give 1 + 8 = 9. The power is a Double that is
                                     ' converted back to Integer on the add.
-                                    If lstDgt(IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(TVac) Then VacFormable += (2 ^ RangAptDeTask(TVac))
+                                    If ClsDgt.lstDgt(ClsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(TVac) Then VacFormable += (2 ^ ClsVac.RangAptDeTask(TVac))
 
                                 End If
                             Next
@@ -126,7 +126,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                         ' VacFormable starts at 0, so when the gnt has no requirements, or none is
                         ' filtered and formable on this cell, the filter is cleared rather than
                         ' kept.
-                        LLcPln(ColCellEC, LinCellEC).FiltraV = VacFormable  'Réinstaure le filtre des vacations formables
+                        ClsAll.LLcPln(ColCellEC, LinCellEC).FiltraV = VacFormable  'Réinstaure le filtre des vacations formables
 
                     End If
                 End With
@@ -149,7 +149,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
 
                 'Attribution selon édition
-                With LLcPln(ColCellEC, LinCellEC)
+                With ClsAll.LLcPln(ColCellEC, LinCellEC)
 
                     Hrs = ComboJourHr.Text               'Récupère les heures
                     Hrs = Hrs.Replace(" ", "")              'Retire les blancs
@@ -176,16 +176,16 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                         .ComptAnn = 0
                         ' The block table holds its own copy of the counter in MnsEnMhr form. It
                         ' has to be rewritten here or the two would differ.
-                        TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).CptAnnexe = MnsEnMhr(.ComptAnn)
+                        ClsBlp.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).CptAnnexe = MnsEnMhr(.ComptAnn)
 
                         'Si la Task n'est pas TOUVA, elle est restituée et la cell repasse en TOUVA
-                        If Not .IdTask = Id_TouVa Then RestitAptAPrs(.Coll, .LLin)
+                        If Not .IdTask = ClsVac.Id_TouVa Then ClsAll.RestitAptAPrs(.Coll, .LLin)
                          ' This runs whether or not restitution ran, so after a failed check the
                          ' cell always ends up in TOUVA.
-                         .IdTask = Id_TouVa
+                         .IdTask = ClsVac.Id_TouVa
 
                         ' NomVac is read after IdTask changes, so the block shows the TOUVA name.
-                        TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = lstVac(.IdTask).NomVac
+                        ClsBlp.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = ClsVac.lstVac(.IdTask).NomVac
                     End If
 
                 End With
@@ -202,7 +202,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
 
                 'Attribution selon édition
-                With LLcPln(ColCellEC, LinCellEC)
+                With ClsAll.LLcPln(ColCellEC, LinCellEC)
 
                     ' The hours come from ComboJourHr even in the minutes handler, so both combos
                     ' always feed the same limit.
@@ -211,7 +211,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                     If .Coll > 0 Then .LLcMaxMns = CInt(Mns) * 60 + CInt(ComboJourMn.Text) 'Durée maximale en minutes
                     ' The same check and reset as the hours handler follow. Any change to one
                     ' handler has to be made in the other too.
-                    NLieMCll = ClsAll.ComptColOk_m(ColCellEC, LinCellEC, LLcPln(ColCellEC, LinCellEC).IdTask)        '//CF. DUREE ANNEXES
+                    NLieMCll = ClsAll.ComptColOk_m(ColCellEC, LinCellEC, ClsAll.LLcPln(ColCellEC, LinCellEC).IdTask)        '//CF. DUREE ANNEXES
 
                     If Not NLieMCll Then
 
@@ -222,12 +222,12 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                         CombAnnexeMn.Text = "0"
                         SaisieActive = True
                         .ComptAnn = 0
-                        TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).CptAnnexe = MnsEnMhr(.ComptAnn)
+                        ClsBlp.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).CptAnnexe = MnsEnMhr(.ComptAnn)
 
                         'Si la Task n'est pas TOUVA, elle est restituée et la cell repasse en TOUVA
-                        If Not .IdTask = Id_TouVa Then RestitAptAPrs(.Coll, .LLin)
-                         .IdTask = Id_TouVa
-                        TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = lstVac(.IdTask).NomVac
+                        If Not .IdTask = ClsVac.Id_TouVa Then ClsAll.RestitAptAPrs(.Coll, .LLin)
+                         .IdTask = ClsVac.Id_TouVa
+                        ClsBlp.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = ClsVac.lstVac(.IdTask).NomVac
 
 
                     End If
@@ -247,18 +247,18 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
         If SaisieActive Then
             ' A cell that NoDependFromExt rejects cannot change its external state. The else
             ' branch further down puts the box back.
-            If NoDependFromExt(ColCellEC, LinCellEC) Then
-                If InTheSolEnCours(ColCellEC) Then                       'Check si cell est en zone en cours (donc pas atteignable par ses clicks)
+            If ClsAll.NoDependFromExt(ColCellEC, LinCellEC) Then
+                If ClsAll.InTheSolEnCours(ColCellEC) Then                       'Check si cell est en zone en cours (donc pas atteignable par ses clicks)
                     'oui, alors
                     SaisieActive = False
                     ' The box is restored from the stored Externe value with events off, so the
                     ' cell stays unchanged.
-                    CheckExterne.Checked = LLcPln(ColCellEC, LinCellEC).Externe                                                            'Annule la validation
+                    CheckExterne.Checked = ClsAll.LLcPln(ColCellEC, LinCellEC).Externe                                                            'Annule la validation
                     SaisieActive = True
                     MonDial_BigOk(Action_Cancelled_Txt, ZoneDeSolEnCours_Txt, "", Ico_Affichage)  'et le dialogue informatif l'affichera, rien d'autre à faire que quitter.
                 Else
                     'non, alors
-                    With LLcPln(ColCellEC, LinCellEC)
+                    With ClsAll.LLcPln(ColCellEC, LinCellEC)
 
 
 
@@ -269,12 +269,12 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
                         If .Externe Then 'Si Ext=T
                             'RestitueAPOurvoir toute vac post
-                            If Not .IdTask = Id_TouVa Then RestitAptAPrs(.Coll, .LLin)
+                            If Not .IdTask = ClsVac.Id_TouVa Then ClsAll.RestitAptAPrs(.Coll, .LLin)
                         Else
                             'Sinon (Ext= F)
 
                             ' Efface Task planifiée, exactement l'inverse d'une planif
-                            .IdTask = Id_TouVa
+                            .IdTask = ClsVac.Id_TouVa
                             ' Only leaving external clears the task and the annex counter.
                             ' Entering external keeps IdTask after restitution.
                             .ComptAnn = 0
@@ -347,7 +347,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
     ''' </summary>
     Private Sub ControlName_BttnSelected()
 
-        With LLcPln(ColCellEC, LinCellEC)
+        With ClsAll.LLcPln(ColCellEC, LinCellEC)
             If Not .CRespect Then
                 ControlNameSelected = "Polyvac"
             Else
@@ -361,11 +361,11 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                     If Not .DDispo Then
                         ControlNameSelected = "Indispo"
                     Else
-                        If LLcPln(ColCellEC, LinCellEC).LLibre Then
+                        If ClsAll.LLcPln(ColCellEC, LinCellEC).LLibre Then
                             ' Columns between PremKoall and DernKoall give a zone code, whatever
                             ' their date.
                             If .Coll >= PremKoall And .Coll <= DernKoall Then
-                                If ZoneSelect_Only() Then
+                                If ClsAll.ZoneSelect_Only() Then
                                     ControlNameSelected = "ZoneSel"
                                 Else
                                     ControlNameSelected = "ZoneSol"
@@ -373,13 +373,13 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                             Else
                                 ' Weekend days take precedence over the Ott column range and the
                                 ' current-day checks.
-                                If JrsPln(.Coll).DayOfWeek = DayOfWeek.Saturday Or JrsPln(.Coll).DayOfWeek = DayOfWeek.Sunday Then
+                                If ClsAll.JrsPln(.Coll).DayOfWeek = DayOfWeek.Saturday Or ClsAll.JrsPln(.Coll).DayOfWeek = DayOfWeek.Sunday Then
                                     ControlNameSelected = "WE"
                                 Else
-                                    If .Coll >= PreColOtt And .Coll <= DerColOtt Then
+                                    If .Coll >= ClsBlp.PreColOtt And .Coll <= ClsBlp.DerColOtt Then
                                         ' Within the Ott range, columns from ColAuj onward count
                                         ' as free and earlier ones as past.
-                                        If .Coll >= ColAuj Then
+                                        If .Coll >= ClsBlp.ColAuj Then
                                             ControlNameSelected = "LLibre"
                                         Else
                                             ControlNameSelected = "Pass"
