@@ -120,7 +120,7 @@ Partial Public Class Form_Dgt
             ClsDgt.Id_Dgt = IdLstDgt
             DgtId = ClsDgt.lstDgt(IdLstDgt)
             DgtId.IdLst = IdLstDgt
-            RmvClick = MonDial_OkCancel("", COMForm_RetraiTotDe_Txt & " " & TxtPrenomDgt.Text & " " & ComboNomDgt.Text & ".", Veuillez_confirmer_Txt, LBase.Ico_ExclamOrange)
+            RmvClick = MonDial_OkCancel("", COMForm_RetraiTotDe_Txt & " " & TxtPrenomDgt.Text & " " & ComboNomDgt.Text & ".", Veuillez_confirmer_Txt, OBase.Ico_ExclamOrange)
             If RmvClick = True Then
                 RecalFormDgt = True
                 If ModAll Then

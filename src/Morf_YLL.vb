@@ -964,7 +964,7 @@ Public Class Morf_YLL
             IdVac = Klsvac.Index_LstVak(e.Data.GetData(DataFormats.Text).ToString)
             If ModifOk And IdVac > -1 Then
                 If KlsYll.InTheSolEnCours(ColBttnArr) Then
-                    BBase.MonDial_BigOk(LBase.Action_Cancelled_Txt, LBase.ZoneDeSolEnCours_Txt, "", OBase.Ico_Affichage)
+                    OBase.MonDial_BigOk(LBase.Action_Cancelled_Txt, LBase.ZoneDeSolEnCours_Txt, "", OBase.Ico_Affichage)
                 Else
                     'ajuster filant
                     NoPrest = Klsvac.LstVak(IdVac).NCren

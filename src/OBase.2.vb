@@ -2,7 +2,7 @@ Partial Module OBase
 
     Public FormParent As Form
     Public CycleHebdo As Boolean
-    Public Ico_Interdiction As Int32 , Ico_Engrenage As Integer , Box_Ok As Int32 , Box_Rep_OkCancel As Int32 , Box_Rep_OuiNon As Int32
+    Public Const Ico_Interdiction As Int32 = 1 , Ico_Engrenage As Integer = 3 , Box_Ok As Int32 = 1 , Box_Rep_OkCancel As Int32 = 2 , Box_Rep_OuiNon As Int32 = 3
     Public DIAPosX As Integer , DIAPosY As Integer
     Public ModAll As Boolean
 
