@@ -143,6 +143,14 @@ Partial Public Class Form_AIN
         ' negative once it has passed. It is computed before anything else so that the rest of the
         ' constructor tests one fixed value.
         DateDDeB = DateDiff(DateInterval.Day, Today, #11/1/2024#)
+        ' On first start the session and back-up folders are the user's own, with no drive letter.
+        ' This runs before OBase and BBase are first used, since their data objects open the
+        ' session that FicDeLastSess names.
+        If My.Settings.FirstStart Then
+            My.Settings.RepParDef = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LPlan") & IO.Path.DirectorySeparatorChar
+            My.Settings.RepBackUp = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LBackUp") & IO.Path.DirectorySeparatorChar
+            My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
+        End If
         InitializeComponent()
         FormParent = Me
         FormDgt = Nothing
@@ -256,10 +264,10 @@ Partial Public Class Form_AIN
         Dim SessName As String
         If CycleHebdo Then
             ' The last session is reopened only if the option is on, the stored file still exists,
-            ' and it is not this mode-specific file under c:\2LPlan\.
-            SessName = "c:\2LPlan\¹" & Extens_Fi0Tng
+            ' and it is not this mode-specific default file in the default folder.
+            SessName = My.Settings.RepParDef & "¹" & Extens_Fi0Tng
         Else
-            SessName = "c:\2LPlan\¹" & Extens_Fi0Gnt
+            SessName = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
         End If
         If My.Settings.SinceLastSess And
             (My.Settings.FicDeLastSess <> SessName) And
