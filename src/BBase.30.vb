@@ -133,7 +133,7 @@ Partial Module BBase
                             ' EcarKren, and it spans EcarKren columns. The row stays aligned only
                             ' when ColDéb is a day start and ColFin ends a day.
                             If i Mod EcarKren = 0 Then
-                                Dim FtTitCol As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 7)
+                                Dim FtTitCol As New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7)
                                 ContCellCpt = New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Hrs_Pln(i).ToString("dddd dd MMMM"), FtTitCol))
                                 With ContCellCpt
                                     .Colspan = EcarKren
@@ -146,7 +146,7 @@ Partial Module BBase
                                 If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
                                     ContCellCpt.BackgroundColor = BaseColor.WHITE
                                 Else
-                                    ContCellCpt.BackgroundColor = BaseColor.LIGHT_GRAY
+                                    ContCellCpt.BackgroundColor = BaseColor.LightGray
                                 End If
                                 TabPDFPln.AddCell(ContCellCpt)
                             End If
@@ -199,7 +199,7 @@ Partial Module BBase
                                         If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
                                             UneCellTxt_PDF.BackgroundColor = BaseColor.WHITE
                                         Else
-                                            UneCellTxt_PDF.BackgroundColor = BaseColor.LIGHT_GRAY
+                                            UneCellTxt_PDF.BackgroundColor = BaseColor.LightGray
                                         End If
                                         TabPDFPln.AddCell(AjustTextToCell(UneCellTxt_PDF, PdfWriter_PDF, CréneauFnCell, Drawing.FontStyle.Bold, BaseColor.BLACK, TLrgCell_Col))
                                     Else
@@ -207,7 +207,7 @@ Partial Module BBase
                                         If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
                                             UneCellTxt_PDF.BackgroundColor = BaseColor.WHITE
                                         Else
-                                            UneCellTxt_PDF.BackgroundColor = BaseColor.LIGHT_GRAY
+                                            UneCellTxt_PDF.BackgroundColor = BaseColor.LightGray
                                         End If
                                         TabPDFPln.AddCell(AjustTextToCell(UneCellTxt_PDF, PdfWriter_PDF, CréneauFnCell, Drawing.FontStyle.Bold, BaseColor.BLACK, TLrgCell_Col))
                                     End If
@@ -249,7 +249,7 @@ Partial Module BBase
                                 If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
                                     UneCellTxt_PDF.BackgroundColor = BaseColor.WHITE
                                 Else
-                                    UneCellTxt_PDF.BackgroundColor = BaseColor.LIGHT_GRAY
+                                    UneCellTxt_PDF.BackgroundColor = BaseColor.LightGray
                                 End If
 
                                 TabPDFPln.AddCell(AjustTextToCell(UneCellTxt_PDF, PdfWriter_PDF, EcartFnCell, Drawing.FontStyle.Regular, Coul_LblPDF(i), TLrgCell_Col))

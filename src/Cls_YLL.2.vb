@@ -143,7 +143,7 @@ Partial Module OBase
                                 ' range must have at least two characters.
                                 Dim titre_Col As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(I2)).NomGnt.Substring(0, 2)))
                                 If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
-                                    titre_Col.BackgroundColor = BaseColor.LIGHT_GRAY
+                                    titre_Col.BackgroundColor = BaseColor.LightGray
                                 End If
                                 tblTemp.AddCell(AjustTextToCell(titre_Col, writer, FontSize, FontStyle.Regular, BaseColor.BLACK, ColuW_JoR))
                             Next
@@ -211,13 +211,13 @@ Partial Module OBase
                                             Dim Valu As New PdfPCell(New Phrase(""))
 
                                             If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
-                                                Valu.BackgroundColor = BaseColor.LIGHT_GRAY
+                                                Valu.BackgroundColor = BaseColor.LightGray
                                             End If
                                             tblTemp.AddCell(AjustTextToCell(Valu, writer, FontSize, FontStyle.Bold, BaseColor.BLACK, ColuW_JoR))
                                         Else
                                             Dim Valu As New PdfPCell(New Phrase(ClsVac.lstVac(.IdTask).NomVac))
                                             If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
-                                                Valu.BackgroundColor = BaseColor.LIGHT_GRAY
+                                                Valu.BackgroundColor = BaseColor.LightGray
                                             End If
 
                                             tblTemp.AddCell(AjustTextToCell(Valu, writer, FontSize, FontStyle.Bold, BaseColor.BLACK, ColuW_JoR))
@@ -277,7 +277,7 @@ Partial Module OBase
                                     ' every column in the range.
                                     Dim Valu As New PdfPCell(New Phrase(FormYll.LblLLC(I2, I).Text))
                                     If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
-                                        Valu.BackgroundColor = BaseColor.LIGHT_GRAY
+                                        Valu.BackgroundColor = BaseColor.LightGray
                                     End If
                                     tblTemp.AddCell(AjustTextToCell(Valu, writer, FontSize_bis, FontStyle.Regular, Coul_LblPDF(I2, I), ColuW_JoR))
 

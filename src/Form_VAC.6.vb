@@ -192,7 +192,7 @@ Partial Public Class Form_VAC
     End Sub
 
     ''' <summary>
-    ''' Stores the colour of the task ranked for IdVac in CoulTâches and in the matching My.Settings
+    ''' Stores the colour of the task ranked for VacId.IdVac in CoulTâches and in the matching My.Settings
     ''' entry. It then repaints every open view that shows task colours.
     ''' </summary>
     Private Sub Colorer_Tache(ChoixCoul As Color)
@@ -200,12 +200,12 @@ Partial Public Class Form_VAC
         ' A rank of -1, or one past the end of CoulTâches, changes nothing and repaints nothing.
         ' VB's And evaluates both sides, which is harmless here because both are plain
         ' comparisons.
-        If ClsVac.RangAptDeTask(IdVac) > -1 And ClsVac.RangAptDeTask(IdVac) < CoulTâches.Count Then
-            CoulTâches(ClsVac.RangAptDeTask(IdVac)) = ChoixCoul
+        If ClsVac.RangAptDeTask(VacId.IdVac) > -1 And ClsVac.RangAptDeTask(VacId.IdVac) < CoulTâches.Count Then
+            CoulTâches(ClsVac.RangAptDeTask(VacId.IdVac)) = ChoixCoul
             ' Only ranks 0 to 19 have a setting. For example, rank 3 goes to CoulTâches(3) and
             ' Color3. A rank of 20 or more that is still inside CoulTâches changes the list but no
             ' setting.
-            Select Case ClsVac.RangAptDeTask(IdVac)
+            Select Case ClsVac.RangAptDeTask(VacId.IdVac)
                 Case 0
                     My.Settings.Color0 = ChoixCoul
                 Case 1

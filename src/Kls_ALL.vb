@@ -346,7 +346,7 @@ Partial Module BBase
                         ' slot count are both multiples of EcarKren.
                         For i = Koall1 To KooAll2
                             If i Mod BBase.EcarKren = 0 Then
-                                Dim setfont As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 7)
+                                Dim setfont As New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7)
                                 Dim premdate As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Hrs_Pln(i).ToString("dddd dd MMMM"), setfont))
                                 With premdate
                                     .Colspan = BBase.EcarKren
@@ -359,7 +359,7 @@ Partial Module BBase
                                 If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
                                     premdate.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                 Else
-                                    premdate.BackgroundColor = iTextSharp.text.BaseColor.LIGHT_GRAY
+                                    premdate.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                 End If
                                 ptit.AddCell(premdate)
                             End If
@@ -422,7 +422,7 @@ Partial Module BBase
                                         If Hrs_Pln(sli).DayOfWeek Mod 2 = 0 Then '0= dimanche
                                             PoloCeTV.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                         Else
-                                            PoloCeTV.BackgroundColor = iTextSharp.text.BaseColor.LIGHT_GRAY
+                                            PoloCeTV.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                         End If
                                         ptit.AddCell(OBase.AjustTextToCell(PoloCeTV, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
 
@@ -431,7 +431,7 @@ Partial Module BBase
                                         If Hrs_Pln(sli).DayOfWeek Mod 2 = 0 Then '0= dimanche
                                             polochee.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                         Else
-                                            polochee.BackgroundColor = iTextSharp.text.BaseColor.LIGHT_GRAY
+                                            polochee.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                         End If
 
                                         ptit.AddCell(OBase.AjustTextToCell(polochee, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
@@ -476,7 +476,7 @@ Partial Module BBase
                                 If Hrs_Pln(lcol).DayOfWeek Mod 2 = 0 Then '0= dimanche
                                     iluzion.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                 Else
-                                    iluzion.BackgroundColor = iTextSharp.text.BaseColor.LIGHT_GRAY
+                                    iluzion.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                 End If
 
                                 ptit.AddCell(OBase.AjustTextToCell(iluzion, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, Coul_LblPDF(lcol), DifListe))

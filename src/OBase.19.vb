@@ -121,7 +121,7 @@ Partial Module OBase
                             ' conversion-error dialog.
                             Dim PLC As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(Col)).NomGnt.Substring(0, 2)))
                             If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
-                                PLC.BackgroundColor = BaseColor.LIGHT_GRAY
+                                PLC.BackgroundColor = BaseColor.LightGray
                             End If
 
                             table.AddCell(AjustTextToCell(PLC, writer, Mrg, System.Drawing.FontStyle.Regular, BaseColor.BLACK, FSC))
@@ -180,13 +180,13 @@ Partial Module OBase
                                     If .IdTask = ClsVac.Id_TouVa Then
                                         Dim plcV As New PdfPCell(New Phrase(""))
                                         If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
-                                            plcV.BackgroundColor = BaseColor.LIGHT_GRAY
+                                            plcV.BackgroundColor = BaseColor.LightGray
                                         End If
                                         table.AddCell(AjustTextToCell(plcV, writer, Mrg, System.Drawing.FontStyle.Bold, BaseColor.BLACK, FSC))
                                     Else
                                         Dim plcV As New PdfPCell(New Phrase(ClsVac.lstVac(.IdTask).NomVac))
                                         If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
-                                            plcV.BackgroundColor = BaseColor.LIGHT_GRAY
+                                            plcV.BackgroundColor = BaseColor.LightGray
                                         End If
                                         table.AddCell(AjustTextToCell(plcV, writer, Mrg, System.Drawing.FontStyle.Bold, BaseColor.BLACK, FSC))
                                     End If
@@ -228,7 +228,7 @@ Partial Module OBase
                                 ' the export matches the form as it is displayed.
                                 Dim PLS As New PdfPCell(New Phrase(FormAll.LblLLC(Col, Lin).Text))
                                 If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
-                                    PLS.BackgroundColor = BaseColor.LIGHT_GRAY
+                                    PLS.BackgroundColor = BaseColor.LightGray
                                 End If
                                 table.AddCell(AjustTextToCell(PLS, writer, MrgLbl, System.Drawing.FontStyle.Regular, Coul_LblPDF(Col, Lin), FSC))
                             Next
