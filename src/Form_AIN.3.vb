@@ -103,7 +103,7 @@ Partial Public Class Form_AIN
         TSMI_Aide.Enabled = Etat
     End Sub
     '----------------------------------------------
-    Dim ProgramStart As Boolean = True
+    Friend ProgramStart As Boolean = True
     Dim ImNotReady As Boolean = False
     Dim ListOfThèmes As New List(Of Integer)
     Sub INIT_ListOfThèmes()

@@ -22,15 +22,15 @@ Partial Public Class Form_Dgt
         If ModAll Then
             ndgt = ClsAll.Lin_DgtAll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsAll.DgtLib.Item(ndgt), Boolean)
-                DgS = CType(ClsAll.VADonc.Item(ndgt), Boolean)
+                croissant = CType(ClsAll.DgtLib(ndgt), Boolean)
+                DgS = CType(ClsAll.VADonc(ndgt), Boolean)
             End If
         Else
             'CasYll
             ndgt = ClsYll.Lin_DgtYll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsYll.DgtLib.Item(ndgt), Boolean)
-                DgS = CType(ClsYll.VADonc.Item(ndgt), Boolean)
+                croissant = CType(ClsYll.DgtLib(ndgt), Boolean)
+                DgS = CType(ClsYll.VADonc(ndgt), Boolean)
             End If
         End If
         Montrer_BttnCalerVAD()
@@ -204,14 +204,14 @@ Partial Public Class Form_Dgt
         If ModAll Then
             indx = ClsAll.Lin_DgtAll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsAll.DgtLib.Item(indx), Boolean)
+                croissant = CType(ClsAll.DgtLib(indx), Boolean)
             End If
             BttnCalerVAD.Visible = My_Settings_OptaVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         Else
             'CasYll
             indx = ClsYll.Lin_DgtYll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsYll.DgtLib.Item(indx), Boolean)
+                croissant = CType(ClsYll.DgtLib(indx), Boolean)
             End If
             BttnCalerVAD.Visible = My_Settings_OptyVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         End If
@@ -228,7 +228,7 @@ Partial Public Class Form_Dgt
         Dim cptr As Integer = 0
         Do
             Dim top As Label
-            top = Me.LblVAttrib_NF.Item(cptr)
+            top = Me.LblVAttrib_NF(cptr)
 
             top.BackColor = ColorPoints(cptr)
             top.ForeColor = Drawing.Color.Black
@@ -251,7 +251,7 @@ Partial Public Class Form_Dgt
 
         For Ircc = 0 To ClsVac.RangDerAct
             If IndexCombAcq(Ircc) > -1 Then
-                top = Me.LblVAttrib_NF.Item(IndexCombAcq(Ircc))
+                top = Me.LblVAttrib_NF(IndexCombAcq(Ircc))
 
                 top.BackColor = ColorPoints(Ircc)
                 top.ForeColor = Drawing.Color.Black
@@ -275,7 +275,7 @@ Partial Public Class Form_Dgt
         Dim cptr As Integer = 0
         Do
             Dim top As Label
-            top = Me.LblVAttribInd.Item(cptr)
+            top = Me.LblVAttribInd(cptr)
 
             top.BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnIndispo
             top.ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnIndispo
@@ -290,7 +290,7 @@ Partial Public Class Form_Dgt
         Dim cptr As Integer = 0
         Do
             Dim top As Label
-            top = Me.LblVAttribExt.Item(cptr)
+            top = Me.LblVAttribExt(cptr)
 
             top.BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnExterne
             top.ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnExterne
@@ -306,7 +306,7 @@ Partial Public Class Form_Dgt
         Dim cptr As Integer = 0
         Do
             Dim top As Label
-            top = Me.LblVAttribFor.Item(cptr)
+            top = Me.LblVAttribFor(cptr)
 
             top.BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnForced
             top.ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnForced
@@ -369,18 +369,18 @@ Partial Public Class Form_Dgt
                 ' shifts 2, 1 and 0. Colours come from ColorPoints(Irgv), so a shift keeps its
                 ' colour whatever its point position.
                 Irgv = ClsVac.RangDerAct - I
-                StcVac = ClsVac.RefVac(DgtId.VacApt.Item(Irgv).NomApt)
-                t = New TimeSpan(0, StcVac.Debut.Item(1).hr, StcVac.Debut.Item(1).mn, 0)
+                StcVac = ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
+                t = New TimeSpan(0, StcVac.Debut(1).hr, StcVac.Debut(1).mn, 0)
                 If ModAll Then
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                    achPlan = DgtId.VacApt(Irgv).AcqPourPln
                 Else
                     'CasYll
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                    achPlan = DgtId.VacApt(Irgv).AcqPourCyc
                 End If
                 If achPlan Then
-                    Chart1.Series(0).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                    Chart1.Series(0).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                 Else
-                    Chart1.Series(0).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t1))
+                    Chart1.Series(0).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t1))
                 End If
                 Chart1.Series(0).Points.Item(I).Color = Color.Transparent
                 StcVac = Nothing
@@ -391,19 +391,19 @@ Partial Public Class Form_Dgt
                 Irgv = ClsVac.RangDerAct - I
 
                 Dim dV As Stc_Vac = ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
-                t = New TimeSpan(0, dV.Duree.Item(1).hr, dV.Duree.Item(1).mn, 0)
+                t = New TimeSpan(0, dV.Duree(1).hr, dV.Duree(1).mn, 0)
                 If ModAll Then
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                    achPlan = DgtId.VacApt(Irgv).AcqPourPln
                 Else
                     'CasYll
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                    achPlan = DgtId.VacApt(Irgv).AcqPourCyc
                 End If
                 If achPlan Then
-                    Chart1.Series(1).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                    Chart1.Series(1).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                     Chart1.Series(1).Points(I).Color = ColorPoints(Irgv)
-                    Chart1.Series(1).Points(I).ToolTip = MhrEnString(dV.Debut.Item(1)) + ControlChars.NewLine + dV.FinEnString24(1)
+                    Chart1.Series(1).Points(I).ToolTip = MhrEnString(dV.Debut(1)) + ControlChars.NewLine + dV.FinEnString24(1)
                 Else
-                    Chart1.Series(1).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t1))
+                    Chart1.Series(1).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t1))
                     Chart1.Series(1).Points.Item(I).Color = Color.Transparent
                 End If
                 dV = Nothing
@@ -419,8 +419,8 @@ Partial Public Class Form_Dgt
                     ' Break = start of the second part minus the end of the first. Example: the
                     ' first part starts 08:00 and lasts 4:00, and the second starts 13:00, so the
                     ' break is 13:00 − 12:00 = 1:00.
-                    mhr = Somme(dV.Debut.Item(1), dV.Duree.Item(1))
-                    mhr = Soustract(dV.Debut.Item(2), mhr)
+                    mhr = Somme(dV.Debut(1), dV.Duree(1))
+                    mhr = Soustract(dV.Debut(2), mhr)
 
                 Else
                     ' mhr is reused across shifts, so it must be reset here or a single-part shift
@@ -430,15 +430,15 @@ Partial Public Class Form_Dgt
 
                 t = New TimeSpan(0, mhr.hr, mhr.mn, 0)
                 If ModAll Then
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                    achPlan = DgtId.VacApt(Irgv).AcqPourPln
                 Else
                     'CasYll
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                    achPlan = DgtId.VacApt(Irgv).AcqPourCyc
                 End If
                 If achPlan Then
-                    Chart1.Series(2).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                    Chart1.Series(2).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                 Else
-                    Chart1.Series(2).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t1))
+                    Chart1.Series(2).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t1))
                 End If
                 Chart1.Series(2).Points.Item(I).Color = Color.Transparent
                 dV = Nothing
@@ -451,23 +451,23 @@ Partial Public Class Form_Dgt
                 Dim dV As Stc_Vac = ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
 
                 If dV.BiPlage Then  'BiPlage = False Pas de rupture (=Pause).
-                    mhr.init(dV.Duree.Item(2).hr, dV.Duree.Item(2).mn)
+                    mhr.init(dV.Duree(2).hr, dV.Duree(2).mn)
                 Else
                     mhr.init(0, 0)
                 End If
                 t = New TimeSpan(0, mhr.hr, mhr.mn, 0)
                 If ModAll Then
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                    achPlan = DgtId.VacApt(Irgv).AcqPourPln
                 Else
                     'CasYll
-                    achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                    achPlan = DgtId.VacApt(Irgv).AcqPourCyc
                 End If
                 If achPlan Then
-                    Chart1.Series(3).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                    Chart1.Series(3).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                     Chart1.Series(3).Points.Item(I).Color = ColorPoints(Irgv)
-                    Chart1.Series(3).Points(I).ToolTip = MhrEnString(dV.Debut.Item(2)) + ControlChars.NewLine + dV.FinEnString24(2)
+                    Chart1.Series(3).Points(I).ToolTip = MhrEnString(dV.Debut(2)) + ControlChars.NewLine + dV.FinEnString24(2)
                 Else
-                    Chart1.Series(3).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t1))
+                    Chart1.Series(3).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t1))
                     Chart1.Series(3).Points(I).Color = Color.Transparent
                 End If
                 dV = Nothing
@@ -520,17 +520,17 @@ Partial Public Class Form_Dgt
             I = 0
             For Rg = 0 To ClsVac.RangDerAct
                 Irgv = ClsVac.RangDerAct - Rg
-                With ClsVac.RefVac(DgtId.VacApt.Item(Irgv).NomApt)
-                    t = New TimeSpan(0, .Debut.Item(1).hr, .Debut.Item(1).mn, 0)
+                With ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
+                    t = New TimeSpan(0, .Debut(1).hr, .Debut(1).mn, 0)
                     If ModAll Then
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                        achPlan = DgtId.VacApt(Irgv).AcqPourPln
                     Else
                         'CasYll
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                        achPlan = DgtId.VacApt(Irgv).AcqPourCyc
 
                     End If
                     If achPlan Then
-                        Chart1.Series(0).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                        Chart1.Series(0).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                         Chart1.Series(0).Points.Item(I).Color = Color.Transparent
                         I = I + 1
                     End If
@@ -542,18 +542,18 @@ Partial Public Class Form_Dgt
             For Rg = 0 To ClsVac.RangDerAct
                 Irgv = ClsVac.RangDerAct - Rg
                 With ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
-                    t = New TimeSpan(0, .Duree.Item(1).hr, .Duree.Item(1).mn, 0)
+                    t = New TimeSpan(0, .Duree(1).hr, .Duree(1).mn, 0)
                     If ModAll Then
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                        achPlan = DgtId.VacApt(Irgv).AcqPourPln
                     Else
                         'CasYll
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                        achPlan = DgtId.VacApt(Irgv).AcqPourCyc
 
                     End If
                     If achPlan Then
-                        Chart1.Series(1).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                        Chart1.Series(1).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                         Chart1.Series(1).Points.Item(I).Color = ColorPoints(Irgv)
-                        Chart1.Series(1).Points(I).ToolTip = MhrEnString(.Debut.Item(1)) + ControlChars.NewLine + .FinEnString24(1)
+                        Chart1.Series(1).Points(I).ToolTip = MhrEnString(.Debut(1)) + ControlChars.NewLine + .FinEnString24(1)
                         I = I + 1
                     End If
 
@@ -567,8 +567,8 @@ Partial Public Class Form_Dgt
                 With ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
                     If .BiPlage Then  'BiPlage = False Pas de rupture (=Pause).
 
-                        mhr = Somme(.Debut.Item(1), .Duree.Item(1))
-                        mhr = Soustract(.Debut.Item(2), mhr)
+                        mhr = Somme(.Debut(1), .Duree(1))
+                        mhr = Soustract(.Debut(2), mhr)
 
                     Else
                         mhr.init(0, 0)
@@ -576,14 +576,14 @@ Partial Public Class Form_Dgt
 
                     t = New TimeSpan(0, mhr.hr, mhr.mn, 0)
                     If ModAll Then
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                        achPlan = DgtId.VacApt(Irgv).AcqPourPln
                     Else
                         'CasYll
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                        achPlan = DgtId.VacApt(Irgv).AcqPourCyc
 
                     End If
                     If achPlan Then
-                        Chart1.Series(2).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                        Chart1.Series(2).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                         Chart1.Series(2).Points.Item(I).Color = Color.Transparent
                         I = I + 1
                     End If
@@ -597,22 +597,22 @@ Partial Public Class Form_Dgt
                 Irgv = ClsVac.RangDerAct - Rg
                 With ClsVac.RefVac(DgtId.VacApt(Irgv).NomApt)
                     If .BiPlage Then  'BiPlage = False Pas de rupture (=Pause).
-                        mhr.init(.Duree.Item(2).hr, .Duree.Item(2).mn)
+                        mhr.init(.Duree(2).hr, .Duree(2).mn)
                     Else
                         mhr.init(0, 0)
                     End If
                     t = New TimeSpan(0, mhr.hr, mhr.mn, 0)
                     If ModAll Then
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourPln
+                        achPlan = DgtId.VacApt(Irgv).AcqPourPln
                     Else
                         'CasYll
-                        achPlan = DgtId.VacApt().Item(Irgv).AcqPourCyc
+                        achPlan = DgtId.VacApt(Irgv).AcqPourCyc
 
                     End If
                     If achPlan Then
-                        Chart1.Series(3).Points.AddXY(DgtId.VacApt.Item(Irgv).NomApt, Ref.Add(t))
+                        Chart1.Series(3).Points.AddXY(DgtId.VacApt(Irgv).NomApt, Ref.Add(t))
                         Chart1.Series(3).Points.Item(I).Color = ColorPoints(Irgv)
-                        Chart1.Series(3).Points(I).ToolTip = MhrEnString(.Debut.Item(2)) + ControlChars.NewLine + .FinEnString24(2)
+                        Chart1.Series(3).Points(I).ToolTip = MhrEnString(.Debut(2)) + ControlChars.NewLine + .FinEnString24(2)
                         I = I + 1
                     End If
                 End With

@@ -281,7 +281,7 @@ Partial Public Class Morf_PAR
             Case EnumParams.Pr_Combi
                 Text = "  " & LBase.Form_AIN_MenuInit_txt & "."
                 LblMaxComb.Text = LBase.Form_AIN_MaxComb_Txt
-                LblComb.Text = LBase.Mess_CombiIxvinia_Txt
+                LblComb.Text = LBase.Mess_CombiParkoll_Txt
                 LblRemComb.Text = LBase.Form_AIN_RemComb_Txt
                 BttnDéfComb.Text = LBase.COMForm_Defaut_Txt
             Case EnumParams.Pr_DimTabExcel

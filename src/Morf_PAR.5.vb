@@ -2,6 +2,7 @@ Imports System.ComponentModel.Design
 Imports System.Drawing.Printing
 Imports itextsharp.text
 Imports itextsharp.text.pdf
+Imports Font = System.Drawing.Font
 Imports System.Windows.Forms.DataVisualization.Charting
 Partial Public Class Morf_PAR
     Inherits System.Windows.Forms.Form
