@@ -143,14 +143,6 @@ Partial Public Class Form_AIN
         ' negative once it has passed. It is computed before anything else so that the rest of the
         ' constructor tests one fixed value.
         DateDDeB = DateDiff(DateInterval.Day, Today, #11/1/2024#)
-        ' On first start the session and back-up folders are the user's own, with no drive letter.
-        ' This runs before OBase and BBase are first used, since their data objects open the
-        ' session that FicDeLastSess names.
-        If My.Settings.FirstStart Then
-            My.Settings.RepParDef = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LPlan") & IO.Path.DirectorySeparatorChar
-            My.Settings.RepBackUp = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LBackUp") & IO.Path.DirectorySeparatorChar
-            My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
-        End If
         InitializeComponent()
         FormParent = Me
         FormDgt = Nothing

@@ -14,6 +14,14 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
         Protected Overrides Sub OnCreateMainForm()
+            ' On first start the session and back-up folders are the user's own, with no drive letter.
+            ' This runs before OBase and BBase are first used, since their data objects open the
+            ' session that FicDeLastSess names.
+            If My.Settings.FirstStart Then
+                My.Settings.RepParDef = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LPlan") & IO.Path.DirectorySeparatorChar
+                My.Settings.RepBackUp = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "2LBackUp") & IO.Path.DirectorySeparatorChar
+                My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & OBase.Extens_Fi0Gnt
+            End If
             Me.MainForm = Global.WindowsApplication.Form_AIN
         End Sub
     End Class
