@@ -146,10 +146,13 @@ Partial Module BBase
                 CrenParCyc = EcarKren * 5
             End If
         End If
-        ' Last zero-based column index, so 10 slots per day over 9 tables gives 89.
-        ColMaxAll = (EcarKren * MaxTabBlq) - 1
-        ColMaxYll = (EcarKren * MaxTabByk) - 1
-        ColMaxZon = (EcarKren * My.Settings.MicroArchives) - 1 'le nombre de colonnes de planning doit cotenir le nombre de microarchive  
+        ' Last zero-based column index, so 10 slots per day over 9 tables gives 89. The monthly mode
+        ' keeps the sizes that ParamOBase_Init gave these shared names.
+        If CycleHebdo Then
+            ColMaxAll = (EcarKren * MaxTabBlq) - 1
+            ColMaxYll = (EcarKren * MaxTabByk) - 1
+            ColMaxZon = (EcarKren * My.Settings.MicroArchives) - 1 'le nombre de colonnes de planning doit cotenir le nombre de microarchive  
+        End If
         ' Integer division drops partial weeks, so 30 micro-archives give 4 cycles.
         CyclADispPourMorf = My.Settings.MicroArchives \ 7
     End Sub

@@ -136,6 +136,12 @@ Partial Module OBase
     ''' </summary>
     Public Sub SelectLang()
         AnomIniLang()
+        ' The texts of LBase ship with no language data: each one still empty shows its own name.
+        For Each Champ In GetType(LBase).GetFields()
+            If Champ.Name.EndsWith("_Txt", StringComparison.OrdinalIgnoreCase) AndAlso Champ.GetValue(Nothing) Is Nothing Then
+                Champ.SetValue(Nothing, Champ.Name.Substring(0, Champ.Name.Length - 4).Replace("_"c, " "c).Trim)
+            End If
+        Next
     End Sub
 
     ''' <summary>
@@ -352,6 +358,17 @@ Partial Module OBase
         SemParCyc = My.Settings.LongDuCycle
         ModèleCyclique = My.Settings.ModCyclique
         DatInitOtt = My.Settings.DatRefOtt
+        ' Stc_Blc numbers its weeks with 7 * SemParCyc days per cycle; the model keeps MargeCyc days
+        ' on each side of its cycle, the plan up to 5 lead weeks (InitPourPln) and one week after.
+        JrsParCyc = 7 * SemParCyc
+        MargeCyc = 14
+        If CycleMensuel Then CycParAnn = 12 Else CycParAnn = SemParAn \ SemParCyc
+        If CycleMensuel Then CyclADispPourForm = CInt(Math.Round((12 * My.Settings.MacroArchives) / 52)) Else CyclADispPourForm = My.Settings.MacroArchives \ SemParCyc
+        ColMaxAll = 35 + JrsParCyc + 7 - 1
+        ColMaxYll = MargeCyc + JrsParCyc + MargeCyc - 1
+        ColMaxZon = (7 * My.Settings.MacroArchives) - 1
+        MaxTabBlp = (ColMaxAll + 1) \ 7
+        MaxTabByc = (ColMaxYll + 1) \ 7
         Rep_RePlanBackUp = My.Settings.RepBackUp.Trim(" "c)
     End Sub
 
