@@ -6,8 +6,6 @@ Partial Module OBase
     Public DIAPosX As Integer , DIAPosY As Integer
     Public ModAll As Boolean
 
-    Public ClsAll As Cls_ALL
-    Public ClsYll As Cls_YLL
 
     Public Function MonDial_Ok_Sign(Titr As String , Mess01 As String , Sign As String , Mess02 As String , TypIcon As Integer) As Boolean
 

@@ -511,6 +511,14 @@ Partial Module OBase
         End Sub
 
         Public Sub New()
+            ' Sized as Cls_ALL's and the weekly Kls_Yll's: one entry per column, 21 rows.
+            ReDim IndexOtt(ColMaxYll), IndexJour(ColMaxYll), LLcPln(ColMaxYll, 20), BackPln(ColMaxYll, 20),
+                  Copie_Zone(ColMaxYll, 20), CptTry(ColMaxYll, 20, 2), TaskEstAcq(LarFormULE - 1, 20),
+                  ProlongPlanif(99), VacAdispo(20, 19), VacAdispoDeb(20, 19), VADonc(20), IdGnt_Col(ColMaxYll),
+                  PrsPln(ColMaxYll), LastPrs(ColMaxYll), PrsTry(ColMaxYll), DoublonPrs(ColMaxYll), JrsPln(ColMaxYll)
+            ReDim IdDgt_Lin(20), IdDgt_Back(20), BloqLin_Lib(20), BloqLin_LibSol(20), DgtLib_Sol(20), DgtLib(20),
+                  DgtLib_Back(20), DgtRen(20), SubReset(20), CptVisOtt(20), CptReturn(20), DeltApporSol(20),
+                  SolRetAtteint(ColMaxYll), SolRetEnTout(ColMaxYll)
             ' DesKol has ColMaxYll + 1 entries, one per column.
             DesKol = New List(Of List(Of Integer))(ColMaxYll) {}
             BttnYllLLc_Lar = CInt(My.Settings.LarBttnFormYll + Math.Round(My.Settings.EtirCellY * My.Settings.LarBttnFormYll / 100))

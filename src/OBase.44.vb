@@ -189,6 +189,8 @@ Partial Module OBase
     Public ClsByc As New Cls_BLC(RepDeSession & NomSessEnCours & Extens_FiByc, False)
     Public ClsQta As New Cls_Quo(NomSessEnCours, ModAll)
     Public ClsQty As New Cls_Quo(NomSessEnCours, Not ModAll)
+    Public ClsAll As New Cls_ALL
+    Public ClsYll As New Cls_YLL
     ' Made by each session's preparation; Nothing until then.
     Public QlsClr As CBase.Cls_Clr
 #End Region

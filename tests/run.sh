@@ -9,5 +9,7 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
   sleep 1
 fi
-export MONO_IOMAP=all
-mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe bin/Debug/net48/Tests.dll -parallel none "$@"
+export MONO_IOMAP=all LANG=fr_FR.UTF-8
+# The program keeps its sessions and settings in the user's folders: the tests get a fresh home.
+Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none "$@"

@@ -1,0 +1,72 @@
+Imports System.Threading
+Imports WindowsApplication
+
+''' <summary>
+''' One window thread for all the tests, on which the program starts as its own Main starts it.
+''' Each dialog that opens is noted (title and both lines) and answered: typed text first if a
+''' test asked for it, then OK. When the program is closed, Fermé is set and it starts again.
+''' </summary>
+Public NotInheritable Class Ui
+    Private Shared Poste As Control
+    Public Shared ReadOnly Vus As New List(Of String)
+    Public Shared ATaper As String = Nothing
+    Public Shared ReadOnly Fermé As New ManualResetEvent(False)
+
+    Private Shared Sub Démarrer()
+        If Poste IsNot Nothing Then Return
+        Dim Prêt As New ManualResetEvent(False)
+        Dim Fil As New Thread(
+            Sub()
+                Poste = New Control()
+                Poste.CreateControl()
+                Dim Fermeur As New System.Windows.Forms.Timer With {.Interval = 250}
+                AddHandler Fermeur.Tick, AddressOf Répondre
+                Fermeur.Start()
+                Prêt.Set()
+                WindowsApplication.My.MyProject.Application.Run({})
+                Fermé.Set()
+                Do
+                    Dim Suite As New WindowsApplication.My.MyApplication
+                    Suite.Run({})
+                Loop
+            End Sub)
+        Fil.SetApartmentState(ApartmentState.STA)
+        Fil.IsBackground = True
+        Fil.Start()
+        Prêt.WaitOne()
+    End Sub
+
+    Public Shared Sub Run(Action As Action)
+        Démarrer()
+        ' The program has started once its main window stands, with no dialog left open.
+        Dim Limite = Now.AddMinutes(2)
+        Do Until CBool(Poste.Invoke(Function() OBase.FormParent IsNot Nothing AndAlso OBase.FormParent.Enabled AndAlso
+                                        Not Application.OpenForms.OfType(Of Form_DIA).Any(Function(D) D.Visible))) OrElse Now > Limite
+            Thread.Sleep(200)
+        Loop
+        Dim Erreur As Exception = Nothing
+        Dim Fait = Poste.BeginInvoke(Sub()
+                                         Try
+                                             Action()
+                                         Catch ex As Exception
+                                             Erreur = ex
+                                         End Try
+                                     End Sub)
+        If Not Fait.AsyncWaitHandle.WaitOne(120000) Then Throw New TimeoutException()
+        If Erreur IsNot Nothing Then Throw New Exception(Erreur.ToString(), Erreur)
+    End Sub
+
+    Private Shared Sub Répondre(sender As Object, e As EventArgs)
+        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Dim Dia = TryCast(F, Form_DIA)
+            If Dia IsNot Nothing AndAlso Dia.Visible Then
+                Vus.Add(Dia.Text & "|" & Dia.Message_01.Text & "|" & Dia.Message_02.Text)
+                If ATaper IsNot Nothing Then Dia.Réponse.Text = ATaper : ATaper = Nothing
+                If Dia.BttnOk.Visible Then Dia.BttnOk.PerformClick() Else Dia.BttnPanelOui.PerformClick()
+            ElseIf F.Modal AndAlso F.GetType().Namespace <> "WindowsApplication" Then
+                Vus.Add(F.Text)
+                F.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+End Class
