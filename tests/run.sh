@@ -12,4 +12,10 @@ fi
 export MONO_IOMAP=all LANG=fr_FR.UTF-8
 # The program keeps its sessions and settings in the user's folders: the tests get a fresh home.
 Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none "$@"
+Log="$(mktemp)"
+Code=0
+HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none "$@" | tee "$Log" || Code=$?
+# The plain closing line: passed and failed counts from the runner's summary.
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$Log" |
+  awk '{print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed"}'
+exit $Code
