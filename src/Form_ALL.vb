@@ -157,7 +157,7 @@ Public Class Form_ALL
             .Visible = False
             .Font = New Font("Tahoma", TailleFontAllLblJrs, FontStyle.Regular)
             .Text = "01 janv"
-            Do While (.Size.Width <= BttnAllLLc_Lar) And (.Size.Height <= LblJrs_Hau)
+            Do While (.PreferredSize.Width <= BttnAllLLc_Lar) And (.PreferredSize.Height <= LblJrs_Hau)
                 TailleFontAllLblJrs += 1
                 .Font = New Font("Tahoma", TailleFontAllLblJrs, FontStyle.Regular)
             Loop
@@ -277,7 +277,7 @@ Public Class Form_ALL
             .Visible = False
             .Font = New Font("Tahoma", TailleFontAllBttnPrs, FontStyle.Regular)
             .Text = "wnwn"
-            Do While (.Size.Width <= BttnAllLLc_Lar) And (.Size.Height <= BttnPrs_Hau)
+            Do While (.PreferredSize.Width <= BttnAllLLc_Lar) And (.PreferredSize.Height <= BttnPrs_Hau)
                 TailleFontAllBttnPrs += 1
                 .Font = New Font("Tahoma", TailleFontAllBttnPrs, FontStyle.Regular)
             Loop
@@ -1580,8 +1580,8 @@ Public Class Form_ALL
             .Font = New Font("century", 10, FontStyle.Regular)
             For VacIndex = 1 To ClsVac.lstVac.Count - 1
                 .Text = ClsVac.lstVac(VacIndex).NomVac
-                If .Size.Width > LargMax Then
-                    LargMax = .Size.Width
+                If .PreferredSize.Width > LargMax Then
+                    LargMax = .PreferredSize.Width
                     IndexText = VacIndex
                 End If
             Next
@@ -1590,7 +1590,7 @@ Public Class Form_ALL
             .Text = ClsVac.lstVac(IndexText).NomVac
             ' Grows until the widest name is wider than LarBttnFormAll, then steps back one point
             ' so it fits. The limit is the unstretched width, not BttnAllLLc_Lar.
-            Do While .Size.Width <= My.Settings.LarBttnFormAll
+            Do While .PreferredSize.Width <= My.Settings.LarBttnFormAll
                 TailleFontAllBttnLLc += 1
                 .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             Loop
@@ -1598,7 +1598,7 @@ Public Class Form_ALL
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             ' One line of text at the final size gives the cell height.
             .Text = "A"
-            BttnAllLLc_Hau = .Size.Height
+            BttnAllLLc_Hau = .PreferredSize.Height
             ' The form height depends on BttnAllLLc_Hau, so it is computed again here.
             InitHauForm()
 

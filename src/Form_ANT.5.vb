@@ -406,10 +406,10 @@ Partial Public Class Form_ANT
             .Visible = False
             .Font = New Font("Courier New", TailleFontAllBttn_Pre, FontStyle.Regular)
             .Text = "Abcdefghijklm"
-            ' The loop stops only once the hidden reference button grows past the target box, so
+            ' The loop stops only once the hidden reference button's preferred size grows past the target box, so
             ' it relies on that button resizing with its font. The sample text stands for the
             ' widest first name to fit.
-            Do While (.Size.Width <= BttnPre_Lar) And (.Size.Height <= BttnAllLLc_Hau)
+            Do While (.PreferredSize.Width <= BttnPre_Lar) And (.PreferredSize.Height <= BttnAllLLc_Hau)
                 TailleFontAllBttn_Pre = TailleFontAllBttn_Pre + 1
                 .Font = New Font("Courier New", TailleFontAllBttn_Pre, FontStyle.Regular)
             Loop
@@ -475,7 +475,7 @@ Partial Public Class Form_ANT
             .Font = New Font("Courier New", TailleFontAllBttn_Nom, FontStyle.Bold)
             .Text = "ABCDEFGHIJKLMNO"
             ' Same fitting rule as for first names, with a 15-letter uppercase bold sample.
-            Do While (.Size.Width <= BttnNom_Lar) And (.Size.Height <= BttnAllLLc_Hau)
+            Do While (.PreferredSize.Width <= BttnNom_Lar) And (.PreferredSize.Height <= BttnAllLLc_Hau)
                 TailleFontAllBttn_Nom = TailleFontAllBttn_Nom + 1
                 .Font = New Font("Courier New", TailleFontAllBttn_Nom, FontStyle.Bold)
             Loop

@@ -113,11 +113,11 @@ Partial Public Class Form_PAR
         Dim col As Integer = 2
         With BttnLLcDeRef
             .Font = New Font("century", col, FontStyle.Regular)
-            Do Until .Size.Width > (130)
+            Do Until .PreferredSize.Width > (130)
                 col += 1
                 .Font = New Font("century", col, FontStyle.Regular)
             Loop
-            HauMaxRet = .Size.Height
+            HauMaxRet = .PreferredSize.Height
         End With
         Return HauMaxRet
     End Function
@@ -131,15 +131,15 @@ Partial Public Class Form_PAR
         Dim Col As Integer = 2
         With BttnLLcDeRef
             .Font = New Font("century", Col, FontStyle.Regular)
-            Do Until .Size.Width > (NewLar)
+            Do Until .PreferredSize.Width > (NewLar)
                 Col += 1
                 .Font = New Font("century", Col, FontStyle.Regular)
             Loop
             Col -= 1 'elle dépasse d'un cran sinon
-            Largeur_BttnDeRef = .Size.Width
+            Largeur_BttnDeRef = .PreferredSize.Width
             ' The stored width is capped at 130, matching the top of the zoom range.
             If Largeur_BttnDeRef > 130 Then Largeur_BttnDeRef = 130
-            Hauteur_BttnDeRef = .Size.Height
+            Hauteur_BttnDeRef = .PreferredSize.Height
         End With
         Return Col
     End Function

@@ -311,8 +311,8 @@ Partial Public Class Form_PAR
                 For I = 1 To ClsVac.lstVac.Count - 1
                     .Text = ClsVac.lstVac(I).NomVac
                     ' Strict comparison: when names tie for width, the first one is kept.
-                    If .Size.Width > LarLLc Then
-                        LarLLc = .Size.Width
+                    If .PreferredSize.Width > LarLLc Then
+                        LarLLc = .PreferredSize.Width
                         ILLc = I
                     End If
                 Next I
@@ -321,8 +321,8 @@ Partial Public Class Form_PAR
                 For I = 1 To ClsVac.lstVac.Count - 1
                     If ClsVac.lstVac(I).EstActivée() Then
                         .Text = ClsVac.lstVac(I).NomVac
-                        If .Size.Width > LarLLc Then
-                            LarLLc = .Size.Width
+                        If .PreferredSize.Width > LarLLc Then
+                            LarLLc = .PreferredSize.Width
                             ILLc = I
                         End If
                     End If

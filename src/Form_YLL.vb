@@ -280,7 +280,7 @@ Partial Public Class Form_YLL
             ' The hidden reference button resizes itself to its text. The loop stops on the first
             ' font size where the sample date overflows the cell width or the label height, and
             ' that size is kept.
-            Do While .Size.Width <= BttnYllLLc_Lar And .Size.Height <= LblJrs_Hau
+            Do While .PreferredSize.Width <= BttnYllLLc_Lar And .PreferredSize.Height <= LblJrs_Hau
                 TailleFontYllLblJrs += 1
                 .Font = New Font("Tahoma", TailleFontYllLblJrs, FontStyle.Regular)
             Loop
@@ -469,7 +469,7 @@ Partial Public Class Form_YLL
             .Text = "wnwn"   'Insertion du String le plus long pour en mesurer la longeur
             ' The same measurement uses a wide sample text sized against the prestation button
             ' width and height.
-            Do While .Size.Width <= BttnYllLLc_Lar And .Size.Height <= BttnPrs_Hau
+            Do While .PreferredSize.Width <= BttnYllLLc_Lar And .PreferredSize.Height <= BttnPrs_Hau
                 TailleFontYllBttnPrs += 1
                 .Font = New Font("Tahoma", TailleFontYllBttnPrs, FontStyle.Regular)
             Loop
@@ -1363,8 +1363,8 @@ Partial Public Class Form_YLL
             For Vac As Integer = 1 To ClsVac.lstVac.Count - 1
                 If ClsVac.lstVac(Vac).EstActivée Then
                     .Text = ClsVac.lstVac(Vac).NomVac
-                    If .Size.Width > Largeur Then
-                        Largeur = .Size.Width
+                    If .PreferredSize.Width > Largeur Then
+                        Largeur = .PreferredSize.Width
                         IndexVac = Vac
                     End If
                 End If
@@ -1374,7 +1374,7 @@ Partial Public Class Form_YLL
             ' The font grows against the unstretched width My.Settings.LarBttnFormYll, not against
             ' BttnYllLLc_Lar. The loop exits on the first size that overflows, and the line below
             ' steps back to the last size that fits.
-            Do While .Size.Width <= My.Settings.LarBttnFormYll
+            Do While .PreferredSize.Width <= My.Settings.LarBttnFormYll
                 TailleFontYllBttnLLc += 1
                 .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             Loop
@@ -1383,7 +1383,7 @@ Partial Public Class Form_YLL
             ' Cell height is taken from a single character at the chosen size. InitHauForm depends
             ' on BttnYllLLc_Hau, so it must run after this line.
             .Text = "A"
-            BttnYllLLc_Hau = .Size.Height
+            BttnYllLLc_Hau = .PreferredSize.Height
             InitHauForm()
         End With
     End Sub

@@ -588,7 +588,7 @@ Partial Public Class Form_YNT
             .Font = New Font("Courier New", TailleFontYllBttn_Pre, FontStyle.Regular)
             .Text = "Abcdefghijklm"
             '_____________
-            While .Size.Width <= BttnPre_Lar And .Size.Height <= BttnYllLLc_Hau
+            While .PreferredSize.Width <= BttnPre_Lar And .PreferredSize.Height <= BttnYllLLc_Hau
                 TailleFontYllBttn_Pre += 1
                 .Font = New Font("Courier New", TailleFontYllBttn_Pre, FontStyle.Regular)
             End While

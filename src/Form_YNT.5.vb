@@ -59,7 +59,7 @@ Partial Class Form_YNT
             ' The loop stops only once the reference button's width or height exceeds the target,
             ' so it relies on that button resizing with its font. The sample text is fifteen
             ' characters wide.
-            Do Until (.Size.Width > BttnNom_Lar Or .Size.Height > BttnYllLLc_Hau)
+            Do Until (.PreferredSize.Width > BttnNom_Lar Or .PreferredSize.Height > BttnYllLLc_Hau)
                 TailleFontYllBttn_Nom += 1
                 .Font = New Font("Courier New", TailleFontYllBttn_Nom, FontStyle.Bold)
             Loop

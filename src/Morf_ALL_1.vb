@@ -316,7 +316,7 @@ Partial Public Class Morf_ALL
             .Visible = False
             .Font = New System.Drawing.Font("Tahoma", OBase.TailleFontAllBttnPrs, System.Drawing.FontStyle.Regular)
             .Text = "wnwn"
-            Do Until .Size.Width > OBase.BttnAllLLc_Lar Or .Size.Height > OBase.BttnPrs_Hau
+            Do Until .PreferredSize.Width > OBase.BttnAllLLc_Lar Or .PreferredSize.Height > OBase.BttnPrs_Hau
                 OBase.TailleFontAllBttnPrs = OBase.TailleFontAllBttnPrs + 1
                 .Font = New System.Drawing.Font("Tahoma", OBase.TailleFontAllBttnPrs, System.Drawing.FontStyle.Regular)
             Loop
@@ -1511,18 +1511,18 @@ Partial Public Class Morf_ALL
             .Font = New System.Drawing.Font("century", 10, FontStyle.Regular)
             For iVak As Integer = 1 To BBase.Klsvac.LstVak.Count - 1
                 .Text = BBase.Klsvac.LstVak(iVak).NomVac
-                If .Size.Width > MaxLing Then MaxLing = .Size.Width : IdxVacMax = iVak
+                If .PreferredSize.Width > MaxLing Then MaxLing = .PreferredSize.Width : IdxVacMax = iVak
             Next
             .Font = New System.Drawing.Font("century", OBase.TailleFontAllBttnLLc, FontStyle.Regular)
             .Text = BBase.Klsvac.LstVak(IdxVacMax).NomVac
-            Do Until .Size.Width > My.Settings.LarBttnFormAll
+            Do Until .PreferredSize.Width > My.Settings.LarBttnFormAll
                 OBase.TailleFontAllBttnLLc = OBase.TailleFontAllBttnLLc + 1
                 .Font = New System.Drawing.Font("century", OBase.TailleFontAllBttnLLc, FontStyle.Regular)
             Loop
             OBase.TailleFontAllBttnLLc = OBase.TailleFontAllBttnLLc - 1
             .Font = New System.Drawing.Font("century", OBase.TailleFontAllBttnLLc, FontStyle.Regular)
             .Text = "A"
-            OBase.BttnAllLLc_Hau = .Size.Height
+            OBase.BttnAllLLc_Hau = .PreferredSize.Height
             OBase.InitHauForm()
         End With
     End Sub

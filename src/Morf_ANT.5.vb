@@ -73,7 +73,7 @@ Partial Public Class Morf_ANT
             .Text = "Abcdefghijklm"
             ' Grow the font while the reference button still fits the target width and height. The
             ' first size that overflows ends the loop.
-            While .Size.Width <= BttnPre_Lar And .Size.Height <= BttnAllLLc_Hau
+            While .PreferredSize.Width <= BttnPre_Lar And .PreferredSize.Height <= BttnAllLLc_Hau
                 TailleFontAllBttn_Pre += 1
                 .Font = New Font("Courier New", TailleFontAllBttn_Pre, FontStyle.Regular)
             End While
@@ -138,7 +138,7 @@ Partial Public Class Morf_ANT
             .Font = New Font("Courier New", TailleFontAllBttn_Nom, FontStyle.Bold)
             ' A fixed 15-character uppercase sample sizes the bold last-name font.
             .Text = "ABCDEFGHIJKLMNO"
-            While .Size.Width <= BttnNom_Lar And .Size.Height <= BttnAllLLc_Hau
+            While .PreferredSize.Width <= BttnNom_Lar And .PreferredSize.Height <= BttnAllLLc_Hau
                 TailleFontAllBttn_Nom += 1
                 .Font = New Font("Courier New", TailleFontAllBttn_Nom, FontStyle.Bold)
             End While

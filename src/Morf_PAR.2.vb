@@ -217,14 +217,14 @@ Partial Public Class Morf_PAR
                 For i = 1 To Klsvac.LstVak.Count - 1
                     .Text = Klsvac.LstVak(i).NomVac
                     ' Strictly greater, so on a tie the first longest name wins.
-                    If .Size.Width > LarMax Then LarMax = .Size.Width : IdMax = i
+                    If .PreferredSize.Width > LarMax Then LarMax = .PreferredSize.Width : IdMax = i
                 Next i
             Else
                 For i = 1 To Klsvac.LstVak.Count - 1
                     ' Outside ModAll, only active shifts compete for the width.
                     If Klsvac.LstVak(i).EstActivée() Then
                         .Text = Klsvac.LstVak(i).NomVac
-                        If .Size.Width > LarMax Then LarMax = .Size.Width : IdMax = i
+                        If .PreferredSize.Width > LarMax Then LarMax = .PreferredSize.Width : IdMax = i
                     End If
                 Next i
             End If

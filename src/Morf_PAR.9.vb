@@ -168,11 +168,11 @@ Partial Public Class Morf_PAR
         Dim T As Integer = 2
         With BttnLLcDeRef
             .Font = New Font("century", CSng(T), FontStyle.Regular)
-            While .Size.Width <= 130
+            While .PreferredSize.Width <= 130
                 T += 1
                 .Font = New Font("century", CSng(T), FontStyle.Regular)
             End While
-            Return .Size.Height
+            Return .PreferredSize.Height
         End With
     End Function
 
@@ -184,14 +184,14 @@ Partial Public Class Morf_PAR
         Dim T As Integer = 2
         With BttnLLcDeRef
             .Font = New Font("century", CSng(T), FontStyle.Regular)
-            While .Size.Width <= NewLar
+            While .PreferredSize.Width <= NewLar
                 T += 1
                 .Font = New Font("century", CSng(T), FontStyle.Regular)
             End While
             T -= 1
-            Largeur_BttnDeRef = .Size.Width
+            Largeur_BttnDeRef = .PreferredSize.Width
             If Largeur_BttnDeRef > 130 Then Largeur_BttnDeRef = 130
-            Hauteur_BttnDeRef = .Size.Height
+            Hauteur_BttnDeRef = .PreferredSize.Height
             Return T
         End With
     End Function

@@ -479,7 +479,7 @@ Public Class Morf_YLL
 
             ' Grows the font while "wnwn" fits both the cell width and BttnPrs_Hau. The loop ends
             ' at the first size that exceeds either one.
-            Do While .Size.Width <= BttnYllLLc_Lar And .Size.Height <= BttnPrs_Hau
+            Do While .PreferredSize.Width <= BttnYllLLc_Lar And .PreferredSize.Height <= BttnPrs_Hau
                 TailleFontYllBttnPrs = TailleFontYllBttnPrs + 1
                 .Font = New Font("Tahoma", CSng(TailleFontYllBttnPrs), FontStyle.Regular)
             Loop
@@ -1270,7 +1270,7 @@ Public Class Morf_YLL
             For a = 1 To Klsvac.LstVak.Count - 1
                 If Klsvac.LstVak(a).EstActivée Then
                     .Text = Klsvac.LstVak(a).NomVac
-                    Lar = .Size.Width
+                    Lar = .PreferredSize.Width
                     If Lar > Plusgrd_Lar Then
                         Plusgrd_Lar = Lar
                         PlusgrdVak = a
@@ -1285,7 +1285,7 @@ Public Class Morf_YLL
             ' LarBttnFormYll, then steps back one size. The result is the largest size at which
             ' that name fits. The reference button uses AutoSize with GrowAndShrink, so its Size
             ' follows its text.
-            Do Until .Size.Width > My.Settings.LarBttnFormYll
+            Do Until .PreferredSize.Width > My.Settings.LarBttnFormYll
                 TailleFontYllBttnLLc = TailleFontYllBttnLLc + 1
                 .Font = New Font("century", CSng(TailleFontYllBttnLLc), FontStyle.Regular)
             Loop
@@ -1294,7 +1294,7 @@ Public Class Morf_YLL
             ' The height of one line of text at the final size becomes the row height
             ' BttnYllLLc_Hau, set before InitHauForm runs.
             .Text = "A"
-            BttnYllLLc_Hau = .Size.Height
+            BttnYllLLc_Hau = .PreferredSize.Height
             InitHauForm()
         End With
     End Sub

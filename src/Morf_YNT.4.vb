@@ -453,7 +453,7 @@ Partial Public Class Morf_YNT
             .Visible = False
             .Font = New Font("Courier New", TailleFontYllBttn_Pre, FontStyleLoc)
             .Text = "Abcdefghijklm"
-            While .Size.Width <= BttnPre_Lar And .Size.Height <= BttnYllLLc_Hau
+            While .PreferredSize.Width <= BttnPre_Lar And .PreferredSize.Height <= BttnYllLLc_Hau
                 TailleFontYllBttn_Pre += 1
                 .Font = New Font("Courier New", TailleFontYllBttn_Pre, FontStyleLoc)
             End While
@@ -503,7 +503,7 @@ Partial Public Class Morf_YNT
             .Visible = False
             .Font = New Font("Courier New", TailleFontYllBttn_Nom, FontStyleLoc)
             .Text = "ABCDEFGHIJKLMNO"
-            While .Size.Width <= BttnNom_Lar And .Size.Height <= BttnYllLLc_Hau
+            While .PreferredSize.Width <= BttnNom_Lar And .PreferredSize.Height <= BttnYllLLc_Hau
                 TailleFontYllBttn_Nom += 1
                 .Font = New Font("Courier New", TailleFontYllBttn_Nom, FontStyleLoc)
             End While

@@ -8,7 +8,6 @@ Partial Module OBase
 #End Region
 
 
-    Public ClsGnt As Cls_Gnt
 
 
     'Creer juste pour remplacer ls Form Dgt sur le Bttn E0 de la barre de progression

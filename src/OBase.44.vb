@@ -220,6 +220,7 @@ Partial Module OBase
     Public Const CharEsp As Char = " "c
     Public Const Vide As String = ""
     Public GntPrime() As String = {"Prime0", "Prime1", "Prime2", "Prime3", "Prime4", "Prime5", "Prime6", "Prime7", "Prime8", "Prime9"}
+    Public ClsGnt As New Cls_Gnt(NomSessEnCours)
 
     ' Pages of the parameter window by number (Form_PAR.Rafraichir; -1 redraws the page in use).
     Public Enum EnumForm_PAR
