@@ -136,6 +136,12 @@ Partial Module OBase
     ''' </summary>
     Public Sub SelectLang()
         AnomIniLang()
+        ' A file filter needs a description and a pattern, whatever the language.
+        Form_AIN_ExcelFilter_Txt = "Fic Excel|*.xlsx"
+        Form_AIN_PdfFilter_Txt = "Fic PDF|*.pdf"
+        Form_AIN_ImageFilter_Txt = "Image|*.png"
+        Filtre_Session_FORM_Txt = "Session|*" & Extens_FiGnt
+        Filtre_Session_MORF_Txt = "Session|*" & Extens_FiTng
         ' The texts of LBase ship with no language data: each one still empty shows its own name.
         For Each Champ In GetType(LBase).GetFields()
             If Champ.Name.EndsWith("_Txt", StringComparison.OrdinalIgnoreCase) AndAlso Champ.GetValue(Nothing) Is Nothing Then
