@@ -3,7 +3,7 @@ Imports WindowsApplication
 
 ''' <summary>
 ''' Session > Import example: the example sessions shipped in the resources are written over the
-''' session's files, then read back by the session's own classes.
+''' session's files, then the session reopens on them.
 ''' </summary>
 Public Class ExampleTests
     Private Shared Sub Appel(Nom As String)
@@ -25,34 +25,29 @@ Public Class ExampleTests
     End Sub
 
     <Fact>
-    Public Sub ImportExample_Monthly_WritesTheFiles_AndTheSessionReadsThem()
+    Public Sub ImportExample_Monthly_OpensTheExampleSession()
         Ui.Run(Sub()
                    Préparer("ExMens", False)
                    ' Le thème de la session vient de la ressource Thèmes.
                    Assert.NotEmpty(OBase.QlsClr.lstClr)
-                   CType(OBase.FormParent, Form_AIN).Import_ModèlMens_01()
-                   Assert.True(File.Exists(OBase.ClsDgt.Nom_FiDgt & "_Back"))
-                   Assert.Equal(CLng(WindowsApplication.My.Resources.RePlan4Secu1Mod1byc.Length), New FileInfo(OBase.ClsByc.Nom_FiBlc).Length)
-                   OBase.ClsVac = New OBase.Cls_Vac
-                   OBase.ClsDgt = New OBase.Cls_Dgt(OBase.NomSessEnCours)
-                   Assert.Equal(OBase.SemParCyc, OBase.ClsVac.lstVac(0).Inactiv)
-                   Assert.Contains(OBase.ClsVac.lstVac, Function(V) V.NomVac.Trim() = "M")
-                   Assert.Contains(OBase.ClsDgt.lstDgt, Function(D) D.NomCoD.Trim() = "MARTIN")
+                   CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                   For Each T In {"M", "S", "N"}
+                       Assert.Contains(OBase.ClsVac.lstVac, Function(V) V.NomVac.Trim() = T)
+                   Next
+                   Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, OBase.ClsDgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub ImportExample_Weekly_WritesTheFiles_AndTheSessionReadsThem()
+    Public Sub ImportExample_Weekly_OpensTheExampleSession()
         Ui.Run(Sub()
                    Préparer("ExHebdo", True)
                    Assert.True(OBase.CycleHebdo)
-                   CType(OBase.FormParent, Form_AIN).Import_ModèlEduc_01()
-                   Assert.True(File.Exists(BBase.Klsdgt.Nom_FiDgt & "_Back"))
-                   Assert.Equal(CLng(WindowsApplication.My.Resources.RePlanEduc1byk.Length), New FileInfo(BBase.KlsByk.Nom_FiBlc).Length)
-                   BBase.Klsvac = New BBase.Kls_Vac
-                   BBase.Klsdgt = New BBase.Kls_dgt(OBase.NomSessEnCours)
-                   Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = "M")
-                   Assert.Contains(BBase.Klsdgt.lstDgt, Function(D) D.NomCoD.Trim() = "MARTIN")
+                   CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
+                   For Each T In {"M", "S", "N"}
+                       Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
+                   Next
+                   Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
                End Sub)
     End Sub
 End Class

@@ -14,7 +14,7 @@ export MONO_IOMAP=all LANG=fr_FR.UTF-8
 Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 Log="$(mktemp)"
 Code=0
-HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none "$@" | tee "$Log" || Code=$?
+HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none -noappdomain "$@" | tee "$Log" || Code=$?
 # The plain closing line: passed and failed counts from the runner's summary.
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$Log" |
   awk '{print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed"}'
