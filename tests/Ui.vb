@@ -10,6 +10,8 @@ Public NotInheritable Class Ui
     Private Shared Poste As Control
     Public Shared ReadOnly Vus As New List(Of String)
     Public Shared ATaper As String = Nothing
+    ''' <summary>The name typed in the next file dialog; "" keeps the name the program proposes.</summary>
+    Public Shared Fichier As String = Nothing
     Public Shared ReadOnly Fermé As New ManualResetEvent(False)
 
     Private Shared Sub Démarrer()
@@ -64,8 +66,17 @@ Public NotInheritable Class Ui
                 If ATaper IsNot Nothing Then Dia.Réponse.Text = ATaper : ATaper = Nothing
                 If Dia.BttnOk.Visible Then Dia.BttnOk.PerformClick() Else Dia.BttnPanelOui.PerformClick()
             ElseIf F.Modal AndAlso F.GetType().Namespace <> "WindowsApplication" Then
-                Vus.Add(F.Text)
-                F.DialogResult = DialogResult.OK
+                Const Privé = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                Dim Dialogue = TryCast(F.GetType().GetField("owner", Privé)?.GetValue(F), FileDialog)
+                If Dialogue IsNot Nothing AndAlso Fichier IsNot Nothing Then
+                    ' Mono's file dialog closed with OK gives no name: the name is typed and Open/Save pressed.
+                    If Fichier <> "" Then CType(GetType(FileDialog).GetField("fileNameComboBox", Privé).GetValue(Dialogue), ComboBox).Text = Fichier
+                    Fichier = Nothing
+                    GetType(FileDialog).GetMethod("OnClickOpenSaveButton", Privé).Invoke(Dialogue, {Nothing, EventArgs.Empty})
+                Else
+                    Vus.Add(F.Text)
+                    F.DialogResult = DialogResult.OK
+                End If
             End If
         Next
     End Sub
