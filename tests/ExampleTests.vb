@@ -11,7 +11,7 @@ Public Class ExampleTests
     End Sub
 
     ' Prépare une session du mode choisi comme Session > Créer le fait (mode réglé comme Form_PAR.BttnLongOk).
-    Private Shared Sub Préparer(Nom As String, Hebdo As Boolean)
+    Friend Shared Sub Préparer(Nom As String, Hebdo As Boolean)
         WindowsApplication.My.Settings.MainBase = Not Hebdo
         WindowsApplication.My.Settings.FicDeLastSess = OBase.Rep_RePlan & Nom & If(Hebdo, OBase.Extens_FiTng, OBase.Extens_FiGnt)
         Appel("INIT_TYPE_SESSION")
