@@ -34,6 +34,8 @@ Public Class ExampleTests
                    For Each T In {"M", "S", "N"}
                        Assert.Contains(OBase.ClsVac.lstVac, Function(V) V.NomVac.Trim() = T)
                    Next
+                   ' The example's three tasks are active in the session that imported them.
+                   Assert.Equal(2, OBase.ClsVac.RangDerAct)
                    Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, OBase.ClsDgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
                End Sub)
     End Sub
@@ -47,6 +49,7 @@ Public Class ExampleTests
                    For Each T In {"M", "S", "N"}
                        Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
                    Next
+                   Assert.Equal(2, BBase.Klsvac.RangDerAct)
                    Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
                End Sub)
     End Sub
