@@ -588,8 +588,8 @@ Partial Public Class Form_AIN
         Else
             MonDial_Ok(Veuillez_contacter_ladmin_Txt, Identification_Echouée_Txt, "", Ico_Interdiction)
             ' After a failed identification, the last session becomes the "¹" file under
-            ' c:\2LPlan.
-            My.Settings.FicDeLastSess = "c:\2LPlan\¹" & Extens_Fi0Gnt
+            ' the default folder.
+            My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
         End If
 
     End Sub
@@ -638,7 +638,7 @@ Partial Public Class Form_AIN
 
         Else
             MonDial_Ok(Veuillez_contacter_ladmin_Txt, Identification_Echouée_Txt, "", Ico_Interdiction)
-            My.Settings.FicDeLastSess = "c:\2LPlan\¹" & Extens_Fi0Tng
+            My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Tng
         End If
 
     End Sub

@@ -221,7 +221,7 @@ Partial Public Class Form_AIN
         ' is created through the vacation object of the current mode, so ClsVac or Klsvac must
         ' already exist.
         If My.Computer.FileSystem.DirectoryExists(Rep_RePlan) = False Then
-            Rep_RePlan = "c:\2LPlan\"
+            Rep_RePlan = My.Settings.RepParDef
             If My.Computer.FileSystem.DirectoryExists(Rep_RePlan) = False Then
                 If CycleHebdo = True Then
                     Klsvac.Création_RepReplan()
@@ -399,9 +399,9 @@ Partial Public Class Form_AIN
         Else
             MonDial_Ok(Ouverture_Cancelled_Txt, Les_sessions_utilisent_Txt & ClsVac.lstVac(0).Inactiv.ToString & Les_sessions_part2_Txt, Changez_de_Rep_Txt, Ico_Interdiction)
 
-            ' The last-session path is reset to a fixed default file under c:\2LPlan\ with the Gnt
+            ' The last-session path is reset to a fixed default file in the default folder with the Gnt
             ' extension.
-            My.Settings.FicDeLastSess = "c:\2LPlan\¹" & Extens_Fi0Gnt  'To clear FicDeLastSess from ? and to ensure an unique default session for each directory
+            My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt  'To clear FicDeLastSess from ? and to ensure an unique default session for each directory
 
             If ClsVac IsNot Nothing Then ClsVac.Close()
 

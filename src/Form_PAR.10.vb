@@ -335,7 +335,7 @@ Partial Public Class Form_PAR
                     'reinitialisation de ma config
                     My.Settings.FirstStart = True
                     My.Settings.SinceLastSess = False
-                    My.Settings.FicDeLastSess = "c:\2LPlan\¹" & Extens_Fi0Gnt
+                    My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
                     MessageBox.Show("Paramétrage par défaut.", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
                 If TextReplan.Text.Trim(ChrW(32)) = TxtFuckiHum Then

@@ -384,7 +384,7 @@ Partial Public Class Morf_PAR
                 If TextReplan.Text.Trim(" "c) = "²²²²" Then
                     My.Settings.FirstStart = True
                     My.Settings.SinceLastSess = False
-                    My.Settings.FicDeLastSess = "c:\norroNex\¹" & Extens_Fi0Gnt
+                    My.Settings.FicDeLastSess = My.Settings.RepParDef & "¹" & Extens_Fi0Gnt
                     MessageBox.Show("Paramétrage par défaut.", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
 
