@@ -74,6 +74,9 @@ Public NotInheritable Class Ui
                     Fichier = Nothing
                     GetType(FileDialog).GetMethod("OnClickOpenSaveButton", Privé).Invoke(Dialogue, {Nothing, EventArgs.Empty})
                 Else
+                    ' A folder dialog takes the folder named in Fichier.
+                    Dim Dossier = TryCast(F.GetType().GetField("owner", Privé)?.GetValue(F), FolderBrowserDialog)
+                    If Dossier IsNot Nothing AndAlso Fichier IsNot Nothing Then Dossier.SelectedPath = Fichier : Fichier = Nothing
                     Vus.Add(F.Text)
                     F.DialogResult = DialogResult.OK
                 End If
