@@ -21,11 +21,11 @@ Public Class PlanningGridTests
         Return CType(Cible.GetType().GetField(Nom, Priv).GetValue(Cible), T)
     End Function
 
-    ' La session d'exemple; Planifier intègre ses trois agents au planning par la fenêtre du personnel.
-    Private Shared Sub Ouvrir(Nom As String, Planifier As Boolean)
+    ' La session d'exemple, ses Agents premiers agents intégrés au planning par la fenêtre du personnel.
+    Private Shared Sub Ouvrir(Nom As String, Agents As Integer)
         ExampleTests.Préparer(Nom, False)
         CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
-        For i = 0 To If(Planifier, OBase.ClsDgt.lstDgt.Count - 1, -1)
+        For i = 0 To Agents - 1
             OBase.FormDgt.Montrer_Fiche(i)
             Clic(OBase.FormDgt, "BttnIntegrer_Click")
         Next
@@ -57,7 +57,7 @@ Public Class PlanningGridTests
     Public Sub StaffWindow_AddsRenamesRemoves_AndRefusesAnEmptyName()
         Dim Avant As Integer
         Ui.Run(Sub()
-                   Ouvrir("H17bDgt", False)
+                   Ouvrir("H17bDgt", 0)
                    Dim F = OBase.FormDgt
                    F.ComboNomDgt.Text = "DURAND" : F.TxtPrenomDgt.Text = "Léa"
                    Clic(F, "BttnAjoutDgt_Click")
@@ -82,7 +82,7 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub ServicesWindow_AddsAndDeletesAService()
         Ui.Run(Sub()
-                   Ouvrir("H17bGnt", False)
+                   Ouvrir("H17bGnt", 0)
                    CType(OBase.FormParent, Form_AIN).TSMI_Prestations_Click(Nothing, EventArgs.Empty)
                    Dim F = OBase.FormGnt
                    F.ComboGnt.Text = "Renfort"
@@ -103,7 +103,7 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub Periods_MoveTheGridsFirstDay_AndBack()
         Ui.Run(Sub()
-                   Ouvrir("H17bPer", False)
+                   Ouvrir("H17bPer", 0)
                    Dim Main = OBase.FormParent
                    Dim Premier = Function() OBase.ClsAll.JrsPln(OBase.ClsBlp.PreColOtt)
                    Dim Début = Premier()
@@ -127,7 +127,7 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub CellWindow_PlacesATask_SavedAndBackAfterReopening()
         Ui.Run(Sub()
-                   Ouvrir("H17bLLa", True)
+                   Ouvrir("H17bLLa", 1)
                    Dim Col = OBase.ClsBlp.PreColOtt + 1
                    Exiger(Col, 1)
                    OBase.ColCellEC = Col : OBase.LinCellEC = 0
@@ -160,14 +160,14 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub CopyAndImport_BringTheCellsBack_PartialOnlyInsideTheZone()
         Ui.Run(Sub()
-                   Ouvrir("H17bCop", True)
+                   Ouvrir("H17bCop", 1)
                    Dim Main = OBase.FormParent
                    Dim Col = OBase.ClsBlp.PreColOtt
                    Poser(Col, 0, "M", True) : Poser(Col + 1, 0, "N", True)
                    Ui.ATaper = "H17bCopie"
                    Clic(Main, "FaireUneCopiePlanning_TSMI_Click")
                    Dim Vider = Sub()
-                                   Poser(Col, 0, "...", False) : Poser(Col + 1, 0, "...", False)
+                                   Poser(Col, 0, "...", False) : Poser(Col + 1, 0, "...", 0)
                                    Assert.Equal("...", Lu(Col, 0))
                                End Sub
                    Dim Importer = Sub(Handler As String)
@@ -194,7 +194,7 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub ZoneEditing_CopyPasteCutExceptExternal_PermuteAndErase()
         Ui.Run(Sub()
-                   Ouvrir("H17bZon", True)
+                   Ouvrir("H17bZon", 2)
                    Dim Main = CType(OBase.FormParent, Form_AIN)
                    Dim Col = OBase.ClsBlp.PreColOtt, Dest = Col + 7
                    Exiger(Col, 2)
@@ -233,10 +233,10 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub Summaries_CountThePlacedCellsPerTask_OnTheCycleAndTheZone()
         Ui.Run(Sub()
-                   Ouvrir("H17bBil", True)
+                   Ouvrir("H17bBil", 1)
                    Dim Col = OBase.ClsBlp.PreColOtt
                    Exiger(Col, 1) : Exiger(Col + 1, 1)
-                   Poser(Col, 0, "M", False) : Poser(Col + 1, 0, "M", False)
+                   Poser(Col, 0, "M", False) : Poser(Col + 1, 0, "M", 0)
                    Dim M = OBase.ClsVac.RangAptDeTask(OBase.ClsVac.Index_LstVac("M"))
                    Dim Compte = Function() Champ(Of Label(,))(OBase.FormPar, "LblRepDeTask")(M, 0).Text
                    Clic(OBase.FormParent, "TSMI_SynthèCyc_Click")
@@ -253,11 +253,11 @@ Public Class PlanningGridTests
     <Fact>
     Public Sub Statistics_ShowTheHoursOfThePlacedCellsPerTask()
         Ui.Run(Sub()
-                   Ouvrir("H17bSta", True)
+                   Ouvrir("H17bSta", 1)
                    Dim Col = OBase.ClsBlp.PreColOtt
                    Dim Lin = Array.IndexOf(OBase.ClsAll.IdDgt_Lin, OBase.ClsDgt.Id_Dgt)
                    Exiger(Col, 1) : Exiger(Col + 1, 1)
-                   Poser(Col, Lin, "M", False) : Poser(Col + 1, Lin, "M", False)
+                   Poser(Col, Lin, "M", False) : Poser(Col + 1, Lin, "M", 0)
                    Clic(OBase.FormParent, "TSMI_Stats_Click")
                    Dim F = OBase.FormSta
                    Dim No = Array.FindIndex(Champ(Of Label())(F, "LblVac"), Function(L) L.Text.Trim = "M")
@@ -276,7 +276,7 @@ Public Class PlanningGridTests
         Ui.Run(Sub()
                    Dim Largeur = WindowsApplication.My.Settings.LarBttnFormAll, Étirer = WindowsApplication.My.Settings.EtirCellA
                    Dim Taille = OBase.BttnAllLLc_Lar, Police = OBase.TailleFontAllBttnLLc
-                   Ouvrir("H17bAff", True)
+                   Ouvrir("H17bAff", 1)
                    Dim Main = OBase.FormParent
                    Dim Cellule = Function() Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(OBase.DebColAll + 2, 0).Width
                    Dim Avant = Cellule()
