@@ -140,28 +140,28 @@ Partial Public Class Form_AIN
         If FormDAS IsNot Nothing Then FormDAS.Close()
         FormDAS = New Form_DAS
         FormDAS.MdiParent = Me
-        FormDAS.Construire() : FormDAS.Rafraichir() : FormDAS.Focus()
+        FormDAS.Construire() : FormDAS.Show() : FormDAS.Rafraichir() : FormDAS.Focus()
     End Sub
 
     Sub Ouvrir_FormDYS()
         If FormDYS IsNot Nothing Then FormDYS.Close()
         FormDYS = New Form_DYS
         FormDYS.MdiParent = Me
-        FormDYS.Construire() : FormDYS.Rafraichir() : FormDYS.Focus()
+        FormDYS.Construire() : FormDYS.Show() : FormDYS.Rafraichir() : FormDYS.Focus()
     End Sub
 
     Sub Ouvrir_MorfDAS()
         If MorfDAS IsNot Nothing Then MorfDAS.Close()
         MorfDAS = New Morf_DAS
         MorfDAS.MdiParent = Me
-        MorfDAS.Construire() : MorfDAS.Rafraichir() : MorfDAS.Focus()
+        MorfDAS.Construire() : MorfDAS.Show() : MorfDAS.Rafraichir() : MorfDAS.Focus()
     End Sub
 
     Sub Ouvrir_MorfDYS()
         If MorfDYS IsNot Nothing Then MorfDYS.Close()
         MorfDYS = New Morf_DYS
         MorfDYS.MdiParent = Me
-        MorfDYS.Construire() : MorfDYS.Rafraichir() : MorfDYS.Focus()
+        MorfDYS.Construire() : MorfDYS.Show() : MorfDYS.Rafraichir() : MorfDYS.Focus()
     End Sub
 
 
@@ -326,12 +326,14 @@ Partial Public Class Form_AIN
     ''' </summary>
     Private Sub DistributYll()
         If CycleHebdo Then
+            If KlsYll.ReMiser Then KlsYll.MisEnYll() : KlsYll.ReMiser = True
             If MorfDYS Is Nothing Then
                 Ouvrir_INIDYS()
             Else
                 MorfDYS.Focus()
             End If
         Else
+            If ClsYll.ReMiser Then ClsYll.MisEnYll() : ClsYll.ReMiser = True
             If FormDYS Is Nothing Then
                 Ouvrir_INIDYS()
             Else

@@ -333,6 +333,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         MorfQAS.Construire()
+        MorfQAS.Show()
         MorfQAS.Rafraichir()
         MorfQAS.Focus()
     End Sub
@@ -343,6 +344,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         FormQAS.Construire()
+        FormQAS.Show()
         FormQAS.Rafraichir()
         FormQAS.Focus()
     End Sub
@@ -353,6 +355,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         MorfQYS.Construire()
+        MorfQYS.Show()
         MorfQYS.Rafraichir()
         MorfQYS.Focus()
     End Sub
@@ -363,6 +366,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         FormQYS.Construire()
+        FormQYS.Show()
         FormQYS.Rafraichir()
         FormQYS.Focus()
     End Sub
@@ -541,6 +545,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         MorfRAS.Construire()
+        MorfRAS.Show()
         MorfRAS.Rafraichir()
         MorfRAS.Focus()
     End Sub
@@ -551,6 +556,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         FormRAS.Construire()
+        FormRAS.Show()
         FormRAS.Rafraichir()
         FormRAS.Focus()
     End Sub
@@ -561,6 +567,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         MorfRYS.Construire()
+        MorfRYS.Show()
         MorfRYS.Rafraichir()
         MorfRYS.Focus()
     End Sub
@@ -571,6 +578,7 @@ Partial Public Class Form_AIN
             .MdiParent = Me
         }
         FormRYS.Construire()
+        FormRYS.Show()
         FormRYS.Rafraichir()
         FormRYS.Focus()
     End Sub

@@ -424,6 +424,7 @@ Partial Public Class Form_AIN
         Ouvrir_MorfVac(1)
         If MorfVac IsNot Nothing Then MorfVac.Visible = True
         Ouvrir_MorfGnt(PremKren)
+        If MorfGnt IsNot Nothing Then MorfGnt.Visible = True
         Ouvrir_MorfDgt(0)
         PosiMorfPlus()
         KhronoAllStop()

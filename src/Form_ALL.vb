@@ -1546,7 +1546,7 @@ Public Class Form_ALL
         End If
         FormLLa.Rafraichir()
 
-        FormLLa.Activate()
+        FormLLa.Visible = True : FormLLa.Activate()
         If Not FormMES Is Nothing Then
             ' ChoixTitre 0 controls the whole line. Any other choice, or no FormMES, controls the
             ' week.

@@ -905,7 +905,7 @@ Partial Public Class Form_YLL
             PosiForm()
         End If
         FormLLy.Rafraichir()
-        FormLLy.Activate()
+        FormLLy.Visible = True : FormLLy.Activate()
         ' FormMES decides whether the check covers the whole line or only the week of the current
         ' cell. Without FormMES the week check is used.
         If FormMES IsNot Nothing Then

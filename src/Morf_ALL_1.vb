@@ -1476,6 +1476,7 @@ Partial Public Class Morf_ALL
             BBase.PosiMorf()
         End If
         BBase.MorfLLa.Rafraichir()
+        BBase.MorfLLa.Visible = True
 
         If OBase.FormMES IsNot Nothing Then
             If OBase.FormMES.ChoixTitre = 0 Then

@@ -719,7 +719,7 @@ Public Class Morf_YLL
             PosiMorf()
         End If
         MorfLLy.Rafraichir()
-        MorfLLy.Activate()
+        MorfLLy.Visible = True : MorfLLy.Activate()
         If FormMES IsNot Nothing Then
             If FormMES.ChoixTitre = 0 Then
                 ContrôlLin_LLcPln(LinCellEC, ControlByFormLly)
