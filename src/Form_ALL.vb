@@ -1494,6 +1494,7 @@ Public Class Form_ALL
                         '------------------------------------------------
                         ColBttnDep = iCol
                         LinBttnDep = iLin
+                        ColCellEC = iCol : LinCellEC = iLin ' As the drop on itself does; Mono drops nothing on a click without motion.
                         ' DoDragDrop blocks until the drop ends. BttnLLC_DragDrop has therefore
                         ' already run when the code below continues, and ColCellEC/LinCellEC may
                         ' already point at the arrival cell.

@@ -1218,6 +1218,7 @@ Partial Public Class Form_YLL
                     If e.Button = System.Windows.Forms.MouseButtons.Left Then
                         ColBttnDep = iCol
                         LinBttnDep = iLin
+                        ColCellEC = iCol : LinCellEC = iLin ' As the drop on itself does; Mono drops nothing on a click without motion.
                         ' DoDragDrop returns only when the drag ends. A drop onto another cell of
                         ' this grid has therefore already run BttnLLC_DragDrop before Voir_FormLLy
                         ' is reached below.

@@ -1430,6 +1430,7 @@ Partial Public Class Morf_ALL
                         ' Dragging starts only from the root column. A click on a follower just
                         ' makes the root the current cell.
                         If iCol = iColCompar Then
+                            OBase.ColCellEC = iCol : OBase.LinCellEC = iLin ' As the drop on itself does; Mono drops nothing on a click without motion.
                             BttnLLC(iCol, iLin).DoDragDrop(BttnLLC(iCol, iLin).Text, DragDropEffects.Copy)
                         Else
                             OBase.ColCellEC = ColBttnDep

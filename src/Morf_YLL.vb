@@ -1111,6 +1111,7 @@ Public Class Morf_YLL
                             ' DoDragDrop blocks until the drop ends, so BttnLLC_DragDrop has run
                             ' before Voir_MorfLLy below. The payload is the task name shown on the
                             ' button, and the drop looks the task up again by that name.
+                            ColCellEC = ColD : LinCellEC = LinD ' As the drop on itself does; Mono drops nothing on a click without motion.
                             BttnLLC(ColD, LinD).DoDragDrop(BttnLLC(ColD, LinD).Text, DragDropEffects.Copy)
                         Else
                             'sert à ramener la bonne cellule en focus
