@@ -126,7 +126,7 @@ Partial Class Form_DAS
         Me.Name = "Form_DAS"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "DISTRIBUTION"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.WindowState = System.Windows.Forms.FormWindowState.Normal
         Me.ContextMS_DAS.ResumeLayout(False)
         Me.ResumeLayout(False)
 

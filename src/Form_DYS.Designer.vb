@@ -115,7 +115,7 @@ Partial Class Form_DYS
         Me.Name = "Form_DYS"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "DISTRIBUTION"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.WindowState = System.Windows.Forms.FormWindowState.Normal
         Me.ContextMS_DYS.ResumeLayout(False)
         Me.ResumeLayout(False)
 

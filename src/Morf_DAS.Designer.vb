@@ -127,7 +127,7 @@ Partial Class Morf_DAS
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "DISTRIBUTION"
         Me.TopMost = True
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.WindowState = System.Windows.Forms.FormWindowState.Normal
         Me.ContextMS_DAS.ResumeLayout(False)
         Me.ResumeLayout(False)
 
