@@ -905,7 +905,7 @@ Partial Public Class Form_YLL
             PosiForm()
         End If
         FormLLy.Rafraichir()
-        FormLLy.Activate()
+        FormLLy.Visible = True : FormLLy.Activate()
         ' FormMES decides whether the check covers the whole line or only the week of the current
         ' cell. Without FormMES the week check is used.
         If FormMES IsNot Nothing Then
@@ -1218,6 +1218,7 @@ Partial Public Class Form_YLL
                     If e.Button = System.Windows.Forms.MouseButtons.Left Then
                         ColBttnDep = iCol
                         LinBttnDep = iLin
+                        ColCellEC = iCol : LinCellEC = iLin ' As the drop on itself does; Mono drops nothing on a click without motion.
                         ' DoDragDrop returns only when the drag ends. A drop onto another cell of
                         ' this grid has therefore already run BttnLLC_DragDrop before Voir_FormLLy
                         ' is reached below.
