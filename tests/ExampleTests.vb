@@ -43,14 +43,18 @@ Public Class ExampleTests
     <Fact>
     Public Sub ImportExample_Weekly_OpensTheExampleSession()
         Ui.Run(Sub()
-                   Préparer("ExHebdo", True)
-                   Assert.True(OBase.CycleHebdo)
-                   CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
-                   For Each T In {"M", "S", "N"}
-                       Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
-                   Next
-                   Assert.Equal(2, BBase.Klsvac.RangDerAct)
-                   Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
+                   Try
+                       Préparer("ExHebdo", True)
+                       Assert.True(OBase.CycleHebdo)
+                       CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
+                       For Each T In {"M", "S", "N"}
+                           Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
+                       Next
+                       Assert.Equal(2, BBase.Klsvac.RangDerAct)
+                       Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
+                   Finally
+                       WindowsApplication.My.Settings.MainBase = True
+                   End Try
                End Sub)
     End Sub
 End Class
