@@ -176,7 +176,7 @@ Partial Public Class Form_PAR
                 ' Folders whose name ends in "h" are skipped.
                 If s.Substring(s.Length - 1, 1) <> "h" Then
                     If s.Length >= RepToAnalyze.Length Then
-                        DateString = s.Remove(0, RepToAnalyze.Length)
+                        DateString = Path.GetFileName(s)
                         ' The folder name, after the analysed path, must start with the current
                         ' session name. The rest must hold exactly five digit groups: three date
                         ' parts, then hour and minute.

@@ -448,7 +448,7 @@ Partial Public Class Morf_PAR
                     If SsRepBackU.Length >= AdrImport.Length Then
 
                         '****************** SsRepBack0x ************************
-                        ExemplBackUp = SsRepBackU.Remove(0, AdrImport.Length)
+                        ExemplBackUp = System.IO.Path.GetFileName(SsRepBackU)
 
                         ' Vérifie que la sauvegarde porte sur le plan courant 
                         If ExemplBackUp.Length >= NomSessEnCours.Length Then
