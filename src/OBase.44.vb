@@ -197,8 +197,7 @@ Partial Module OBase
     Public ClsQty As New Cls_Quo(NomSessEnCours, Not ModAll)
     Public ClsAll As New Cls_ALL
     Public ClsYll As New Cls_YLL
-    ' Made by each session's preparation; Nothing until then.
-    Public QlsClr As CBase.Cls_Clr
+    Public QlsClr As New CBase.Cls_Clr(NomSessEnCours)
 #End Region
 
 #Region "Cycle, limites et options"
