@@ -365,7 +365,7 @@ Partial Public Class Form_AIN
             If ApresFils Then
 
                 If repe.Length >= RepSessionBackUp.Length Then
-                    NomSubRep = repe.Remove(0, RepSessionBackUp.Length)
+                    NomSubRep = Path.GetFileName(repe)
                     If NomSubRep.Length >= NomSessEnCours.Length Then
                         ' The folder name must start with the current session name. The rest of
                         ' the name carries the timestamp.
