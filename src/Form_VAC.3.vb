@@ -632,8 +632,8 @@ Partial Public Class Form_VAC
             ' only index 0 in the list, Sct stays 0.
             For i = 1 To ClsVac.lstVac.Count - 1
                 .Text = ClsVac.lstVac(i).NomVac
-                If .Size.Width > Sct_Lar Then
-                    Sct_Lar = .Size.Width : Sct = i
+                If .PreferredSize.Width > Sct_Lar Then
+                    Sct_Lar = .PreferredSize.Width : Sct = i
                 End If
             Next
             'à ce stade on a cherché la plus grande chaine de texte du bouton on ajuste la taille de fonte par rapport à la taille maximum alloué, cad la largeur du form d'afficharge de AllLLc
@@ -642,7 +642,7 @@ Partial Public Class Form_VAC
             .Size = New Size(BttnAllLLc_Lar, BttnAllLLc_Hau)
             ' The font grows from 4 points until the button is wider than LarBttnFormAll, then
             ' drops back one: if 13 is the first size too wide, 12 is kept.
-            While .Size.Width <= My.Settings.LarBttnFormAll
+            While .PreferredSize.Width <= My.Settings.LarBttnFormAll
                 TailleFontAllBttnLLc = TailleFontAllBttnLLc + 1
                 .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             End While
@@ -650,7 +650,7 @@ Partial Public Class Form_VAC
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             ' The height is measured with one letter, so it does not depend on the widest name.
             .Text = "A"
-            BttnAllLLc_Hau = .Size.Height
+            BttnAllLLc_Hau = .PreferredSize.Height
             InitHauForm()
         End With
     End Sub

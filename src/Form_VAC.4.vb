@@ -28,8 +28,8 @@ Partial Public Class Form_VAC
             For ivac = 1 To ClsVac.lstVac.Count - 1
                 If ClsVac.lstVac(ivac).EstActivée Then
                     .Text = ClsVac.lstVac(ivac).NomVac
-                    If .Size.Width > Ltrouv Then
-                        Ltrouv = .Size.Width : Htrouv = ivac
+                    If .PreferredSize.Width > Ltrouv Then
+                        Ltrouv = .PreferredSize.Width : Htrouv = ivac
                     End If
                 End If
             Next
@@ -40,7 +40,7 @@ Partial Public Class Form_VAC
             ' The font grows until the widest name is wider than LarBttnFormYll, then steps back
             ' one size to the largest size that fit. If size 4 is already too wide, the size ends
             ' at 3.
-            While (.Size.Width <= My.Settings.LarBttnFormYll) 'Trouver la taille de la font des boutons
+            While (.PreferredSize.Width <= My.Settings.LarBttnFormYll) 'Trouver la taille de la font des boutons
                 TailleFontYllBttnLLc += 1 : .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             End While 'Rech la font max
             TailleFontYllBttnLLc -= 1 : .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)

@@ -1232,8 +1232,8 @@ Public Class Morf_VAC
             .Font = New Font("century", 10, FontStyle.Regular)
             For mc_1_0 = 1 To Klsvac.LstVak.Count - 1
                 .Text = Klsvac.LstVak(mc_1_0).NomVac
-                If .Size.Width > lc_1_2 Then
-                    lc_1_2 = .Size.Width
+                If .PreferredSize.Width > lc_1_2 Then
+                    lc_1_2 = .PreferredSize.Width
                     lc_1_0 = mc_1_0
                 End If
             Next
@@ -1241,7 +1241,7 @@ Public Class Morf_VAC
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             Lq_1_2 = New Size(BttnAllLLc_Lar, BttnAllLLc_Hau)
             .Size = Lq_1_2
-            While .Size.Width <= My.Settings.LarBttnFormAll
+            While .PreferredSize.Width <= My.Settings.LarBttnFormAll
                 TailleFontAllBttnLLc = TailleFontAllBttnLLc + 1
                 .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             End While
@@ -1249,7 +1249,7 @@ Public Class Morf_VAC
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             ' The button height is taken from a single letter at the chosen size.
             .Text = "A"
-            BttnAllLLc_Hau = .Size.Height
+            BttnAllLLc_Hau = .PreferredSize.Height
             InitHauForm()
         End With
     End Sub
@@ -1283,14 +1283,14 @@ Public Class Morf_VAC
             .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             Lq_1_2 = New Size(BttnYllLLc_Lar, BttnYllLLc_Hau)
             .Size = Lq_1_2
-            While .Size.Width <= My.Settings.LarBttnFormYll
+            While .PreferredSize.Width <= My.Settings.LarBttnFormYll
                 TailleFontYllBttnLLc = TailleFontYllBttnLLc + 1
                 .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             End While
             TailleFontYllBttnLLc = TailleFontYllBttnLLc - 1
             .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             .Text = "A"
-            BttnYllLLc_Hau = .Size.Height
+            BttnYllLLc_Hau = .PreferredSize.Height
             InitHauForm()
         End With
     End Sub

@@ -1,0 +1,72 @@
+Imports System.Reflection
+Imports WindowsApplication
+
+''' <summary>
+''' The tasks window (Windows > Tasks) through its own name box and buttons, in both modes, and
+''' Options > common slots of the weekly-cycle mode, which rebuilds that window.
+''' </summary>
+Public Class TaskWindowTests
+    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+
+    Private Shared Sub Menu(Handler As String)
+        OBase.FormParent.GetType().GetMethod(Handler, Priv).Invoke(OBase.FormParent, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ' Attend la fin de l'analyse de la fenêtre des normes (les boutons la refusent pendant), tape
+    ' Nom dans la boîte des noms de la fenêtre puis presse son bouton Bouton (s'il y en a un).
+    Private Shared Sub Saisir(Fenêtre As Form, Nom As String, Optional Bouton As String = Nothing)
+        Dim Fin = Now.AddSeconds(30)
+        Do While If(BBase.MorfGnt?.TestEnCours, False) Or If(OBase.FormGnt?.TestEnCours, False)
+            If Now > Fin Then Throw New TimeoutException()
+            Application.DoEvents()
+        Loop
+        Fenêtre.Controls.Find("ComboVac", True).Single().Text = Nom
+        If Bouton Is Nothing Then Return
+        Dim B = CType(Fenêtre.Controls.Find(Bouton, True).Single(), Button)
+        Assert.True(B.Visible, Bouton)
+        B.PerformClick()
+    End Sub
+
+    ' Les noms de la liste des tâches, et le fichier des tâches lu en texte.
+    Private Shared Function Liste(Hebdo As Boolean) As String()
+        If Hebdo Then Return BBase.Klsvac.LstVak.Select(Function(V) V.NomVac.Trim()).ToArray()
+        Return OBase.ClsVac.lstVac.Select(Function(V) V.NomVac.Trim()).ToArray()
+    End Function
+
+    Private Shared Function Fichier(Hebdo As Boolean) As String
+        Return Text.Encoding.ASCII.GetString(File.ReadAllBytes(If(Hebdo, BBase.Klsvac.Nom_FiVac, OBase.ClsVac.Nom_FiVac)))
+    End Function
+
+    ''' <summary>
+    ''' On the imported example session, a task typed in the window and added with its add button is in the task list and its
+    ''' file; renamed, then removed with the window's buttons, the list and the file follow, and
+    ''' each button returns (the font fitting that follows them used to spin for good).
+    ''' </summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub AddRenameRemove_ThroughTheTasksWindow_ReachTheListAndItsFile(Hebdo As Boolean)
+        Ui.Run(Sub()
+                   Try
+                       ExampleTests.Préparer("H13Taches" & If(Hebdo, "H", "M"), Hebdo)
+                       Dim Main = CType(OBase.FormParent, Form_AIN)
+                       If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
+                       Menu("TSMI_Tâches_Click")
+                       Dim Fenêtre As Form = If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
+                       Saisir(Fenêtre, "H13Garde", "BttnAjoutVac")
+                       Assert.Contains("H13Garde", Liste(Hebdo))
+                       Assert.Contains("H13Garde  ", Fichier(Hebdo))
+                       Saisir(Fenêtre, "H13Garde")
+                       Saisir(Fenêtre, "H13Veille", "BttnRenomVac")
+                       Assert.Contains("H13Veille", Liste(Hebdo))
+                       Assert.DoesNotContain("H13Garde", Liste(Hebdo))
+                       Assert.Contains("H13Veille ", Fichier(Hebdo))
+                       Saisir(Fenêtre, "H13Veille", "BttnSupprVac")
+                       Assert.DoesNotContain("H13Veille", Liste(Hebdo))
+                       Assert.DoesNotContain("H13Veille", Fichier(Hebdo))
+                   Finally
+                       WindowsApplication.My.Settings.MainBase = True
+                   End Try
+               End Sub)
+    End Sub
+End Class
