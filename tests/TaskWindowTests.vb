@@ -69,4 +69,29 @@ Public Class TaskWindowTests
                    End Try
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Weekly-cycle mode, the example session's model: a skill ticked in the staff window is
+    ''' stored, and the hours chart redrawn after it takes the example tasks' durations, which
+    ''' their slot hours hold (a duration longer than its slot hours threw there).
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyStaffWindow_SkillTickedOnTheExample_IsStored()
+        Ui.Run(Sub()
+                   Try
+                       ExampleTests.Préparer("H13Competence", True)
+                       Dim Main = CType(OBase.FormParent, Form_AIN)
+                       Main.ModelMORFImport(0)
+                       Main.Ouvrir_Modèle_Morf(False)
+                       Menu("TSMI_Personnel_Click")
+                       Dim Id = BBase.Klsdgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
+                       BBase.MorfDgt.Montrer_Fiche(Id)
+                       Assert.False(BBase.MorfDgt.CheckV(0).Checked)
+                       BBase.MorfDgt.CheckV(0).Checked = True
+                       Assert.True(BBase.Klsdgt.lstDgt(Id).VakApt(0).AcqPourCyc)
+                   Finally
+                       WindowsApplication.My.Settings.MainBase = True
+                   End Try
+               End Sub)
+    End Sub
 End Class
