@@ -21,11 +21,12 @@ Partial Public Class Form_AIN
 
         ' MorfVac is closed and reopened so it is rebuilt with the new setting. The recalculation
         ' flags are then set before the windows are repositioned.
-        If MorfVac IsNot Nothing Then MorfVac.Close()
+        If MorfVac IsNot Nothing Then MorfVac.Close() : MorfVac = Nothing
         Ouvrir_MorfVac(1)
         RecalFormVac = True : RecalFormGnt = True
         PosiProCop = False
         PosiMorf()
+        MorfVac.Visible = True
         MorfVac.Focus()
     End Sub
 

@@ -71,6 +71,31 @@ Public Class TaskWindowTests
     End Sub
 
     ''' <summary>
+    ''' Weekly-cycle mode, on the imported example session, Options > common slots ticked then
+    ''' unticked: the setting follows and the rebuilt tasks window is shown each time.
+    ''' </summary>
+    <Fact>
+    Public Sub CommonSlots_ToggledTwice_LeavesTheTasksWindowShown()
+        Ui.Run(Sub()
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Dim Avant = WindowsApplication.My.Settings.CrenEnCom
+                   Try
+                       ExampleTests.Préparer("H13Creneaux", True)
+                       Main.ModelMORFImport(0)
+                       For Each Coché In {Not Avant, Avant}
+                           Main.TSMI_CrenEnCom.Checked = Coché
+                           Menu("TSMI_CrenEnCom_Click")
+                           Assert.Equal(Coché, WindowsApplication.My.Settings.CrenEnCom)
+                           Assert.True(BBase.MorfVac.Visible)
+                       Next
+                   Finally
+                       If BBase.MorfVac IsNot Nothing Then BBase.MorfVac.Close()
+                       WindowsApplication.My.Settings.MainBase = True
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Weekly-cycle mode, the example session's model: a skill ticked in the staff window is
     ''' stored, and the hours chart redrawn after it takes the example tasks' durations, which
     ''' their slot hours hold (a duration longer than its slot hours threw there).
