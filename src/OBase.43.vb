@@ -518,7 +518,8 @@ Partial Module OBase
                   PrsPln(ColMaxYll), LastPrs(ColMaxYll), PrsTry(ColMaxYll), DoublonPrs(ColMaxYll), JrsPln(ColMaxYll)
             ReDim IdDgt_Lin(20), IdDgt_Back(20), BloqLin_Lib(20), BloqLin_LibSol(20), DgtLib_Sol(20), DgtLib(20),
                   DgtLib_Back(20), DgtRen(20), SubReset(20), CptVisOtt(20), CptReturn(20), DeltApporSol(20),
-                  SolRetAtteint(ColMaxYll), SolRetEnTout(ColMaxYll)
+                  SolRetAtteint(ColMaxYll), SolRetEnTout(ColMaxYll), BlocOfSol(ColMaxYll, 20, StcGntLetMax - 1), CatOfBloc(StcGntLetMax - 1)
+            NbrOfBloc = New List(Of Long) : ColOfBloc = New List(Of Integer) : LinOfBloc = New List(Of Integer) : TypOfBloc = New List(Of Integer)
             ' DesKol has ColMaxYll + 1 entries, one per column.
             DesKol = New List(Of List(Of Integer))(ColMaxYll) {}
             BttnYllLLc_Lar = CInt(My.Settings.LarBttnFormYll + Math.Round(My.Settings.EtirCellY * My.Settings.LarBttnFormYll / 100))
