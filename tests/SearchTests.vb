@@ -14,15 +14,16 @@ Public Class SearchTests
         Cible.GetType().GetMethod(Nom, Priv).Invoke(Cible, If(Args.Length = 0, Nothing, Args))
     End Sub
 
-    ' Monday's norm (Prime0) requires M and S, as the services window sets it.
-    Private Shared Sub ExigerLundi()
-        Dim G = OBase.ClsGnt.lstGnt(0)
+    ' The day's norm (Prime0 is Monday's) requires one of each task given, as the services window
+    ' sets it.
+    Private Shared Sub Exiger(Jour As Integer, ParamArray Tâches() As String)
+        Dim G = OBase.ClsGnt.lstGnt(Jour)
         For k = 0 To G.VacPrs.Length - 1
-            If G.VacPrs(k).NomPrs.Trim = "M" OrElse G.VacPrs(k).NomPrs.Trim = "S" Then G.VacPrs(k).Requis = 1
+            If Tâches.Contains(G.VacPrs(k).NomPrs.Trim) Then G.VacPrs(k).Requis = 1
         Next
         G.MisEnReq()
-        OBase.ClsGnt.lstGnt(0) = G
-        OBase.ClsGnt.Enreg_EltGnt(0)
+        OBase.ClsGnt.lstGnt(Jour) = G
+        OBase.ClsGnt.Enreg_EltGnt(Jour)
     End Sub
 
     ' The skill, ticked as the staff window ticks it: for the planning or for the model's cycle.
@@ -37,8 +38,14 @@ Public Class SearchTests
     Private Shared Sub Préparer(Nom As String, PourPlanning As Boolean)
         ExampleTests.Préparer(Nom, False)
         CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
-        ExigerLundi()
+        Exiger(0, "M", "S")
         Doter("BERNARD", "M", PourPlanning) : Doter("MARTIN", "S", PourPlanning) : Doter("PETIT", "N", PourPlanning)
+    End Sub
+
+    ' The example's model, opened with the whole cycle selected.
+    Private Shared Sub OuvrirModèle()
+        CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
+        Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
     End Sub
 
     ' Runs the search window's button and lets the window thread run until the search has ended.
@@ -115,5 +122,76 @@ Public Class SearchTests
         Assert.Equal(3, Lignes)
         Assert.Equal(1L, Trouvées)
         Assert.Empty(Vu)
+    End Sub
+
+    ''' <summary>
+    ''' With no solution (every day requires M, which only BERNARD holds), the search says so and,
+    ''' on the run that analyses, names the rule that blocks: BERNARD's weekly maximum.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithNoSolution_NamesTheBlockingRule()
+        Dim Trouvées As New List(Of Long), Avant As Integer
+        Ui.Run(Sub()
+                   Préparer("H16Blocage", False)
+                   For Jour = 1 To 6 : Exiger(Jour, "M") : Next
+                   OuvrirModèle()
+                   Avant = Ui.Vus.Count
+                   ' The analysis comes on every other run.
+                   For Fois = 1 To 2
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées.Add(OBase.ClsYll.NumDeSolFound)
+                   Next
+               End Sub)
+        Dim Vus = Ui.Vus.Skip(Avant).Where(Function(V) V.StartsWith(LBase.FormANT_LblSol_v3_Txt & "|")).ToList()
+        Assert.Equal({0L, 0L}, Trouvées)
+        Assert.Equal(2, Vus.Count)
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.Bloc_MaxHeb_Txt) AndAlso V.Contains("BERNARD"))
+    End Sub
+
+    ''' <summary>
+    ''' The distribution: with Distribution ticked the search first asks for the counts and opens
+    ''' the distribution window; its button sets each one's count of M from the cycle found, and
+    ''' the search then keeps to it: of the four Mondays, BERNARD takes as many as his count.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelDistribution_TheSearchKeepsToTheCountsTheWindowSets()
+        Dim Trouvées, Compte, DeBernard, Total, Avant As Integer, Ouverte As Boolean, Vus As New List(Of String)
+        Ui.Run(Sub()
+                   Try
+                       ' Monday requires M, which BERNARD and MARTIN hold.
+                       ExampleTests.Préparer("H16Distrib", False)
+                       CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                       Exiger(0, "M")
+                       Doter("BERNARD", "M", False) : Doter("MARTIN", "M", False)
+                       OuvrirModèle()
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       OBase.FormCop.CheckVacADispo.Checked = True
+                       Avant = Ui.Vus.Count
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Vus.AddRange(Ui.Vus.Skip(Avant))
+                       Ouverte = OBase.FormDYS IsNot Nothing
+                       Appel(OBase.FormDYS, "BttnCalerVAD_Click", Nothing, EventArgs.Empty)
+                       Dim Id = OBase.ClsDgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim = "BERNARD")
+                       Compte = OBase.ClsDgt.lstDgt(Id).VacApt(OBase.ClsDgt.lstDgt(Id).IdFromVacApt("M")).MaxAptParCyc
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées = CInt(OBase.ClsYll.NumDeSolFound)
+                       With OBase.ClsYll
+                           Dim M = OBase.ClsVac.Index_LstVac("M")
+                           For C = OBase.PremKoyll To OBase.DernKoyll
+                               For L = 0 To OBase.LiDYllMax - 1
+                                   If .LLcPln(C, L).IdTask = M Then Total += 1 : If .IdDgt_Lin(L) = Id Then DeBernard += 1
+                               Next
+                           Next
+                       End With
+                   Finally
+                       OBase.FormCop.CheckVacADispo.Checked = False
+                   End Try
+               End Sub)
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.Il_reste_à_pourvoir_sur_Cyc_Txt))
+        Assert.True(Ouverte)
+        Assert.Equal(4, Total)
+        Assert.Equal(Compte, DeBernard)
+        ' As many solutions as ways to choose BERNARD's Mondays among the four.
+        Assert.Equal({1, 4, 6, 4, 1}(Compte), Trouvées)
     End Sub
 End Class
