@@ -520,6 +520,7 @@ Partial Module OBase
                   DgtLib_Back(20), DgtRen(20), SubReset(20), CptVisOtt(20), CptReturn(20), DeltApporSol(20),
                   SolRetAtteint(ColMaxYll), SolRetEnTout(ColMaxYll), BlocOfSol(ColMaxYll, 20, StcGntLetMax - 1), CatOfBloc(StcGntLetMax - 1)
             NbrOfBloc = New List(Of Long) : ColOfBloc = New List(Of Integer) : LinOfBloc = New List(Of Integer) : TypOfBloc = New List(Of Integer)
+            StatOfTask = New List(Of Integer) : LstQuotaMin = New List(Of Integer) : LstQuotaMax = New List(Of Integer)
             ' DesKol has ColMaxYll + 1 entries, one per column.
             DesKol = New List(Of List(Of Integer))(ColMaxYll) {}
             BttnYllLLc_Lar = CInt(My.Settings.LarBttnFormYll + Math.Round(My.Settings.EtirCellY * My.Settings.LarBttnFormYll / 100))

@@ -194,4 +194,39 @@ Public Class SearchTests
         ' As many solutions as ways to choose BERNARD's Mondays among the four.
         Assert.Equal({1, 4, 6, 4, 1}(Compte), Trouvées)
     End Sub
+
+    ''' <summary>
+    ''' A flexible norm (of Monday's M and S, one or both may stay unplaced) with the quota maximum
+    ''' on: the search counts each task against its quota and ends with solutions that staff each
+    ''' Monday with one at most, and no other day.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithAFlexibleNormAndQuotas_EndsWithSolutions()
+        Dim Trouvées As Long, Écarts As New List(Of String)
+        Ui.Run(Sub()
+                   Try
+                       Préparer("H16Quotas", False)
+                       Dim G = OBase.ClsGnt.lstGnt(0)
+                       G.ModYVoW = True : G.FacultatiMin = 1 : G.FacultatiMax = 2
+                       OBase.ClsGnt.lstGnt(0) = G
+                       OBase.ClsGnt.Enreg_EltGnt(0)
+                       WindowsApplication.My.Settings.OptyQuotaMax = True
+                       OuvrirModèle()
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées = OBase.ClsYll.NumDeSolFound
+                       With OBase.ClsYll
+                           For C = OBase.PremKoyll To OBase.DernKoyll
+                               Dim Col = C
+                               Dim Pris = Enumerable.Range(0, OBase.LiDYllMax).Count(Function(L) .LLcPln(Col, L).IdTask <> OBase.ClsVac.Id_TouVa)
+                               Dim Lundi = .JrsPln(C).DayOfWeek = DayOfWeek.Monday
+                               If Pris > If(Lundi, 1, 0) Then Écarts.Add(.JrsPln(C).ToString("ddd dd/MM") & " : " & Pris)
+                           Next
+                       End With
+                   Finally
+                       WindowsApplication.My.Settings.OptyQuotaMax = False
+                   End Try
+               End Sub)
+        Assert.True(Trouvées > 0)
+        Assert.Empty(Écarts)
+    End Sub
 End Class
