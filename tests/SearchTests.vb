@@ -2,10 +2,9 @@ Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
-''' The general search (Planification générale): on the monthly example session, Monday requires
-''' M and S, BERNARD holds M, MARTIN S and PETIT N only. The search window's own button, run over
-''' the whole cycle, must end with the one solution those rules allow: every Monday M on BERNARD
-''' and S on MARTIN, every other cell empty.
+''' The general search (Planification générale) of the monthly model (Form_YNT) and planning
+''' (Form_ANT), run by the search window's own button over the whole cycle, on the example session
+''' with the norms and skills set as their windows set them.
 ''' </summary>
 Public Class SearchTests
     Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
@@ -75,6 +74,10 @@ Public Class SearchTests
         Return Vu
     End Function
 
+    ''' <summary>
+    ''' Monday requires M and S; BERNARD holds M, MARTIN S, PETIT N: the search ends with the one
+    ''' solution this allows, M on BERNARD and S on MARTIN every Monday, every other cell empty.
+    ''' </summary>
     <Fact>
     Public Sub ModelSearch_EndsWithTheSolutionTheDemandAndSkillsAllow()
         Dim Trouvées As Long, Jours As Integer, Vu As List(Of String) = Nothing
@@ -98,6 +101,10 @@ Public Class SearchTests
         Assert.Empty(Vu)
     End Sub
 
+    ''' <summary>
+    ''' The same on the planning, once Planning > Planification générale has planned the three
+    ''' staff with their planning skills.
+    ''' </summary>
     <Fact>
     Public Sub PlanningSearch_EndsWithTheSolutionTheDemandAndSkillsAllow()
         Dim Trouvées As Long, Lignes As Integer, Vu As List(Of String) = Nothing
