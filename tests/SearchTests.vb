@@ -1,0 +1,239 @@
+Imports System.Reflection
+Imports WindowsApplication
+
+''' <summary>
+''' The general search (Planification générale) of the monthly model (Form_YNT) and planning
+''' (Form_ANT), run by the search window's own button over the whole cycle, on the example session
+''' with the norms and skills set as their windows set them.
+''' </summary>
+Public Class SearchTests
+    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+
+    Private Shared Sub Appel(Cible As Object, Nom As String, ParamArray Args() As Object)
+        Cible.GetType().GetMethod(Nom, Priv).Invoke(Cible, If(Args.Length = 0, Nothing, Args))
+    End Sub
+
+    ' The day's norm (Prime0 is Monday's) requires one of each task given, as the services window
+    ' sets it.
+    Private Shared Sub Exiger(Jour As Integer, ParamArray Tâches() As String)
+        Dim G = OBase.ClsGnt.lstGnt(Jour)
+        For k = 0 To G.VacPrs.Length - 1
+            If Tâches.Contains(G.VacPrs(k).NomPrs.Trim) Then G.VacPrs(k).Requis = 1
+        Next
+        G.MisEnReq()
+        OBase.ClsGnt.lstGnt(Jour) = G
+        OBase.ClsGnt.Enreg_EltGnt(Jour)
+    End Sub
+
+    ' The skill, ticked as the staff window ticks it: for the planning or for the model's cycle.
+    Private Shared Sub Doter(Nom As String, Tâche As String, PourPlanning As Boolean)
+        Dim Id = Enumerable.Range(0, OBase.ClsDgt.lstDgt.Count).First(Function(i) OBase.ClsDgt.lstDgt(i).NomDgt.Trim = Nom)
+        Dim D = OBase.ClsDgt.lstDgt(Id)
+        If PourPlanning Then D.VacApt(D.IdFromVacApt(Tâche)).AcqPourPln = True Else D.VacApt(D.IdFromVacApt(Tâche)).AcqPourCyc = True
+        OBase.ClsDgt.lstDgt(Id) = D
+        OBase.ClsDgt.Enreg_EltDgt(Id)
+    End Sub
+
+    Private Shared Sub Préparer(Nom As String, PourPlanning As Boolean)
+        ExampleTests.Préparer(Nom, False)
+        CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+        Exiger(0, "M", "S")
+        Doter("BERNARD", "M", PourPlanning) : Doter("MARTIN", "S", PourPlanning) : Doter("PETIT", "N", PourPlanning)
+    End Sub
+
+    ' The example's model, opened with the whole cycle selected.
+    Private Shared Sub OuvrirModèle()
+        CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
+        Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+    End Sub
+
+    ' Runs the search window's button and lets the window thread run until the search has ended.
+    Private Shared Sub Chercher(Fenêtre As Form, Finie As Func(Of Boolean))
+        Appel(Fenêtre, "Bttn_Che_Clicked", Nothing, EventArgs.Empty)
+        Dim Limite = Now.AddSeconds(30)
+        Do Until Finie() OrElse Now > Limite
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' The cells of the zone that differ from the one solution: M on BERNARD and S on MARTIN every
+    ' Monday, nothing anywhere else.
+    Private Shared Function Écarts(Prem As Integer, Dern As Integer, Lignes As Integer, Tâche As Func(Of Integer, Integer, Integer),
+                                   Jour As Func(Of Integer, Date), Agent As Func(Of Integer, Integer)) As List(Of String)
+        Dim Vu As New List(Of String)
+        For C = Prem To Dern
+            For L = 0 To Lignes - 1
+                Dim Nom = OBase.ClsDgt.lstDgt(Agent(L)).NomDgt.Trim
+                Dim T = Tâche(C, L)
+                Dim Lue = If(T = OBase.ClsVac.Id_TouVa, "", OBase.ClsVac.lstVac(T).NomVac.Trim)
+                Dim Voulue = If(Jour(C).DayOfWeek <> DayOfWeek.Monday, "", If(Nom = "BERNARD", "M", If(Nom = "MARTIN", "S", "")))
+                If Lue <> Voulue Then Vu.Add(Jour(C).ToString("ddd dd/MM") & " " & Nom & " : " & Lue)
+            Next
+        Next
+        Return Vu
+    End Function
+
+    ''' <summary>
+    ''' Monday requires M and S; BERNARD holds M, MARTIN S, PETIT N: the search ends with the one
+    ''' solution this allows, M on BERNARD and S on MARTIN every Monday, every other cell empty.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_EndsWithTheSolutionTheDemandAndSkillsAllow()
+        Dim Trouvées As Long, Jours As Integer, Vu As List(Of String) = Nothing
+        Ui.Run(Sub()
+                   Préparer("H16Modele", False)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.Ouvrir_Modèle_Form(False)
+                   ' Modèle > Planification générale: the three staff stay planned in the model.
+                   Appel(Main, "TSMI_Planif_ModGénéral_Click", Nothing, EventArgs.Empty)
+                   Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+                   Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                   Trouvées = OBase.ClsYll.NumDeSolFound
+                   Jours = OBase.DernKoyll - OBase.PremKoyll + 1
+                   With OBase.ClsYll
+                       Vu = Écarts(OBase.PremKoyll, OBase.DernKoyll, OBase.LiDYllMax, Function(C, L) .LLcPln(C, L).IdTask, Function(C) .JrsPln(C), Function(L) .IdDgt_Lin(L))
+                   End With
+               End Sub)
+        Assert.Equal(1L, Trouvées)
+        Assert.Equal(4 * 7, Jours)
+        Assert.Empty(Vu)
+    End Sub
+
+    ''' <summary>
+    ''' The same on the planning, once Planning > Planification générale has planned the three
+    ''' staff with their planning skills.
+    ''' </summary>
+    <Fact>
+    Public Sub PlanningSearch_EndsWithTheSolutionTheDemandAndSkillsAllow()
+        Dim Trouvées As Long, Lignes As Integer, Vu As List(Of String) = Nothing
+        Ui.Run(Sub()
+                   Préparer("H16Planning", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   ' Planning > Planification générale: each staff member's button, then OK.
+                   Appel(Main, "TSMI_ProlongePlanif_Click", Nothing, EventArgs.Empty)
+                   Dim Boutons = CType(GetType(Form_PAR).GetField("BttnAll_planif", Priv).GetValue(OBase.FormPar), Button())
+                   For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
+                       Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
+                   Next
+                   Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Lignes = OBase.LiDAllMax
+                   Appel(OBase.FormATT, "BttnSelecTout_Clicked")
+                   Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
+                   Trouvées = OBase.ClsAll.NumDeSolFound
+                   With OBase.ClsAll
+                       Vu = Écarts(OBase.PremKoall, OBase.DernKoall, OBase.LiDAllMax, Function(C, L) .LLcPln(C, L).IdTask, Function(C) .JrsPln(C), Function(L) .IdDgt_Lin(L))
+                   End With
+               End Sub)
+        Assert.Equal(3, Lignes)
+        Assert.Equal(1L, Trouvées)
+        Assert.Empty(Vu)
+    End Sub
+
+    ''' <summary>
+    ''' With no solution (every day requires M, which only BERNARD holds), the search says so and,
+    ''' on the run that analyses, names the rule that blocks: BERNARD's weekly maximum.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithNoSolution_NamesTheBlockingRule()
+        Dim Trouvées As New List(Of Long), Avant As Integer
+        Ui.Run(Sub()
+                   Préparer("H16Blocage", False)
+                   For Jour = 1 To 6 : Exiger(Jour, "M") : Next
+                   OuvrirModèle()
+                   Avant = Ui.Vus.Count
+                   ' The analysis comes on every other run.
+                   For Fois = 1 To 2
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées.Add(OBase.ClsYll.NumDeSolFound)
+                   Next
+               End Sub)
+        Dim Vus = Ui.Vus.Skip(Avant).Where(Function(V) V.StartsWith(LBase.FormANT_LblSol_v3_Txt & "|")).ToList()
+        Assert.Equal({0L, 0L}, Trouvées)
+        Assert.Equal(2, Vus.Count)
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.Bloc_MaxHeb_Txt) AndAlso V.Contains("BERNARD"))
+    End Sub
+
+    ''' <summary>
+    ''' The distribution: with Distribution ticked the search first asks for the counts and opens
+    ''' the distribution window; its button sets each one's count of M from the cycle found, and
+    ''' the search then keeps to it: of the four Mondays, BERNARD takes as many as his count.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelDistribution_TheSearchKeepsToTheCountsTheWindowSets()
+        Dim Trouvées, Compte, DeBernard, Total, Avant As Integer, Ouverte As Boolean, Vus As New List(Of String)
+        Ui.Run(Sub()
+                   Try
+                       ' Monday requires M, which BERNARD and MARTIN hold.
+                       ExampleTests.Préparer("H16Distrib", False)
+                       CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                       Exiger(0, "M")
+                       Doter("BERNARD", "M", False) : Doter("MARTIN", "M", False)
+                       OuvrirModèle()
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       OBase.FormCop.CheckVacADispo.Checked = True
+                       Avant = Ui.Vus.Count
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Vus.AddRange(Ui.Vus.Skip(Avant))
+                       Ouverte = OBase.FormDYS IsNot Nothing
+                       Appel(OBase.FormDYS, "BttnCalerVAD_Click", Nothing, EventArgs.Empty)
+                       Dim Id = OBase.ClsDgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim = "BERNARD")
+                       Compte = OBase.ClsDgt.lstDgt(Id).VacApt(OBase.ClsDgt.lstDgt(Id).IdFromVacApt("M")).MaxAptParCyc
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées = CInt(OBase.ClsYll.NumDeSolFound)
+                       With OBase.ClsYll
+                           Dim M = OBase.ClsVac.Index_LstVac("M")
+                           For C = OBase.PremKoyll To OBase.DernKoyll
+                               For L = 0 To OBase.LiDYllMax - 1
+                                   If .LLcPln(C, L).IdTask = M Then Total += 1 : If .IdDgt_Lin(L) = Id Then DeBernard += 1
+                               Next
+                           Next
+                       End With
+                   Finally
+                       OBase.FormCop.CheckVacADispo.Checked = False
+                   End Try
+               End Sub)
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.Il_reste_à_pourvoir_sur_Cyc_Txt))
+        Assert.True(Ouverte)
+        Assert.Equal(4, Total)
+        Assert.Equal(Compte, DeBernard)
+        ' As many solutions as ways to choose BERNARD's Mondays among the four.
+        Assert.Equal({1, 4, 6, 4, 1}(Compte), Trouvées)
+    End Sub
+
+    ''' <summary>
+    ''' A flexible norm (of Monday's M and S, one or both may stay unplaced) with the quota maximum
+    ''' on: the search counts each task against its quota and ends with solutions that staff each
+    ''' Monday with one at most, and no other day.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithAFlexibleNormAndQuotas_EndsWithSolutions()
+        Dim Trouvées As Long, Écarts As New List(Of String)
+        Ui.Run(Sub()
+                   Try
+                       Préparer("H16Quotas", False)
+                       Dim G = OBase.ClsGnt.lstGnt(0)
+                       G.ModYVoW = True : G.FacultatiMin = 1 : G.FacultatiMax = 2
+                       OBase.ClsGnt.lstGnt(0) = G
+                       OBase.ClsGnt.Enreg_EltGnt(0)
+                       WindowsApplication.My.Settings.OptyQuotaMax = True
+                       OuvrirModèle()
+                       Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                       Trouvées = OBase.ClsYll.NumDeSolFound
+                       With OBase.ClsYll
+                           For C = OBase.PremKoyll To OBase.DernKoyll
+                               Dim Col = C
+                               Dim Pris = Enumerable.Range(0, OBase.LiDYllMax).Count(Function(L) .LLcPln(Col, L).IdTask <> OBase.ClsVac.Id_TouVa)
+                               Dim Lundi = .JrsPln(C).DayOfWeek = DayOfWeek.Monday
+                               If Pris > If(Lundi, 1, 0) Then Écarts.Add(.JrsPln(C).ToString("ddd dd/MM") & " : " & Pris)
+                           Next
+                       End With
+                   Finally
+                       WindowsApplication.My.Settings.OptyQuotaMax = False
+                   End Try
+               End Sub)
+        Assert.True(Trouvées > 0)
+        Assert.Empty(Écarts)
+    End Sub
+End Class
