@@ -639,6 +639,7 @@ Partial Public Class Form_AIN
         End If
         If OkTask Then
             Ouvrir_MorfVac(1)
+            MorfVac.Visible = True
             MorfVac.Focus()
         End If
 

@@ -4,7 +4,7 @@ Imports WindowsApplication
 ''' <summary>
 ''' One window thread for all the tests, on which the program starts as its own Main starts it.
 ''' Each dialog that opens is noted (title and both lines) and answered: typed text first if a
-''' test asked for it, then OK. When the program is closed, Fermé is set and it starts again.
+''' test asked for it, then OK. When the program is closed, Fermé is set and the next test starts it again.
 ''' </summary>
 Public NotInheritable Class Ui
     Private Shared Poste As Control
@@ -13,6 +13,7 @@ Public NotInheritable Class Ui
     ''' <summary>The name typed in the next file dialog; "" keeps the name the program proposes.</summary>
     Public Shared Fichier As String = Nothing
     Public Shared ReadOnly Fermé As New ManualResetEvent(False)
+    Private Shared ReadOnly Relancer As New AutoResetEvent(False)
 
     Private Shared Sub Démarrer()
         If Poste IsNot Nothing Then Return
@@ -26,8 +27,10 @@ Public NotInheritable Class Ui
                 Fermeur.Start()
                 Prêt.Set()
                 WindowsApplication.My.MyProject.Application.Run({})
-                Fermé.Set()
+                ' A closed program starts again only when a test asks for it, never while the process ends.
                 Do
+                    Fermé.Set()
+                    Relancer.WaitOne()
                     Dim Suite As New WindowsApplication.My.MyApplication
                     Suite.Run({})
                 Loop
@@ -40,9 +43,12 @@ Public NotInheritable Class Ui
 
     Public Shared Sub Run(Action As Action)
         Démarrer()
+        ' OBase is read on the window thread only: its first use runs the program's module set-up.
+        ' A program closed by a test starts again for the next one.
+        If Fermé.WaitOne(0) Then Fermé.Reset() : Relancer.Set()
         ' The program has started once its main window stands, with no dialog left open.
         Dim Limite = Now.AddMinutes(2)
-        Do Until CBool(Poste.Invoke(Function() OBase.FormParent IsNot Nothing AndAlso OBase.FormParent.Enabled AndAlso
+        Do Until CBool(Poste.Invoke(Function() OBase.FormParent IsNot Nothing AndAlso Not OBase.FormParent.IsDisposed AndAlso OBase.FormParent.Enabled AndAlso
                                         Not Application.OpenForms.OfType(Of Form_DIA).Any(Function(D) D.Visible))) OrElse Now > Limite
             Thread.Sleep(200)
         Loop
