@@ -44,7 +44,7 @@ Public Structure Stc_Capt
                 ' rather than the previous one.
                 FormALE.Refresh() ' Dimatage complet de la Form---------------------- ???
                 FormAll.Refresh()
-                FormATT.Refresh()
+                FormATT.Refresh() : Application.DoEvents()
 
                 ' Width is the three panes side by side plus 2 pixels. Height is FormAll alone
                 ' plus Marge. Example: 100 + 600 + 300 + 2 = 1002 wide, and 500 + 4 = 504 high.
@@ -52,10 +52,9 @@ Public Structure Stc_Capt
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
                 ' CopyFromScreen reads screen coordinates, so LaFE_Pos is measured from the
-                ' top-left of the screen, not from FormAll. Adding the three Size values sums both
-                ' widths and heights. With widths 100 + 600 + 300 and heights of 500 each, the
-                ' block is 1000 x 1500, and only the rows that fit the 504-high bitmap are kept.
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, FormALE.Size + FormAll.Size + FormATT.Size, CopyPixelOperation.SourceCopy)
+                ' top-left of the screen, not from FormAll. The block (the three Size values added)
+                ' is cut to the bitmap and to the screen: only what the screen holds is copied.
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormALE.Size + FormAll.Size + FormATT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
 
                 ' FormALE is closed whether this method opened it or it was already open.
                 FormALE.Close()
@@ -71,7 +70,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(FormANT.Width + FormAll.Width + FormATT.Width + 2, FormAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, FormANT.Size + FormAll.Size + FormATT.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormANT.Size + FormAll.Size + FormATT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
 
             FormAll.Text = TompoTit
@@ -87,7 +86,7 @@ Public Structure Stc_Capt
                 ' to the path.
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem, System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
 
@@ -119,7 +118,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save(FileName & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
@@ -155,12 +154,12 @@ Public Structure Stc_Capt
                 MorfAll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If MorfAtt IsNot Nothing Then : MorfAtt.Location = New Point(MorfAll.Location.X + MorfAll.Size.Width, MorfAll.Location.Y) : End If
                 MorfALE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                MorfAll.Refresh() : MorfAtt.Refresh()
+                MorfAll.Refresh() : MorfAtt.Refresh() : Application.DoEvents()
 
                 ImaForm = New Bitmap(MorfALE.Width + MorfAll.Width + MorfAtt.Width + 2, MorfAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, MorfALE.Size + MorfAll.Size + MorfAtt.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfALE.Size + MorfAll.Size + MorfAtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
 
                 MorfALE.Close()
                 MorfAnt.Visible = True
@@ -172,7 +171,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfAnt.Width + MorfAll.Width + MorfAtt.Width + 2,
                                      MorfAll.Height + Marge, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, MorfAnt.Size + MorfAll.Size + MorfAtt.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfAnt.Size + MorfAll.Size + MorfAtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfAll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail
@@ -183,7 +182,7 @@ Public Structure Stc_Capt
                 ImaChem = RepDeCaptation & "\Tmp_" & DateCapt.ToString("MMddHHmmss") & ".png" ' stv dans répertoire des images de travail
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem, System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
             Else ' Pour une copie d'ecran on demande où et sous quel nom-----------------------
@@ -206,7 +205,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save(FileName & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
@@ -243,12 +242,12 @@ Public Structure Stc_Capt
                 FormYll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If FormYTT IsNot Nothing Then : FormYTT.Location = New Point(FormYll.Location.X + FormYll.Size.Width, FormYll.Location.Y) : End If
                 FormYLE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                FormYll.Refresh() : FormYTT.Refresh()
+                FormYll.Refresh() : FormYTT.Refresh() : Application.DoEvents()
 
                 ImaForm = New Bitmap(FormYLE.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, FormYLE.Size + FormYll.Size + FormYTT.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormYLE.Size + FormYll.Size + FormYTT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
 
                 FormYLE.Close()
                 FormYNT.Visible = True
@@ -261,7 +260,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(FormYNT.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, FormYNT.Size + FormYll.Size + FormYTT.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormYNT.Size + FormYll.Size + FormYTT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             FormYll.Text = TompoTit
 
@@ -271,7 +270,7 @@ Public Structure Stc_Capt
                 ImaChem = RepDeCaptation & "\Tmp_" & DateCapt.ToString("MMddHHmmss") & ".png" ' stv dans répertoire des images de travail
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem, System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
             Else ' Pour une copie d'ecran on demande où et sous quel nom-----------------------
@@ -293,7 +292,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save(FileName & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                         ' Enforce image archivage 
                         ClsYll.CapturDirectory = My.Computer.FileSystem.GetParentPath(FileName)
                     Else
@@ -337,12 +336,12 @@ Public Structure Stc_Capt
                 MorfYll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If MorfYtt IsNot Nothing Then : MorfYtt.Location = New Point(MorfYll.Location.X + MorfYll.Size.Width, MorfYll.Location.Y) : End If
                 MorfYLE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                MorfYll.Refresh() : MorfYtt.Refresh()
+                MorfYll.Refresh() : MorfYtt.Refresh() : Application.DoEvents()
 
                 ImaForm = New Bitmap(MorfYLE.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, MorfYLE.Size + MorfYll.Size + MorfYtt.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfYLE.Size + MorfYll.Size + MorfYtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
 
                 MorfYLE.Close()
                 MorfYnt.Visible = True
@@ -354,7 +353,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfYnt.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, MorfYnt.Size + MorfYll.Size + MorfYtt.Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfYnt.Size + MorfYll.Size + MorfYtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfYll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail
@@ -364,7 +363,7 @@ Public Structure Stc_Capt
 
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem, System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
 
@@ -388,7 +387,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save(FileName & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
