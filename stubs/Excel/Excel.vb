@@ -4,7 +4,8 @@
 ' Written from the program's own calls. An Application holds workbooks; each workbook has one
 ' sheet that keeps the values written into its cells (row, column -> value) and the simple
 ' formatting set on them as plain properties. _Workbook.SaveAs writes the values to the given
-' file name, exactly as given, as tab-separated text: one line per row from row 1, one field per
+' file name (".xlsx" added when it has no extension, as Excel adds its default format's
+' extension), as tab-separated text: one line per row from row 1, one field per
 ' column from column 1. In a field, "\" is written "\\", a tab "\t", a carriage return "\r" and
 ' a line feed "\n". The text is UTF-8 without a byte order mark.
 '
@@ -116,12 +117,13 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Sheet As New Worksheet()
 
         ''' <summary>
-        ''' Writes the sheet's values to Filename, exactly as given (no extension is added), as
-        ''' tab-separated UTF-8 text, one line per row. An existing file is replaced.
+        ''' Writes the sheet's values to Filename, with ".xlsx" added when it has no extension as
+        ''' Excel does, as tab-separated UTF-8 text, one line per row. An existing file is replaced.
         ''' </summary>
         Public Sub SaveAs(Filename As Object, Optional AccessMode As XlSaveAsAccessMode = XlSaveAsAccessMode.xlNoChange)
             Dim path = Convert.ToString(Filename, CultureInfo.InvariantCulture)
             If String.IsNullOrEmpty(path) Then Throw New ArgumentException("SaveAs needs a file name.", NameOf(Filename))
+            If IO.Path.GetExtension(path.Replace("\"c, "/"c)) = "" Then path &= ".xlsx"
             File.WriteAllText(path, Sheet.ToText(), New UTF8Encoding(False))
         End Sub
     End Class
