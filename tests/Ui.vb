@@ -12,6 +12,7 @@ Public NotInheritable Class Ui
     Public Shared ATaper As String = Nothing
     ''' <summary>The name typed in the next file dialog; "" keeps the name the program proposes.</summary>
     Public Shared Fichier As String = Nothing
+    Private Shared Vu As FileDialog
     Public Shared ReadOnly Fermé As New ManualResetEvent(False)
 
     Private Shared Sub Démarrer()
@@ -68,6 +69,9 @@ Public NotInheritable Class Ui
             ElseIf F.Modal AndAlso F.GetType().Namespace <> "WindowsApplication" Then
                 Const Privé = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
                 Dim Dialogue = TryCast(F.GetType().GetField("owner", Privé)?.GetValue(F), FileDialog)
+                ' Mono's file dialog makes the thumbnails of the images it lists on a thread that waits on this
+                ' one, and closing it waits on that thread: it is answered a tick after it is first seen.
+                If Dialogue IsNot Nothing AndAlso Dialogue IsNot Vu Then Vu = Dialogue : Continue For
                 If Dialogue IsNot Nothing AndAlso Fichier IsNot Nothing Then
                     ' Mono's file dialog closed with OK gives no name: the name is typed and Open/Save pressed.
                     If Fichier <> "" Then CType(GetType(FileDialog).GetField("fileNameComboBox", Privé).GetValue(Dialogue), ComboBox).Text = Fichier
