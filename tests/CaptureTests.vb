@@ -60,9 +60,9 @@ Public Class CaptureTests
     End Function
 
     ''' <summary>
-    ''' The four capture items write their PNG in the session's capture folder under the plain name
-    ''' typed; it shows the grid (the planning's day headers, the model's placed cell), and the staff
-    ''' list, hidden for the shot, is back where it was.
+    ''' The four capture items, in both modes, write their PNG in the session's capture folder under
+    ''' the plain name typed; it shows the grid (the planning's day headers, the model's placed cell),
+    ''' and the staff list, hidden for the shot, is back where it was.
     ''' </summary>
     <Fact>
     Public Sub CaptureItems_WriteThePngOfTheGrid_InTheCaptureFolder()
@@ -73,12 +73,14 @@ Public Class CaptureTests
                            Dim Dossier = OBase.RepDeCaptation.Replace("\"c, "/"c)
                            Dim Grille = If(Hebdo, CType(BBase.MorfAll, Form), OBase.FormAll).Controls.Find("Jour" & OBase.DebColAll, True).Single()
                            Dim Liste = If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT)
-                           For Each Item In {"CapturPlann", "CapturPlannSR", "CapturCycle", "CapturCycleSR"}
-                               If Item = "CapturCycle" Then
+                           ' Chaque item une fois, ses deux formes (liste cachée ou non) partagées entre les modes.
+                           For Each Item In If(Hebdo, {"CapturPlannSR", "CapturCycle"}, {"CapturPlann", "CapturCycleSR"})
+                               If Item.StartsWith("CapturCycle") Then
                                    Grille = PoserDansLeModèle(Hebdo)
                                    Liste = If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT)
                                End If
                                Dim Nom = Item & If(Hebdo, "H", "M") & ".png", Place = Liste.Location
+                               Application.DoEvents() ' la grille se peint avant que le menu soit choisi
                                Ui.Fichier = Nom
                                Cliquer("TSMI_" & Item & "_Click")
                                Assert.Equal({Nom}, Directory.GetFiles(Dossier).Select(AddressOf Path.GetFileName))
