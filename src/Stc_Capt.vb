@@ -40,8 +40,8 @@ Public Structure Stc_Capt
                 ' windows form one strip for the capture.
                 FormAll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If FormATT IsNot Nothing Then : FormATT.Location = New Point(FormAll.Location.X + FormAll.Size.Width, FormAll.Location.Y) : End If
-                ' Refresh repaints the moved forms now, so the screen copy sees the new layout
-                ' rather than the previous one.
+                ' Refresh repaints the moved forms now, and DoEvents their controls (X11 repaints a
+                ' moved window only from the message loop), so the screen copy sees the new layout.
                 FormALE.Refresh() ' Dimatage complet de la Form---------------------- ???
                 FormAll.Refresh()
                 FormATT.Refresh() : Application.DoEvents()
