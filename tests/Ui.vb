@@ -10,6 +10,8 @@ Public NotInheritable Class Ui
     Private Shared Poste As Control
     Public Shared ReadOnly Vus As New List(Of String)
     Public Shared ATaper As String = Nothing
+    ''' <summary>True: the next Yes/No question is answered No.</summary>
+    Public Shared Non As Boolean
     ''' <summary>The name typed in the next file dialog; "" keeps the name the program proposes.</summary>
     Public Shared Fichier As String = Nothing
     Public Shared ReadOnly Fermé As New ManualResetEvent(False)
@@ -64,7 +66,13 @@ Public NotInheritable Class Ui
             If Dia IsNot Nothing AndAlso Dia.Visible Then
                 Vus.Add(Dia.Text & "|" & Dia.Message_01.Text & "|" & Dia.Message_02.Text)
                 If ATaper IsNot Nothing Then Dia.Réponse.Text = ATaper : ATaper = Nothing
-                If Dia.BttnOk.Visible Then Dia.BttnOk.PerformClick() Else Dia.BttnPanelOui.PerformClick()
+                If Dia.BttnOk.Visible Then
+                    Dia.BttnOk.PerformClick()
+                ElseIf Non AndAlso Dia.BttnPanelNon.Visible Then
+                    Non = False : Dia.BttnPanelNon.PerformClick()
+                Else
+                    Dia.BttnPanelOui.PerformClick()
+                End If
             ElseIf F.Modal AndAlso F.GetType().Namespace <> "WindowsApplication" Then
                 Const Privé = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
                 Dim Dialogue = TryCast(F.GetType().GetField("owner", Privé)?.GetValue(F), FileDialog)

@@ -1,0 +1,215 @@
+Imports System.Reflection
+Imports WindowsApplication
+
+''' <summary>
+''' The monthly model grid (Form_YLL) and its cell window (Form_LLy), its save, and the planning
+''' built from it; the weekly-cycle planning grid (Morf_ALL) and its cell window (Morf_LLa).
+''' </summary>
+Public Class ModelGridTests
+    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+
+    Private Shared Function Champ(Of T)(Objet As Object, Nom As String) As T
+        Dim F = Objet.GetType().GetField(Nom, Priv Or BindingFlags.Public)
+        Return CType(If(F IsNot Nothing, F.GetValue(Objet), Objet.GetType().GetProperty(Nom, Priv Or BindingFlags.Public).GetValue(Objet)), T)
+    End Function
+
+    Private Shared Sub Appel(Objet As Object, Nom As String, ParamArray Args As Object())
+        Objet.GetType().GetMethod(Nom, Priv Or BindingFlags.Public).Invoke(Objet, Args)
+    End Sub
+
+    Private Shared Sub Menu(Nom As String)
+        Appel(OBase.FormParent, Nom, Nothing, EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Rang(Tâche As Integer) As Integer
+        Return Array.IndexOf(OBase.ClsVac.IdAptDansLstVac, Tâche)
+    End Function
+
+    ' Le service Gnt demande un agent pour la tâche, par la fenêtre des services.
+    Private Shared Sub Demander(Gnt As Integer, Tâche As Integer)
+        CType(OBase.FormParent, Form_AIN).Ouvrir_FormGnt(Gnt)
+        OBase.FormGnt.UpDoV(Rang(Tâche)).Value = 1
+    End Sub
+
+    ' Prépare une session mensuelle de l'exemple dont le planning tient les trois agents (bouton Intégrer de la fenêtre des agents).
+    Private Shared Function Session(Nom As String) As Form_AIN
+        ExampleTests.Préparer(Nom, False)
+        Dim Main = CType(OBase.FormParent, Form_AIN)
+        Main.ModelFORMImport(0)
+        For I = 0 To OBase.ClsDgt.lstDgt.Count - 1
+            Main.Ouvrir_FormDgt(I)
+            Appel(OBase.FormDgt, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
+        Next
+        Return Main
+    End Function
+
+    Private Shared Function Ligne(Nom As String) As Integer
+        Return Enumerable.Range(0, OBase.LiDYllMax).First(Function(L) OBase.ClsDgt.lstDgt(OBase.ClsYll.IdDgt_Lin(L)).NomDgt.Trim = Nom)
+    End Function
+
+    ' Clic sur une cellule du modèle. Le clic gauche lance un glisser-déposer sur la cellule même, dont le dépôt en fait la
+    ' cellule en cours ; le glisser de Mono attend la souris, le dépôt est donc fait ici avant le reste du clic (Voir_FormLLy).
+    Private Shared Sub Cliquer(Col As Integer, Lin As Integer)
+        Dim Bttn = Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin)
+        Bttn.Focus()
+        OBase.ColCellEC = Col : OBase.LinCellEC = Lin
+        Appel(OBase.FormYll, "BttnLLC_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
+    End Sub
+
+    ' Bouton de la tâche dans la fenêtre de la cellule du modèle.
+    Private Shared Sub Choisir(Nom As String)
+        Dim Apt = Champ(Of Button())(OBase.FormLLy, "BttnApt")
+        Appel(OBase.FormLLy, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = Nom))
+    End Sub
+
+    ''' <summary>
+    ''' Model grid: with Monday's service asking for N and Tuesday's for M, and BERNARD holding
+    ''' both for the cycle (ticked in the staff window), a click on his Monday cell offers N in
+    ''' the cell window and N is placed, shown, saved and back after the model is reopened; M on
+    ''' Tuesday breaks the rest after a night: the rule is shown, the question answered No, and
+    ''' the cell stays empty.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelCell_PlacedThroughTheCellWindow_IsSaved_RestBreachAnsweredNo_LeavesItEmpty()
+        Dim Avant As Integer, Offerts As String() = Nothing, Texte As String = Nothing
+        Dim Placé, Refusé, Relu, ReluVide As Integer
+        Dim N, M As Integer
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("17cModele", False)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelFORMImport(0)
+                   Main.Ouvrir_Modèle_Form(False)
+                   N = OBase.ClsVac.Index_LstVac("N") : M = OBase.ClsVac.Index_LstVac("M")
+                   Dim Lin = Ligne("BERNARD"), Col = OBase.ClsByc.PreColOtt
+                   Demander(OBase.ClsYll.IdGnt_Col(Col), N)
+                   Demander(OBase.ClsYll.IdGnt_Col(Col + 1), M)
+                   Main.Ouvrir_FormDgt(OBase.ClsYll.IdDgt_Lin(Lin))
+                   Dim CheckV = Champ(Of CheckBox())(OBase.FormDgt, "CheckV")
+                   For Each T In {N, M}
+                       CheckV(Rang(T)).Focus()
+                       CheckV(Rang(T)).Checked = True
+                   Next
+                   Cliquer(Col, Lin)
+                   Offerts = Champ(Of Button())(OBase.FormLLy, "BttnApt").Take(Champ(Of Integer)(OBase.FormLLy, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
+                   Choisir("N")
+                   Placé = OBase.ClsYll.LLcPln(Col, Lin).IdTask
+                   Texte = Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin).Text
+                   Cliquer(Col + 1, Lin)
+                   Avant = Ui.Vus.Count
+                   Ui.Non = True
+                   Choisir("M")
+                   Refusé = OBase.ClsYll.LLcPln(Col + 1, Lin).IdTask
+                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Main.Ouvrir_Modèle_Form(False)
+                   Relu = OBase.ClsYll.LLcPln(Col, Ligne("BERNARD")).IdTask
+                   ReluVide = OBase.ClsYll.LLcPln(Col + 1, Ligne("BERNARD")).IdTask
+               End Sub)
+        Assert.Equal({"...", "N"}, Offerts)
+        Assert.Equal(N, Placé)
+        Assert.Equal("N", Texte.Trim)
+        Dim Vus = Ui.Vus.Skip(Avant).ToList()
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.Le_repos_pas_respecté_Txt))
+        Assert.Contains(Vus, Function(V) V.Contains(LBase.VoulezVous_Maintenir_Txt))
+        Assert.Equal(0, Refusé)
+        Assert.Equal(N, Relu)
+        Assert.Equal(0, ReluVide)
+    End Sub
+
+    ''' <summary>
+    ''' Planning from the model, zone from the model and zone from the transposed model: with
+    ''' the staff paired to their model lines in the correspondence table, the planning's cells
+    ''' take the model's cells, the model's first week on the planning's first week; the zone
+    ''' import only inside the zone; the transposed one with the model's first day on the zone's
+    ''' first day.
+    ''' </summary>
+    <Fact>
+    Public Sub PlanningAndZones_FromTheModel_TakeTheModelsCells()
+        Dim Zone, Plan, Transpo As New Dictionary(Of String, String)
+        Ui.Run(Sub()
+                   Dim Main = Session("17cDuModele")
+                   Main.Ouvrir_Modèle_Form(False)
+                   Dim N = OBase.ClsVac.Index_LstVac("N"), M = OBase.ClsVac.Index_LstVac("M"), S = OBase.ClsVac.Index_LstVac("S")
+                   ' Deuxième semaine du cycle du modèle : BERNARD N et MARTIN M le lundi, PETIT S le mardi.
+                   Dim Lundi = OBase.ClsByc.PreColOtt + 7
+                   Demander(OBase.ClsYll.IdGnt_Col(Lundi), N)
+                   Demander(OBase.ClsYll.IdGnt_Col(Lundi), M)
+                   Demander(OBase.ClsYll.IdGnt_Col(Lundi + 1), S)
+                   OBase.ClsYll.LLcPln(Lundi, Ligne("BERNARD")).IdTask = N
+                   OBase.ClsYll.LLcPln(Lundi, Ligne("MARTIN")).IdTask = M
+                   OBase.ClsYll.LLcPln(Lundi + 1, Ligne("PETIT")).IdTask = S
+                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Main.Ouvrir_Planning_Form(False, False)
+                   ' Table des correspondances : chaque agent du planning sur sa ligne du modèle.
+                   Menu("TSMI_Corresp_Click")
+                   Dim Combos = Champ(Of ComboBox())(OBase.FormPar, "ComboDYll")
+                   For A = 0 To OBase.LiDAllMax - 1
+                       Dim Id = OBase.ClsAll.IdDgt_Lin(A)
+                       Combos(A).SelectedIndex = 1 + Array.IndexOf(OBase.ClsYll.IdDgt_Lin, Id)
+                   Next
+                   ' La première semaine du modèle va sur la semaine du premier jour du planning.
+                   Dim Premier = OBase.ClsBlp.PreColOtt
+                   Dim LundiPlan = Premier - (OBase.ClsAll.JrsPln(Premier).DayOfWeek + 6) Mod 7 + 7
+                   Dim Lire = Sub(Vu As Dictionary(Of String, String))
+                                  For Lin = 0 To OBase.LiDAllMax - 1
+                                      For Col = 0 To OBase.ColMaxAll
+                                          If OBase.ClsAll.LLcPln(Col, Lin).IdTask <> 0 Then Vu(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(Lin)).NomDgt.Trim & (Col - LundiPlan)) = OBase.ClsVac.lstVac(OBase.ClsAll.LLcPln(Col, Lin).IdTask).NomVac.Trim
+                                      Next
+                                  Next
+                              End Sub
+                   ' Zone du lundi seul.
+                   Sélectionner(LundiPlan, LundiPlan)
+                   Menu("TSMI_ZonFromModèle_Click")
+                   Lire(Zone)
+                   Menu("TSMI_PlanFromModèle_Click")
+                   Lire(Plan)
+                   ' Zone de deux semaines à partir du lundi suivant : le premier jour du modèle sur ce lundi.
+                   Sélectionner(LundiPlan + 7, LundiPlan + 20)
+                   Menu("TSMI_ZonFromTransMod_Click")
+                   Lire(Transpo)
+               End Sub)
+        Assert.Equal(New Dictionary(Of String, String) From {{"BERNARD0", "N"}, {"MARTIN0", "M"}}, Zone)
+        Assert.Equal(New Dictionary(Of String, String) From {{"BERNARD0", "N"}, {"MARTIN0", "M"}, {"PETIT1", "S"}}, Plan)
+        Assert.Equal(New Dictionary(Of String, String) From {{"BERNARD0", "N"}, {"MARTIN0", "M"}, {"PETIT1", "S"}, {"BERNARD14", "N"}, {"MARTIN14", "M"}, {"PETIT15", "S"}}, Transpo)
+    End Sub
+
+    ''' <summary>
+    ''' Model copy and import back: the copy named in the dialog is chosen in the import window,
+    ''' which brings its cells back into the model that was cleared and saved since.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelCopy_ImportedBack_BringsItsCellsBack()
+        Dim Listée As Boolean, Vidé, Revenu As Integer, N As Integer
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("17cCopieMod", False)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelFORMImport(0)
+                   Main.Ouvrir_Modèle_Form(False)
+                   N = OBase.ClsVac.Index_LstVac("N")
+                   Dim Col = OBase.ClsByc.PreColOtt, Lin = Ligne("PETIT")
+                   Demander(OBase.ClsYll.IdGnt_Col(Col), N)
+                   OBase.ClsYll.LLcPln(Col, Lin).IdTask = N
+                   Ui.ATaper = "17cCopie"
+                   Menu("TSMI_FaireUneCopieCycle_Click")
+                   OBase.ClsYll.LLcPln(Col, Lin).IdTask = 0
+                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Vidé = OBase.ClsYll.LLcPln(Col, Lin).IdTask
+                   ' La fenêtre d'import charge la copie la plus récente de sa liste.
+                   Menu("TSMI_ImporterUnModèle_Click")
+                   Listée = Champ(Of ListBox)(OBase.FormIMP, "ListBoxImport").SelectedItem.Equals("17cCopie")
+                   Revenu = OBase.ClsYll.LLcPln(Col, Lin).IdTask
+               End Sub)
+        Assert.True(Listée)
+        Assert.Equal(0, Vidé)
+        Assert.Equal(N, Revenu)
+    End Sub
+
+    ' Sélection des colonnes Prem à Dern du planning : clic sur l'en-tête Prem, puis Maj+clic sur l'en-tête Dern.
+    Private Shared Sub Sélectionner(Prem As Integer, Dern As Integer)
+        Dim Entêtes = Champ(Of Button())(OBase.FormAll, "BttnPrs")
+        Entêtes(Prem).Focus()
+        Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Prem), EventArgs.Empty)
+        OBase.FormAll.GetType().GetField("Shift_Ok", Priv).SetValue(OBase.FormAll, True)
+        Entêtes(Dern).Focus()
+        Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Dern), EventArgs.Empty)
+    End Sub
+End Class
