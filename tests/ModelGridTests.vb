@@ -212,4 +212,74 @@ Public Class ModelGridTests
         Entêtes(Dern).Focus()
         Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Dern), EventArgs.Empty)
     End Sub
+    ''' <summary>
+    ''' Weekly-cycle planning grid (Morf_ALL) and its cell window (Morf_LLa): with Monday's first
+    ''' slot asking for M and BERNARD holding M for the planning, a click on his cell offers M;
+    ''' M is placed and shown, saved (Planning > Save) and back after the planning is reopened.
+    ''' Next period moves the first slot a week on, where his cell is empty; previous period
+    ''' brings back the first week with his M.
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyPlanningCell_PlacedThroughMorfLLa_IsSaved_PeriodsMoveByAWeek()
+        Dim Offerts As String() = Nothing, Texte As String = Nothing
+        Dim Premier, Suivant, Retour As Date, Placé, Relu, Vide, Revu, M As Integer
+        Ui.Run(Sub()
+                   Try
+                       ExampleTests.Préparer("17cSemaine", True)
+                       Dim Main = CType(OBase.FormParent, Form_AIN)
+                       Main.ModelMORFImport(0)
+                       For I = 0 To BBase.Klsdgt.lstDgt.Count - 1
+                           Main.Ouvrir_MorfDgt(I)
+                           Appel(BBase.MorfDgt, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
+                       Next
+                       M = BBase.Klsvac.Index_LstVak("M")
+                       Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)
+                       Dim Col = BBase.KlsAll.PreColOtt
+                       Dim LigneB = Function() Enumerable.Range(0, OBase.LiDAllMax).First(Function(L) BBase.Klsdgt.lstDgt(BBase.KlsAll.IdDgt_Lin(L)).NomDgt.Trim = "BERNARD")
+                       Dim Lin = LigneB(), IdD = BBase.KlsAll.IdDgt_Lin(Lin), IdG = BBase.KlsAll.IdGnt_Col(Col)
+                       ' Demande et aptitude enregistrées comme la fenêtre des services et celle des agents le font
+                       ' (leurs graphiques ne tiennent pas une tâche plus longue que ses créneaux, cas des tâches de l'exemple).
+                       Dim G = BBase.Klsgnt.lstGnt(IdG)
+                       G.VacPrs(RangM).Requis = 1
+                       G.MisEnReq()
+                       BBase.Klsgnt.lstGnt(IdG) = G
+                       BBase.Klsgnt.Enreg_EltGnt(IdG)
+                       Dim D = BBase.Klsdgt.lstDgt(IdD)
+                       D.VakApt(RangM).AcqPourPln = True
+                       BBase.Klsdgt.lstDgt(IdD) = D
+                       BBase.Klsdgt.Enreg_EltDgt(IdD)
+                       BBase.KlsAll.ACTU_PrsPln(Col)
+                       ' Clic sur la cellule (même dépôt sur elle-même que dans le modèle mensuel), puis la tâche.
+                       Dim Bttn = Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
+                       Bttn.Focus()
+                       OBase.ColCellEC = Col : OBase.LinCellEC = Lin
+                       Appel(BBase.MorfAll, "BttnLLc_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
+                       Dim Apt = Champ(Of Button())(BBase.MorfLLa, "BttnApt")
+                       Offerts = Apt.Take(Champ(Of Integer)(BBase.MorfLLa, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
+                       Appel(BBase.MorfLLa, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = "M"))
+                       Placé = BBase.KlsAll.LLcPln(Col, Lin).IdTask
+                       Texte = Bttn.Text
+                       Menu("TSMI_EnregistrerLePlann_Click")
+                       Main.Ouvrir_Planning_Morf(False, False)
+                       Relu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
+                       Premier = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                       Menu("TSMI_PeriodSuiv_Click")
+                       Suivant = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                       Vide = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
+                       Menu("TSMI_PeriodPréc_Click")
+                       Retour = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                       Revu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
+                   Finally
+                       WindowsApplication.My.Settings.MainBase = True
+                   End Try
+               End Sub)
+        Assert.Equal({"...", "M"}, Offerts)
+        Assert.Equal(M, Placé)
+        Assert.Equal("M", Texte.Trim)
+        Assert.Equal(M, Relu)
+        Assert.Equal(Premier.AddDays(7), Suivant)
+        Assert.Equal(0, Vide)
+        Assert.Equal(Premier, Retour)
+        Assert.Equal(M, Revu)
+    End Sub
 End Class
