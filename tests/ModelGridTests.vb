@@ -31,14 +31,14 @@ Public Class ModelGridTests
         OBase.FormGnt.UpDoV(Rang(Tâche)).Value = 1
     End Sub
 
-    ' Prépare une session mensuelle de l'exemple dont le planning tient les trois agents (bouton Intégrer de la fenêtre des agents).
-    Private Shared Function Session(Nom As String) As Form_AIN
-        ExampleTests.Préparer(Nom, False)
+    ' Prépare une session de l'exemple, du mode choisi, dont le planning tient les trois agents (bouton Intégrer de la fenêtre des agents).
+    Private Shared Function Session(Nom As String, Hebdo As Boolean) As Form_AIN
+        ExampleTests.Préparer(Nom, Hebdo)
         Dim Main = CType(OBase.FormParent, Form_AIN)
-        Main.ModelFORMImport(0)
-        For I = 0 To OBase.ClsDgt.lstDgt.Count - 1
-            Main.Ouvrir_FormDgt(I)
-            Appel(OBase.FormDgt, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
+        If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
+        For I = 0 To If(Hebdo, BBase.Klsdgt.lstDgt.Count, OBase.ClsDgt.lstDgt.Count) - 1
+            If Hebdo Then Main.Ouvrir_MorfDgt(I) Else Main.Ouvrir_FormDgt(I)
+            Appel(If(Hebdo, CType(BBase.MorfDgt, Form), OBase.FormDgt), "BttnIntegrer_Click", Nothing, EventArgs.Empty)
         Next
         Return Main
     End Function
@@ -126,7 +126,7 @@ Public Class ModelGridTests
     Public Sub PlanningAndZones_FromTheModel_TakeTheModelsCells()
         Dim Zone, Plan, Transpo As New Dictionary(Of String, String)
         Ui.Run(Sub()
-                   Dim Main = Session("17cDuModele")
+                   Dim Main = Session("17cDuModele", False)
                    Main.Ouvrir_Modèle_Form(False)
                    Dim N = OBase.ClsVac.Index_LstVac("N"), M = OBase.ClsVac.Index_LstVac("M"), S = OBase.ClsVac.Index_LstVac("S")
                    ' Deuxième semaine du cycle du modèle : BERNARD N et MARTIN M le lundi, PETIT S le mardi.
@@ -225,13 +225,7 @@ Public Class ModelGridTests
         Dim Premier, Suivant, Retour As Date, Placé, Relu, Vide, Revu, M As Integer
         Ui.Run(Sub()
                    Try
-                       ExampleTests.Préparer("17cSemaine", True)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       Main.ModelMORFImport(0)
-                       For I = 0 To BBase.Klsdgt.lstDgt.Count - 1
-                           Main.Ouvrir_MorfDgt(I)
-                           Appel(BBase.MorfDgt, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
-                       Next
+                       Dim Main = Session("17cSemaine", True)
                        M = BBase.Klsvac.Index_LstVak("M")
                        Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)
                        Dim Col = BBase.KlsAll.PreColOtt
