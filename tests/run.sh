@@ -14,8 +14,12 @@ export MONO_IOMAP=all LANG=fr_FR.UTF-8
 Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 Log="$(mktemp)"
 Code=0
-HOME="$(mktemp -d)" mono "$Runner" bin/Debug/net48/Tests.dll -parallel none -noappdomain "$@" | tee "$Log" || Code=$?
+# A process that hangs in Mono's teardown after the summary is ended.
+HOME="$(mktemp -d)" timeout 1200 mono "$Runner" bin/Debug/net48/Tests.dll -parallel none -noappdomain "$@" | tee "$Log" || Code=$?
 # The plain closing line: passed and failed counts from the runner's summary.
-sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$Log" |
-  awk '{print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed"}'
+Summary=$(sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$Log" | tail -n 1)
+[ -n "$Summary" ] && echo "$Summary" | awk '{print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed"}'
+# The verdict is that summary: Mono, ending the process, can abort the program's window thread while it paints,
+# and a GDI+ finalizer then fails after every test has run. Without a summary, the runner's own code stands.
+if [ -n "$Summary" ]; then echo "$Summary" | awk '{exit !($1 > 0 && $2 + $3 == 0)}' || exit 1; exit 0; fi
 exit $Code
