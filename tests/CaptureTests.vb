@@ -67,32 +67,28 @@ Public Class CaptureTests
     <Fact>
     Public Sub CaptureItems_WriteThePngOfTheGrid_InTheCaptureFolder()
         Ui.Run(Sub()
-                   Try
-                       For Each Hebdo In {False, True}
-                           Importer("T14Capture" & If(Hebdo, "H", "M"), Hebdo)
-                           Dim Dossier = OBase.RepDeCaptation.Replace("\"c, "/"c)
-                           Dim Grille = If(Hebdo, CType(BBase.MorfAll, Form), OBase.FormAll).Controls.Find("Jour" & OBase.DebColAll, True).Single()
-                           Dim Liste = If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT)
-                           ' Chaque item une fois, ses deux formes (liste cachée ou non) partagées entre les modes.
-                           For Each Item In If(Hebdo, {"CapturPlannSR", "CapturCycle"}, {"CapturPlann", "CapturCycleSR"})
-                               If Item.StartsWith("CapturCycle") Then
-                                   Grille = PoserDansLeModèle(Hebdo)
-                                   Liste = If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT)
-                               End If
-                               Dim Nom = Item & If(Hebdo, "H", "M") & ".png", Place = Liste.Location
-                               Application.DoEvents() ' la grille se peint avant que le menu soit choisi
-                               Ui.Fichier = Nom
-                               Cliquer("TSMI_" & Item & "_Click")
-                               Assert.Equal({Nom}, Directory.GetFiles(Dossier).Select(AddressOf Path.GetFileName))
-                               Assert.True(Pixels(Path.Combine(Dossier, Nom), Grille.BackColor) >= Grille.Width * Grille.Height \ 2, Nom & " sans la grille")
-                               Assert.True(Liste.Visible AndAlso Liste.Location = Place, Nom)
-                               ' Le dossier est vidé : les dialogues de fichier de Mono font les vignettes de ses images sur un autre fil.
-                               File.Delete(Path.Combine(Dossier, Nom))
-                           Next
+                   For Each Hebdo In {False, True}
+                       Importer("T14Capture" & If(Hebdo, "H", "M"), Hebdo)
+                       Dim Dossier = OBase.RepDeCaptation.Replace("\"c, "/"c)
+                       Dim Grille = If(Hebdo, CType(BBase.MorfAll, Form), OBase.FormAll).Controls.Find("Jour" & OBase.DebColAll, True).Single()
+                       Dim Liste = If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT)
+                       ' Chaque item une fois, ses deux formes (liste cachée ou non) partagées entre les modes.
+                       For Each Item In If(Hebdo, {"CapturPlannSR", "CapturCycle"}, {"CapturPlann", "CapturCycleSR"})
+                           If Item.StartsWith("CapturCycle") Then
+                               Grille = PoserDansLeModèle(Hebdo)
+                               Liste = If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT)
+                           End If
+                           Dim Nom = Item & If(Hebdo, "H", "M") & ".png", Place = Liste.Location
+                           Application.DoEvents() ' la grille se peint avant que le menu soit choisi
+                           Ui.Fichier = Nom
+                           Cliquer("TSMI_" & Item & "_Click")
+                           Assert.Equal({Nom}, Directory.GetFiles(Dossier).Select(AddressOf Path.GetFileName))
+                           Assert.True(Pixels(Path.Combine(Dossier, Nom), Grille.BackColor) >= Grille.Width * Grille.Height \ 2, Nom & " sans la grille")
+                           Assert.True(Liste.Visible AndAlso Liste.Location = Place, Nom)
+                           ' Le dossier est vidé : les dialogues de fichier de Mono font les vignettes de ses images sur un autre fil.
+                           File.Delete(Path.Combine(Dossier, Nom))
                        Next
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   Next
                End Sub)
     End Sub
 
@@ -108,18 +104,14 @@ Public Class CaptureTests
         Dim Avant = If(Directory.Exists(Pdf), Directory.GetFiles(Pdf), {})
         Dim Montrées As New List(Of Boolean)
         Ui.Run(Sub()
-                   Try
-                       For Each Hebdo In {False, True}
-                           Importer("T14Print" & If(Hebdo, "H", "M"), Hebdo)
-                           Cliquer("TSMI_Print_Click")
-                           Montrées.Add(If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT).Visible)
-                           PoserDansLeModèle(Hebdo)
-                           Cliquer("TSMI_Print_Click")
-                           Montrées.Add(If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT).Visible)
-                       Next
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   For Each Hebdo In {False, True}
+                       Importer("T14Print" & If(Hebdo, "H", "M"), Hebdo)
+                       Cliquer("TSMI_Print_Click")
+                       Montrées.Add(If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT).Visible)
+                       PoserDansLeModèle(Hebdo)
+                       Cliquer("TSMI_Print_Click")
+                       Montrées.Add(If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT).Visible)
+                   Next
                End Sub)
         Assert.Equal({True, True, True, True}, Montrées)
         ' Les PDF sont écrits après coup, une fois les travaux passés par CUPS.

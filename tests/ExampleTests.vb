@@ -43,18 +43,14 @@ Public Class ExampleTests
     <Fact>
     Public Sub ImportExample_Weekly_OpensTheExampleSession()
         Ui.Run(Sub()
-                   Try
-                       Préparer("ExHebdo", True)
-                       Assert.True(OBase.CycleHebdo)
-                       CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
-                       For Each T In {"M", "S", "N"}
-                           Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
-                       Next
-                       Assert.Equal(2, BBase.Klsvac.RangDerAct)
-                       Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   Préparer("ExHebdo", True)
+                   Assert.True(OBase.CycleHebdo)
+                   CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
+                   For Each T In {"M", "S", "N"}
+                       Assert.Contains(BBase.Klsvac.LstVak, Function(V) V.NomVac.Trim() = T)
+                   Next
+                   Assert.Equal(2, BBase.Klsvac.RangDerAct)
+                   Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, BBase.Klsdgt.lstDgt.Select(Function(D) D.NomDgt.Trim()).OrderBy(Function(N) N))
                End Sub)
     End Sub
 End Class

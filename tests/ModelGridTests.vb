@@ -224,48 +224,44 @@ Public Class ModelGridTests
         Dim Offerts As String() = Nothing, Texte As String = Nothing
         Dim Premier, Suivant, Retour As Date, Placé, Relu, Vide, Revu, M As Integer
         Ui.Run(Sub()
-                   Try
-                       Dim Main = Session("17cSemaine", True)
-                       M = BBase.Klsvac.Index_LstVak("M")
-                       Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)
-                       Dim Col = BBase.KlsAll.PreColOtt
-                       Dim LigneB = Function() Enumerable.Range(0, OBase.LiDAllMax).First(Function(L) BBase.Klsdgt.lstDgt(BBase.KlsAll.IdDgt_Lin(L)).NomDgt.Trim = "BERNARD")
-                       Dim Lin = LigneB(), IdD = BBase.KlsAll.IdDgt_Lin(Lin), IdG = BBase.KlsAll.IdGnt_Col(Col)
-                       ' Demande et aptitude enregistrées comme la fenêtre des services et celle des agents le font
-                       ' (leurs graphiques ne tiennent pas une tâche plus longue que ses créneaux, cas des tâches de l'exemple).
-                       Dim G = BBase.Klsgnt.lstGnt(IdG)
-                       G.VacPrs(RangM).Requis = 1
-                       G.MisEnReq()
-                       BBase.Klsgnt.lstGnt(IdG) = G
-                       BBase.Klsgnt.Enreg_EltGnt(IdG)
-                       Dim D = BBase.Klsdgt.lstDgt(IdD)
-                       D.VakApt(RangM).AcqPourPln = True
-                       BBase.Klsdgt.lstDgt(IdD) = D
-                       BBase.Klsdgt.Enreg_EltDgt(IdD)
-                       BBase.KlsAll.ACTU_PrsPln(Col)
-                       ' Clic sur la cellule (même dépôt sur elle-même que dans le modèle mensuel), puis la tâche.
-                       Dim Bttn = Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
-                       Bttn.Focus()
-                       OBase.ColCellEC = Col : OBase.LinCellEC = Lin
-                       Appel(BBase.MorfAll, "BttnLLc_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
-                       Dim Apt = Champ(Of Button())(BBase.MorfLLa, "BttnApt")
-                       Offerts = Apt.Take(Champ(Of Integer)(BBase.MorfLLa, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
-                       Appel(BBase.MorfLLa, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = "M"))
-                       Placé = BBase.KlsAll.LLcPln(Col, Lin).IdTask
-                       Texte = Bttn.Text
-                       Menu("TSMI_EnregistrerLePlann_Click")
-                       Main.Ouvrir_Planning_Morf(False, False)
-                       Relu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
-                       Premier = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
-                       Menu("TSMI_PeriodSuiv_Click")
-                       Suivant = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
-                       Vide = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
-                       Menu("TSMI_PeriodPréc_Click")
-                       Retour = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
-                       Revu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   Dim Main = Session("17cSemaine", True)
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)
+                   Dim Col = BBase.KlsAll.PreColOtt
+                   Dim LigneB = Function() Enumerable.Range(0, OBase.LiDAllMax).First(Function(L) BBase.Klsdgt.lstDgt(BBase.KlsAll.IdDgt_Lin(L)).NomDgt.Trim = "BERNARD")
+                   Dim Lin = LigneB(), IdD = BBase.KlsAll.IdDgt_Lin(Lin), IdG = BBase.KlsAll.IdGnt_Col(Col)
+                   ' Demande et aptitude enregistrées comme la fenêtre des services et celle des agents le font
+                   ' (leurs graphiques ne tiennent pas une tâche plus longue que ses créneaux, cas des tâches de l'exemple).
+                   Dim G = BBase.Klsgnt.lstGnt(IdG)
+                   G.VacPrs(RangM).Requis = 1
+                   G.MisEnReq()
+                   BBase.Klsgnt.lstGnt(IdG) = G
+                   BBase.Klsgnt.Enreg_EltGnt(IdG)
+                   Dim D = BBase.Klsdgt.lstDgt(IdD)
+                   D.VakApt(RangM).AcqPourPln = True
+                   BBase.Klsdgt.lstDgt(IdD) = D
+                   BBase.Klsdgt.Enreg_EltDgt(IdD)
+                   BBase.KlsAll.ACTU_PrsPln(Col)
+                   ' Clic sur la cellule (même dépôt sur elle-même que dans le modèle mensuel), puis la tâche.
+                   Dim Bttn = Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
+                   Bttn.Focus()
+                   OBase.ColCellEC = Col : OBase.LinCellEC = Lin
+                   Appel(BBase.MorfAll, "BttnLLc_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
+                   Dim Apt = Champ(Of Button())(BBase.MorfLLa, "BttnApt")
+                   Offerts = Apt.Take(Champ(Of Integer)(BBase.MorfLLa, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
+                   Appel(BBase.MorfLLa, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = "M"))
+                   Placé = BBase.KlsAll.LLcPln(Col, Lin).IdTask
+                   Texte = Bttn.Text
+                   Menu("TSMI_EnregistrerLePlann_Click")
+                   Main.Ouvrir_Planning_Morf(False, False)
+                   Relu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
+                   Premier = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                   Menu("TSMI_PeriodSuiv_Click")
+                   Suivant = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                   Vide = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
+                   Menu("TSMI_PeriodPréc_Click")
+                   Retour = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
+                   Revu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
                End Sub)
         Assert.Equal({"...", "M"}, Offerts)
         Assert.Equal(M, Placé)

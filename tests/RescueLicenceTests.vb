@@ -14,39 +14,35 @@ Public Class RescueLicenceTests
     <Fact>
     Public Sub Rescue_ListsTheSessionsBackUps_AndBringsTheChosenOneBack()
         Ui.Run(Sub()
-                   Try
-                       For Each Hebdo In {False, True}
-                           WindowsApplication.My.Settings.MainBase = Not Hebdo
-                           Ui.Fichier = "H15Secours" & If(Hebdo, "H", "M")
-                           Appel("Créer_Session_Click", Nothing, EventArgs.Empty)
-                           Dim Noms As Func(Of String())
-                           If Hebdo Then
-                               CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
-                               Appel("BackUpSess_MORF")
-                               Dim D As New BBase.Stk_Dgt
-                               D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
-                               BBase.Klsdgt.AjoutDgt(D, True)
-                               Noms = Function() BBase.Klsdgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
-                           Else
-                               CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
-                               Appel("BackUpSess_FORM")
-                               Dim D As New Stc_Dgt
-                               D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
-                               OBase.ClsDgt.AjoutDgt(D, True)
-                               Noms = Function() OBase.ClsDgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
-                           End If
-                           Assert.Contains("DURAND", Noms())
-                           Appel("TSMI_Rescue_Click", Nothing, EventArgs.Empty)
-                           ' The page lists the one back-up of this session, by its date.
-                           Dim Liste = If(Hebdo, BBase.MorfPar.ComboBackUp, OBase.FormPar.ComboBackUp)
-                           Assert.Equal(1, Liste.Items.Count)
-                           Liste.SelectedIndex = 0
-                           If Hebdo Then BBase.MorfPar.BttnBackUpOk.PerformClick() Else OBase.FormPar.BttnBackUpOk.PerformClick()
-                           Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, Noms())
-                       Next
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   For Each Hebdo In {False, True}
+                       WindowsApplication.My.Settings.MainBase = Not Hebdo
+                       Ui.Fichier = "H15Secours" & If(Hebdo, "H", "M")
+                       Appel("Créer_Session_Click", Nothing, EventArgs.Empty)
+                       Dim Noms As Func(Of String())
+                       If Hebdo Then
+                           CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
+                           Appel("BackUpSess_MORF")
+                           Dim D As New BBase.Stk_Dgt
+                           D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
+                           BBase.Klsdgt.AjoutDgt(D, True)
+                           Noms = Function() BBase.Klsdgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
+                       Else
+                           CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                           Appel("BackUpSess_FORM")
+                           Dim D As New Stc_Dgt
+                           D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
+                           OBase.ClsDgt.AjoutDgt(D, True)
+                           Noms = Function() OBase.ClsDgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
+                       End If
+                       Assert.Contains("DURAND", Noms())
+                       Appel("TSMI_Rescue_Click", Nothing, EventArgs.Empty)
+                       ' The page lists the one back-up of this session, by its date.
+                       Dim Liste = If(Hebdo, BBase.MorfPar.ComboBackUp, OBase.FormPar.ComboBackUp)
+                       Assert.Equal(1, Liste.Items.Count)
+                       Liste.SelectedIndex = 0
+                       If Hebdo Then BBase.MorfPar.BttnBackUpOk.PerformClick() Else OBase.FormPar.BttnBackUpOk.PerformClick()
+                       Assert.Equal({"BERNARD", "MARTIN", "PETIT"}, Noms())
+                   Next
                End Sub)
     End Sub
 

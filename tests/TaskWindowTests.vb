@@ -47,26 +47,22 @@ Public Class TaskWindowTests
     <InlineData(True)>
     Public Sub AddRenameRemove_ThroughTheTasksWindow_ReachTheListAndItsFile(Hebdo As Boolean)
         Ui.Run(Sub()
-                   Try
-                       ExampleTests.Préparer("H13Taches" & If(Hebdo, "H", "M"), Hebdo)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
-                       Menu("TSMI_Tâches_Click")
-                       Dim Fenêtre As Form = If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
-                       Saisir(Fenêtre, "H13Garde", "BttnAjoutVac")
-                       Assert.Contains("H13Garde", Liste(Hebdo))
-                       Assert.Contains("H13Garde  ", Fichier(Hebdo))
-                       Saisir(Fenêtre, "H13Garde")
-                       Saisir(Fenêtre, "H13Veille", "BttnRenomVac")
-                       Assert.Contains("H13Veille", Liste(Hebdo))
-                       Assert.DoesNotContain("H13Garde", Liste(Hebdo))
-                       Assert.Contains("H13Veille ", Fichier(Hebdo))
-                       Saisir(Fenêtre, "H13Veille", "BttnSupprVac")
-                       Assert.DoesNotContain("H13Veille", Liste(Hebdo))
-                       Assert.DoesNotContain("H13Veille", Fichier(Hebdo))
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   ExampleTests.Préparer("H13Taches" & If(Hebdo, "H", "M"), Hebdo)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
+                   Menu("TSMI_Tâches_Click")
+                   Dim Fenêtre As Form = If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
+                   Saisir(Fenêtre, "H13Garde", "BttnAjoutVac")
+                   Assert.Contains("H13Garde", Liste(Hebdo))
+                   Assert.Contains("H13Garde  ", Fichier(Hebdo))
+                   Saisir(Fenêtre, "H13Garde")
+                   Saisir(Fenêtre, "H13Veille", "BttnRenomVac")
+                   Assert.Contains("H13Veille", Liste(Hebdo))
+                   Assert.DoesNotContain("H13Garde", Liste(Hebdo))
+                   Assert.Contains("H13Veille ", Fichier(Hebdo))
+                   Saisir(Fenêtre, "H13Veille", "BttnSupprVac")
+                   Assert.DoesNotContain("H13Veille", Liste(Hebdo))
+                   Assert.DoesNotContain("H13Veille", Fichier(Hebdo))
                End Sub)
     End Sub
 
@@ -90,7 +86,6 @@ Public Class TaskWindowTests
                        Next
                    Finally
                        If BBase.MorfVac IsNot Nothing Then BBase.MorfVac.Close()
-                       WindowsApplication.My.Settings.MainBase = True
                    End Try
                End Sub)
     End Sub
@@ -103,20 +98,16 @@ Public Class TaskWindowTests
     <Fact>
     Public Sub WeeklyStaffWindow_SkillTickedOnTheExample_IsStored()
         Ui.Run(Sub()
-                   Try
-                       ExampleTests.Préparer("H13Competence", True)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       Main.ModelMORFImport(0)
-                       Main.Ouvrir_Modèle_Morf(False)
-                       Menu("TSMI_Personnel_Click")
-                       Dim Id = BBase.Klsdgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
-                       BBase.MorfDgt.Montrer_Fiche(Id)
-                       Assert.False(BBase.MorfDgt.CheckV(0).Checked)
-                       BBase.MorfDgt.CheckV(0).Checked = True
-                       Assert.True(BBase.Klsdgt.lstDgt(Id).VakApt(0).AcqPourCyc)
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   ExampleTests.Préparer("H13Competence", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   Main.Ouvrir_Modèle_Morf(False)
+                   Menu("TSMI_Personnel_Click")
+                   Dim Id = BBase.Klsdgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
+                   BBase.MorfDgt.Montrer_Fiche(Id)
+                   Assert.False(BBase.MorfDgt.CheckV(0).Checked)
+                   BBase.MorfDgt.CheckV(0).Checked = True
+                   Assert.True(BBase.Klsdgt.lstDgt(Id).VakApt(0).AcqPourCyc)
                End Sub)
     End Sub
 End Class

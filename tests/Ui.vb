@@ -61,6 +61,9 @@ Public NotInheritable Class Ui
                                              Action()
                                          Catch ex As Exception
                                              Erreur = ex
+                                         Finally
+                                             ' Each test leaves the monthly mode set, whatever mode it chose.
+                                             WindowsApplication.My.Settings.MainBase = True
                                          End Try
                                      End Sub)
         If Not Fait.AsyncWaitHandle.WaitOne(120000) Then Throw New TimeoutException()

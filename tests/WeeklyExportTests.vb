@@ -20,22 +20,18 @@ Public Class WeeklyExportTests
     Public Sub ModelExports_WriteTheStaffToExcelAndAPdf()
         Dim Feuille As String = Nothing, Document As String = Nothing
         Ui.Run(Sub()
-                   Try
-                       ExampleTests.Préparer("ExportHebdo", True)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       Main.ModelMORFImport(0)
-                       Main.Ouvrir_Modèle_Morf(False)
-                       Directory.CreateDirectory(OBase.RepDeDocExcel) : Directory.CreateDirectory(OBase.RepDeDocPDF)
-                       Dim AvantX = Directory.GetFiles(OBase.RepDeDocExcel), AvantP = Directory.GetFiles(OBase.RepDeDocPDF)
-                       Ui.Fichier = ""
-                       Cliquer("TSMI_ModVersExcel_Click")
-                       Ui.Fichier = ""
-                       Cliquer("TSMI_ModVersPDF_Click")
-                       Feuille = File.ReadAllText(Nouveaux(OBase.RepDeDocExcel, AvantX).Single(Function(N) Not N.EndsWith(".pdf")))
-                       Document = File.ReadAllText(Nouveaux(OBase.RepDeDocPDF, AvantP).Single(Function(N) N.EndsWith(".pdf")), Text.Encoding.ASCII)
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   ExampleTests.Préparer("ExportHebdo", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   Main.Ouvrir_Modèle_Morf(False)
+                   Directory.CreateDirectory(OBase.RepDeDocExcel) : Directory.CreateDirectory(OBase.RepDeDocPDF)
+                   Dim AvantX = Directory.GetFiles(OBase.RepDeDocExcel), AvantP = Directory.GetFiles(OBase.RepDeDocPDF)
+                   Ui.Fichier = ""
+                   Cliquer("TSMI_ModVersExcel_Click")
+                   Ui.Fichier = ""
+                   Cliquer("TSMI_ModVersPDF_Click")
+                   Feuille = File.ReadAllText(Nouveaux(OBase.RepDeDocExcel, AvantX).Single(Function(N) Not N.EndsWith(".pdf")))
+                   Document = File.ReadAllText(Nouveaux(OBase.RepDeDocPDF, AvantP).Single(Function(N) N.EndsWith(".pdf")), Text.Encoding.ASCII)
                End Sub)
         Dim Cellules = Feuille.Split({ControlChars.Tab, ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries).Select(Function(C) C.Trim())
         For Each Nom In {"BERNARD", "MARTIN", "PETIT"}

@@ -13,25 +13,21 @@ Public Class WeeklyModeTests
     <Fact>
     Public Sub WeeklyMode_OpensMorfLLyAndMorfDys_WithTheSessionsStaff()
         Ui.Run(Sub()
-                   Try
-                       ExampleTests.Préparer("Semaine", True)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       Main.ModelMORFImport(0)
-                       ' Session > Open model, past its file dialog.
-                       Main.Ouvrir_Modèle_Morf(False)
-                       Assert.True(OBase.CycleHebdo)
-                       Assert.Null(OBase.FormLLy)
-                       Assert.Contains(Tous(BBase.MorfLLy), Function(C) C.Text.Contains("BERNARD"))
-                       ' Model > Distribution.
-                       Main.GetType().GetMethod("TSMI_DistributYll_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Nothing, EventArgs.Empty})
-                       Assert.Null(OBase.FormDYS)
-                       Dim Textes = Tous(BBase.MorfDYS).Select(Function(C) C.Text).ToList()
-                       For Each Nom In {"BERNARD", "MARTIN", "PETIT"}
-                           Assert.Contains(Nom, Textes)
-                       Next
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   ExampleTests.Préparer("Semaine", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   ' Session > Open model, past its file dialog.
+                   Main.Ouvrir_Modèle_Morf(False)
+                   Assert.True(OBase.CycleHebdo)
+                   Assert.Null(OBase.FormLLy)
+                   Assert.Contains(Tous(BBase.MorfLLy), Function(C) C.Text.Contains("BERNARD"))
+                   ' Model > Distribution.
+                   Main.GetType().GetMethod("TSMI_DistributYll_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Nothing, EventArgs.Empty})
+                   Assert.Null(OBase.FormDYS)
+                   Dim Textes = Tous(BBase.MorfDYS).Select(Function(C) C.Text).ToList()
+                   For Each Nom In {"BERNARD", "MARTIN", "PETIT"}
+                       Assert.Contains(Nom, Textes)
+                   Next
                End Sub)
     End Sub
 End Class

@@ -23,32 +23,28 @@ Public Class WeeklyRulesTests
     Public Sub PlacingAHeldRequiredTask_IsAcceptedSilentlyAndCounted()
         Dim Posé As Boolean, Tâche, TotalAvant, TotalAprès, Avant, Après, M As Integer
         Ui.Run(Sub()
-                   Try
-                       ExampleTests.Préparer("RegSem", True)
-                       Dim Main = CType(OBase.FormParent, Form_AIN)
-                       Main.ModelMORFImport(0)
-                       Main.Ouvrir_Modèle_Morf(False)
-                       Dim Lin = Enumerable.Range(0, OBase.LiDYllMax).First(Function(L) BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(L)).NomDgt.Trim = "BERNARD")
-                       Dim Col = BBase.EcarKren
-                       M = BBase.Klsvac.Index_LstVak("M")
-                       ' BERNARD reçoit l'aptitude M pour le cycle.
-                       Dim D = BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(Lin))
-                       D.AcqForCyc(D.Nbr_AcqCyc).NomAcq = BBase.Klsvac.LstVak(M).NomVac
-                       D.Nbr_AcqCyc += 1
-                       BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(Lin)) = D
-                       Exiger(Col, "M")
-                       With BBase.KlsYll
-                           TotalAvant = .LLcPln(OBase.ColMaxYll, Lin).ComptT
-                           Avant = Ui.Vus.Count
-                           Posé = .MAJ_LLCLL(Col, Lin, M)
-                           Tâche = .LLcPln(Col, Lin).IdTask
-                           .MAJALL_Compt()
-                           TotalAprès = .LLcPln(OBase.ColMaxYll, Lin).ComptT
-                           Après = Ui.Vus.Count
-                       End With
-                   Finally
-                       WindowsApplication.My.Settings.MainBase = True
-                   End Try
+                   ExampleTests.Préparer("RegSem", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   Main.Ouvrir_Modèle_Morf(False)
+                   Dim Lin = Enumerable.Range(0, OBase.LiDYllMax).First(Function(L) BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(L)).NomDgt.Trim = "BERNARD")
+                   Dim Col = BBase.EcarKren
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   ' BERNARD reçoit l'aptitude M pour le cycle.
+                   Dim D = BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(Lin))
+                   D.AcqForCyc(D.Nbr_AcqCyc).NomAcq = BBase.Klsvac.LstVak(M).NomVac
+                   D.Nbr_AcqCyc += 1
+                   BBase.Klsdgt.lstDgt(BBase.KlsYll.IdDgt_Lin(Lin)) = D
+                   Exiger(Col, "M")
+                   With BBase.KlsYll
+                       TotalAvant = .LLcPln(OBase.ColMaxYll, Lin).ComptT
+                       Avant = Ui.Vus.Count
+                       Posé = .MAJ_LLCLL(Col, Lin, M)
+                       Tâche = .LLcPln(Col, Lin).IdTask
+                       .MAJALL_Compt()
+                       TotalAprès = .LLcPln(OBase.ColMaxYll, Lin).ComptT
+                       Après = Ui.Vus.Count
+                   End With
                End Sub)
         Assert.True(Posé)
         Assert.Equal(M, Tâche)

@@ -58,8 +58,7 @@ Public Class WindowTests
         Assert.True(OBase.ModAll)
     End Sub
 
-    ' Runs the job over a new session of each mode; then the windows it opened are closed and the
-    ' monthly mode is set back for the other tests.
+    ' Runs the job over a new session of each mode; then the windows it opened are closed.
     Private Shared Sub DeuxModes(Nom As String, Job As Action(Of Boolean))
         Ui.Run(Sub()
                    Try
@@ -71,7 +70,6 @@ Public Class WindowTests
                        For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) {"_DAS", "_DYS", "_QAS", "_QYS", "_RAS", "_RYS"}.Any(Function(S) W.Name.EndsWith(S))).ToList()
                            F.Close()
                        Next
-                       WindowsApplication.My.Settings.MainBase = True
                    End Try
                End Sub)
     End Sub
