@@ -10,6 +10,14 @@ Public Structure Stc_Capt
 
 
     ''' <summary>
+    ''' The part of the block at Pos that the bitmap and the screen hold: X11 copies nothing
+    ''' outside the screen, where Windows copies black.
+    ''' </summary>
+    Private Shared Function BlocVisible(Pos As Point, Bloc As Size, Ima As Image) As Size
+        Return Rectangle.Intersect(Rectangle.Intersect(New Rectangle(Pos, Bloc), New Rectangle(Pos, Ima.Size)), Screen.PrimaryScreen.Bounds).Size
+    End Function
+
+    ''' <summary>
     ''' Captures the planning windows. With ForPrint, the PNG goes to RepDeCaptation and its path is
     ''' left in ImaChem; otherwise a save dialog asks for the name. Reduct hides FormANT and shows
     ''' FormALE for the shot.
@@ -54,7 +62,7 @@ Public Structure Stc_Capt
                 ' CopyFromScreen reads screen coordinates, so LaFE_Pos is measured from the
                 ' top-left of the screen, not from FormAll. The block (the three Size values added)
                 ' is cut to the bitmap and to the screen: only what the screen holds is copied.
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormALE.Size + FormAll.Size + FormATT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormALE.Size + FormAll.Size + FormATT.Size, ImaForm), CopyPixelOperation.SourceCopy)
 
                 ' FormALE is closed whether this method opened it or it was already open.
                 FormALE.Close()
@@ -70,7 +78,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(FormANT.Width + FormAll.Width + FormATT.Width + 2, FormAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormANT.Size + FormAll.Size + FormATT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormANT.Size + FormAll.Size + FormATT.Size, ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
 
             FormAll.Text = TompoTit
@@ -159,7 +167,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfALE.Width + MorfAll.Width + MorfAtt.Width + 2, MorfAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfALE.Size + MorfAll.Size + MorfAtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfALE.Size + MorfAll.Size + MorfAtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
 
                 MorfALE.Close()
                 MorfAnt.Visible = True
@@ -171,7 +179,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfAnt.Width + MorfAll.Width + MorfAtt.Width + 2,
                                      MorfAll.Height + Marge, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfAnt.Size + MorfAll.Size + MorfAtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfAnt.Size + MorfAll.Size + MorfAtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfAll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail
@@ -247,7 +255,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(FormYLE.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormYLE.Size + FormYll.Size + FormYTT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYLE.Size + FormYll.Size + FormYTT.Size, ImaForm), CopyPixelOperation.SourceCopy)
 
                 FormYLE.Close()
                 FormYNT.Visible = True
@@ -260,7 +268,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(FormYNT.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, FormYNT.Size + FormYll.Size + FormYTT.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYNT.Size + FormYll.Size + FormYTT.Size, ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             FormYll.Text = TompoTit
 
@@ -341,7 +349,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfYLE.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfYLE.Size + MorfYll.Size + MorfYtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYLE.Size + MorfYll.Size + MorfYtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
 
                 MorfYLE.Close()
                 MorfYnt.Visible = True
@@ -353,7 +361,7 @@ Public Structure Stc_Capt
                 ImaForm = New Bitmap(MorfYnt.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, Rectangle.Intersect(Rectangle.Intersect(New Rectangle(LaFE_Pos, MorfYnt.Size + MorfYll.Size + MorfYtt.Size), New Rectangle(LaFE_Pos, ImaForm.Size)), Screen.PrimaryScreen.Bounds).Size, CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYnt.Size + MorfYll.Size + MorfYtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfYll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail
