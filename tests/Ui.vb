@@ -55,6 +55,12 @@ Public NotInheritable Class Ui
                                         Not Application.OpenForms.OfType(Of Form_DIA).Any(Function(D) D.Visible))) OrElse Now > Limite
             Thread.Sleep(200)
         Loop
+        ' Mono's GDI+ can corrupt its heap when a finalizer frees a drawing object while the window thread draws
+        ' text: the garbage of the last test is collected here, while the window thread waits (see run.sh).
+        Poste.Invoke(Sub()
+                         GC.Collect()
+                         GC.WaitForPendingFinalizers()
+                     End Sub)
         Dim Erreur As Exception = Nothing
         Dim Fait = Poste.BeginInvoke(Sub()
                                          Try

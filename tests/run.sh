@@ -7,9 +7,12 @@ if [ -z "${DISPLAY:-}" ]; then
   Xvfb :99 -screen 0 1600x1200x24 >/dev/null 2>&1 &
   trap 'kill $! 2>/dev/null || true' EXIT
   export DISPLAY=:99
-  sleep 1
+  # The display is ready once its socket stands (a loaded machine can take more than a second).
+  for _ in $(seq 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
 fi
 export MONO_IOMAP=all LANG=fr_FR.UTF-8
+# A large nursery: few collections, and so few finalizers, fall while the program draws (see Ui.Run).
+export MONO_GC_PARAMS=nursery-size=1g
 # The program keeps its sessions and settings in the user's folders: the tests get a fresh home.
 Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 Log="$(mktemp)"
