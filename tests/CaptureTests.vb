@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
@@ -7,10 +6,6 @@ Imports WindowsApplication
 ''' placed in a cell of its model: the grid is copied from the 1600x1200 screen into a PNG.
 ''' </summary>
 Public Class CaptureTests
-    Private Shared Sub Cliquer(Nom As String)
-        OBase.FormParent.GetType().GetMethod(Nom, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(OBase.FormParent, {Nothing, EventArgs.Empty})
-    End Sub
-
     ' La session d'exemple du mode choisi, son planning ouvert.
     Private Shared Sub Importer(Nom As String, Hebdo As Boolean)
         ExampleTests.Préparer(Nom, Hebdo)
@@ -81,7 +76,7 @@ Public Class CaptureTests
                            Dim Nom = Item & If(Hebdo, "H", "M") & ".png", Place = Liste.Location
                            Application.DoEvents() ' la grille se peint avant que le menu soit choisi
                            Ui.Fichier = Nom
-                           Cliquer("TSMI_" & Item & "_Click")
+                           Ui.Menu("TSMI_" & Item & "_Click")
                            Assert.Equal({Nom}, Directory.GetFiles(Dossier).Select(AddressOf Path.GetFileName))
                            Assert.True(Pixels(Path.Combine(Dossier, Nom), Grille.BackColor) >= Grille.Width * Grille.Height \ 2, Nom & " sans la grille")
                            Assert.True(Liste.Visible AndAlso Liste.Location = Place, Nom)
@@ -106,10 +101,10 @@ Public Class CaptureTests
         Ui.Run(Sub()
                    For Each Hebdo In {False, True}
                        Importer("T14Print" & If(Hebdo, "H", "M"), Hebdo)
-                       Cliquer("TSMI_Print_Click")
+                       Ui.Menu("TSMI_Print_Click")
                        Montrées.Add(If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT).Visible)
                        PoserDansLeModèle(Hebdo)
-                       Cliquer("TSMI_Print_Click")
+                       Ui.Menu("TSMI_Print_Click")
                        Montrées.Add(If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT).Visible)
                    Next
                End Sub)

@@ -8,19 +8,6 @@ Imports WindowsApplication
 Public Class ModelGridTests
     Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
-    Private Shared Function Champ(Of T)(Objet As Object, Nom As String) As T
-        Dim F = Objet.GetType().GetField(Nom, Priv Or BindingFlags.Public)
-        Return CType(If(F IsNot Nothing, F.GetValue(Objet), Objet.GetType().GetProperty(Nom, Priv Or BindingFlags.Public).GetValue(Objet)), T)
-    End Function
-
-    Private Shared Sub Appel(Objet As Object, Nom As String, ParamArray Args As Object())
-        Objet.GetType().GetMethod(Nom, Priv Or BindingFlags.Public).Invoke(Objet, Args)
-    End Sub
-
-    Private Shared Sub Menu(Nom As String)
-        Appel(OBase.FormParent, Nom, Nothing, EventArgs.Empty)
-    End Sub
-
     Private Shared Function Rang(Tâche As Integer) As Integer
         Return Array.IndexOf(OBase.ClsVac.IdAptDansLstVac, Tâche)
     End Function
@@ -38,7 +25,7 @@ Public Class ModelGridTests
         If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
         For I = 0 To If(Hebdo, BBase.Klsdgt.lstDgt.Count, OBase.ClsDgt.lstDgt.Count) - 1
             If Hebdo Then Main.Ouvrir_MorfDgt(I) Else Main.Ouvrir_FormDgt(I)
-            Appel(If(Hebdo, CType(BBase.MorfDgt, Form), OBase.FormDgt), "BttnIntegrer_Click", Nothing, EventArgs.Empty)
+            Ui.Appel(If(Hebdo, CType(BBase.MorfDgt, Form), OBase.FormDgt), "BttnIntegrer_Click", Nothing, EventArgs.Empty)
         Next
         Return Main
     End Function
@@ -50,16 +37,16 @@ Public Class ModelGridTests
     ' Clic sur une cellule du modèle. Le clic gauche lance un glisser-déposer sur la cellule même, dont le dépôt en fait la
     ' cellule en cours ; le glisser de Mono attend la souris, le dépôt est donc fait ici avant le reste du clic (Voir_FormLLy).
     Private Shared Sub Cliquer(Col As Integer, Lin As Integer)
-        Dim Bttn = Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin)
+        Dim Bttn = Ui.Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin)
         Bttn.Focus()
         OBase.ColCellEC = Col : OBase.LinCellEC = Lin
-        Appel(OBase.FormYll, "BttnLLC_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
+        Ui.Appel(OBase.FormYll, "BttnLLC_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
     End Sub
 
     ' Bouton de la tâche dans la fenêtre de la cellule du modèle.
     Private Shared Sub Choisir(Nom As String)
-        Dim Apt = Champ(Of Button())(OBase.FormLLy, "BttnApt")
-        Appel(OBase.FormLLy, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = Nom))
+        Dim Apt = Ui.Champ(Of Button())(OBase.FormLLy, "BttnApt")
+        Ui.Appel(OBase.FormLLy, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = Nom))
     End Sub
 
     ''' <summary>
@@ -84,22 +71,22 @@ Public Class ModelGridTests
                    Demander(OBase.ClsYll.IdGnt_Col(Col), N)
                    Demander(OBase.ClsYll.IdGnt_Col(Col + 1), M)
                    Main.Ouvrir_FormDgt(OBase.ClsYll.IdDgt_Lin(Lin))
-                   Dim CheckV = Champ(Of CheckBox())(OBase.FormDgt, "CheckV")
+                   Dim CheckV = Ui.Champ(Of CheckBox())(OBase.FormDgt, "CheckV")
                    For Each T In {N, M}
                        CheckV(Rang(T)).Focus()
                        CheckV(Rang(T)).Checked = True
                    Next
                    Cliquer(Col, Lin)
-                   Offerts = Champ(Of Button())(OBase.FormLLy, "BttnApt").Take(Champ(Of Integer)(OBase.FormLLy, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
+                   Offerts = Ui.Champ(Of Button())(OBase.FormLLy, "BttnApt").Take(Ui.Champ(Of Integer)(OBase.FormLLy, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
                    Choisir("N")
                    Placé = OBase.ClsYll.LLcPln(Col, Lin).IdTask
-                   Texte = Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin).Text
+                   Texte = Ui.Champ(Of Button(,))(OBase.FormYll, "BttnLLC")(Col, Lin).Text
                    Cliquer(Col + 1, Lin)
                    Avant = Ui.Vus.Count
                    Ui.Non = True
                    Choisir("M")
                    Refusé = OBase.ClsYll.LLcPln(Col + 1, Lin).IdTask
-                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Ui.Menu("TSMI_EnregistrerLeCycle_Click")
                    Main.Ouvrir_Modèle_Form(False)
                    Relu = OBase.ClsYll.LLcPln(Col, Ligne("BERNARD")).IdTask
                    ReluVide = OBase.ClsYll.LLcPln(Col + 1, Ligne("BERNARD")).IdTask
@@ -137,11 +124,11 @@ Public Class ModelGridTests
                    OBase.ClsYll.LLcPln(Lundi, Ligne("BERNARD")).IdTask = N
                    OBase.ClsYll.LLcPln(Lundi, Ligne("MARTIN")).IdTask = M
                    OBase.ClsYll.LLcPln(Lundi + 1, Ligne("PETIT")).IdTask = S
-                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Ui.Menu("TSMI_EnregistrerLeCycle_Click")
                    Main.Ouvrir_Planning_Form(False, False)
                    ' Table des correspondances : chaque agent du planning sur sa ligne du modèle.
-                   Menu("TSMI_Corresp_Click")
-                   Dim Combos = Champ(Of ComboBox())(OBase.FormPar, "ComboDYll")
+                   Ui.Menu("TSMI_Corresp_Click")
+                   Dim Combos = Ui.Champ(Of ComboBox())(OBase.FormPar, "ComboDYll")
                    For A = 0 To OBase.LiDAllMax - 1
                        Dim Id = OBase.ClsAll.IdDgt_Lin(A)
                        Combos(A).SelectedIndex = 1 + Array.IndexOf(OBase.ClsYll.IdDgt_Lin, Id)
@@ -158,13 +145,13 @@ Public Class ModelGridTests
                               End Sub
                    ' Zone du lundi seul.
                    Sélectionner(LundiPlan, LundiPlan)
-                   Menu("TSMI_ZonFromModèle_Click")
+                   Ui.Menu("TSMI_ZonFromModèle_Click")
                    Lire(Zone)
-                   Menu("TSMI_PlanFromModèle_Click")
+                   Ui.Menu("TSMI_PlanFromModèle_Click")
                    Lire(Plan)
                    ' Zone de deux semaines à partir du lundi suivant : le premier jour du modèle sur ce lundi.
                    Sélectionner(LundiPlan + 7, LundiPlan + 20)
-                   Menu("TSMI_ZonFromTransMod_Click")
+                   Ui.Menu("TSMI_ZonFromTransMod_Click")
                    Lire(Transpo)
                End Sub)
         Assert.Equal(New Dictionary(Of String, String) From {{"BERNARD0", "N"}, {"MARTIN0", "M"}}, Zone)
@@ -189,13 +176,13 @@ Public Class ModelGridTests
                    Demander(OBase.ClsYll.IdGnt_Col(Col), N)
                    OBase.ClsYll.LLcPln(Col, Lin).IdTask = N
                    Ui.ATaper = "17cCopie"
-                   Menu("TSMI_FaireUneCopieCycle_Click")
+                   Ui.Menu("TSMI_FaireUneCopieCycle_Click")
                    OBase.ClsYll.LLcPln(Col, Lin).IdTask = 0
-                   Menu("TSMI_EnregistrerLeCycle_Click")
+                   Ui.Menu("TSMI_EnregistrerLeCycle_Click")
                    Vidé = OBase.ClsYll.LLcPln(Col, Lin).IdTask
                    ' La fenêtre d'import charge la copie la plus récente de sa liste.
-                   Menu("TSMI_ImporterUnModèle_Click")
-                   Listée = Champ(Of ListBox)(OBase.FormIMP, "ListBoxImport").SelectedItem.Equals("17cCopie")
+                   Ui.Menu("TSMI_ImporterUnModèle_Click")
+                   Listée = Ui.Champ(Of ListBox)(OBase.FormIMP, "ListBoxImport").SelectedItem.Equals("17cCopie")
                    Revenu = OBase.ClsYll.LLcPln(Col, Lin).IdTask
                End Sub)
         Assert.True(Listée)
@@ -205,12 +192,12 @@ Public Class ModelGridTests
 
     ' Sélection des colonnes Prem à Dern du planning : clic sur l'en-tête Prem, puis Maj+clic sur l'en-tête Dern.
     Private Shared Sub Sélectionner(Prem As Integer, Dern As Integer)
-        Dim Entêtes = Champ(Of Button())(OBase.FormAll, "BttnPrs")
+        Dim Entêtes = Ui.Champ(Of Button())(OBase.FormAll, "BttnPrs")
         Entêtes(Prem).Focus()
-        Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Prem), EventArgs.Empty)
+        Ui.Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Prem), EventArgs.Empty)
         OBase.FormAll.GetType().GetField("Shift_Ok", Priv).SetValue(OBase.FormAll, True)
         Entêtes(Dern).Focus()
-        Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Dern), EventArgs.Empty)
+        Ui.Appel(OBase.FormAll, "BttnPrs_Click", Entêtes(Dern), EventArgs.Empty)
     End Sub
     ''' <summary>
     ''' Weekly-cycle planning grid (Morf_ALL) and its cell window (Morf_LLa): with Monday's first
@@ -243,23 +230,23 @@ Public Class ModelGridTests
                    BBase.Klsdgt.Enreg_EltDgt(IdD)
                    BBase.KlsAll.ACTU_PrsPln(Col)
                    ' Clic sur la cellule (même dépôt sur elle-même que dans le modèle mensuel), puis la tâche.
-                   Dim Bttn = Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
+                   Dim Bttn = Ui.Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
                    Bttn.Focus()
                    OBase.ColCellEC = Col : OBase.LinCellEC = Lin
-                   Appel(BBase.MorfAll, "BttnLLc_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
-                   Dim Apt = Champ(Of Button())(BBase.MorfLLa, "BttnApt")
-                   Offerts = Apt.Take(Champ(Of Integer)(BBase.MorfLLa, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
-                   Appel(BBase.MorfLLa, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = "M"))
+                   Ui.Appel(BBase.MorfAll, "BttnLLc_MouseDown", Bttn, New MouseEventArgs(MouseButtons.None, 1, 0, 0, 0))
+                   Dim Apt = Ui.Champ(Of Button())(BBase.MorfLLa, "BttnApt")
+                   Offerts = Apt.Take(Ui.Champ(Of Integer)(BBase.MorfLLa, "MaxBttnApt")).Select(Function(B) B.Text).ToArray()
+                   Ui.Appel(BBase.MorfLLa, "BttnApt_Clicked", Array.FindIndex(Apt, Function(B) B.Text = "M"))
                    Placé = BBase.KlsAll.LLcPln(Col, Lin).IdTask
                    Texte = Bttn.Text
-                   Menu("TSMI_EnregistrerLePlann_Click")
+                   Ui.Menu("TSMI_EnregistrerLePlann_Click")
                    Main.Ouvrir_Planning_Morf(False, False)
                    Relu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
                    Premier = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
-                   Menu("TSMI_PeriodSuiv_Click")
+                   Ui.Menu("TSMI_PeriodSuiv_Click")
                    Suivant = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
                    Vide = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
-                   Menu("TSMI_PeriodPréc_Click")
+                   Ui.Menu("TSMI_PeriodPréc_Click")
                    Retour = BBase.KlsAll.Hrs_Pln(BBase.KlsAll.PreColOtt)
                    Revu = BBase.KlsAll.LLcPln(Col, LigneB()).IdTask
                End Sub)

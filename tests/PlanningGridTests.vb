@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
@@ -7,19 +6,9 @@ Imports WindowsApplication
 ''' editing, summaries, statistics and display.
 ''' </summary>
 Public Class PlanningGridTests
-    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-
-    Private Shared Sub Appel(Cible As Object, Nom As String, ParamArray Args() As Object)
-        Cible.GetType().GetMethod(Nom, Priv).Invoke(Cible, Args)
-    End Sub
-
     Private Shared Sub Clic(Cible As Object, Nom As String)
-        Appel(Cible, Nom, Nothing, EventArgs.Empty)
+        Ui.Appel(Cible, Nom, Nothing, EventArgs.Empty)
     End Sub
-
-    Private Shared Function Champ(Of T)(Cible As Object, Nom As String) As T
-        Return CType(Cible.GetType().GetField(Nom, Priv).GetValue(Cible), T)
-    End Function
 
     ' La session d'exemple, ses Agents premiers agents intégrés au planning par la fenêtre du personnel.
     Private Shared Sub Ouvrir(Nom As String, Agents As Integer)
@@ -131,15 +120,15 @@ Public Class PlanningGridTests
                    Dim Col = OBase.ClsBlp.PreColOtt + 1
                    Exiger(Col, 1)
                    OBase.ColCellEC = Col : OBase.LinCellEC = 0
-                   Appel(OBase.FormAll, "Voir_FormLLa")
+                   Ui.Appel(OBase.FormAll, "Voir_FormLLa")
                    Dim F = OBase.FormLLa
                    ' "Polyvalent": the cell offers every required task.
                    F.CheckPolyvac.Checked = True
                    Dim No = Array.FindIndex(F.BttnApt, Function(B) B.Text.Trim = "M")
                    Assert.True(No > 0)
-                   Appel(F, "BttnApt_Clicked", No)
+                   Ui.Appel(F, "BttnApt_Clicked", No)
                    Assert.Equal("M", Lu(Col, 0))
-                   Assert.Equal("M", Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(Col, 0).Text.Trim)
+                   Assert.Equal("M", Ui.Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(Col, 0).Text.Trim)
                    Clic(OBase.FormParent, "TSMI_EnregistrerLePlann_Click")
                    Dim Chemin = WindowsApplication.My.Settings.FicDeLastSess
                    Ui.Fichier = "H17bLLb"
@@ -238,10 +227,10 @@ Public Class PlanningGridTests
                    Exiger(Col, 1) : Exiger(Col + 1, 1)
                    Poser(Col, 0, "M", False) : Poser(Col + 1, 0, "M", 0)
                    Dim M = OBase.ClsVac.RangAptDeTask(OBase.ClsVac.Index_LstVac("M"))
-                   Dim Compte = Function() Champ(Of Label(,))(OBase.FormPar, "LblRepDeTask")(M, 0).Text
+                   Dim Compte = Function() Ui.Champ(Of Label(,))(OBase.FormPar, "LblRepDeTask")(M, 0).Text
                    Clic(OBase.FormParent, "TSMI_SynthèCyc_Click")
                    Assert.Equal("2", Compte())
-                   Assert.Equal("2", Champ(Of Label())(OBase.FormPar, "LblVacTot")(M).Text)
+                   Assert.Equal("2", Ui.Champ(Of Label())(OBase.FormPar, "LblVacTot")(M).Text)
                    OBase.PremKoall = Col : OBase.DernKoall = Col
                    Clic(OBase.FormParent, "TSMI_SynthèZon_Click")
                    Assert.Equal("1", Compte())
@@ -260,9 +249,9 @@ Public Class PlanningGridTests
                    Poser(Col, Lin, "M", False) : Poser(Col + 1, Lin, "M", 0)
                    Clic(OBase.FormParent, "TSMI_Stats_Click")
                    Dim F = OBase.FormSta
-                   Dim No = Array.FindIndex(Champ(Of Label())(F, "LblVac"), Function(L) L.Text.Trim = "M")
+                   Dim No = Array.FindIndex(Ui.Champ(Of Label())(F, "LblVac"), Function(L) L.Text.Trim = "M")
                    Dim Attendu = OBase.MnsEnString(2 * OBase.ClsVac.RefVac("M").HTGlobal)
-                   Assert.Equal(Attendu, Champ(Of Label())(F, "LblCptApt")(No).Text)
+                   Assert.Equal(Attendu, Ui.Champ(Of Label())(F, "LblCptApt")(No).Text)
                    F.Close()
                End Sub)
     End Sub
@@ -278,7 +267,7 @@ Public Class PlanningGridTests
                    Dim Taille = OBase.BttnAllLLc_Lar, Police = OBase.TailleFontAllBttnLLc
                    Ouvrir("H17bAff", 1)
                    Dim Main = OBase.FormParent
-                   Dim Cellule = Function() Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(OBase.DebColAll + 2, 0).Width
+                   Dim Cellule = Function() Ui.Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(OBase.DebColAll + 2, 0).Width
                    Dim Avant = Cellule()
                    Try
                        Clic(Main, "TSMI_TailleCellule_Click")

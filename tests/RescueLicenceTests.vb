@@ -7,35 +7,31 @@ Imports WindowsApplication
 ''' code that does not match.
 ''' </summary>
 Public Class RescueLicenceTests
-    Private Shared Sub Appel(Nom As String, ParamArray Args As Object())
-        OBase.FormParent.GetType().GetMethod(Nom, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(OBase.FormParent, Args)
-    End Sub
-
     <Fact>
     Public Sub Rescue_ListsTheSessionsBackUps_AndBringsTheChosenOneBack()
         Ui.Run(Sub()
                    For Each Hebdo In {False, True}
                        WindowsApplication.My.Settings.MainBase = Not Hebdo
                        Ui.Fichier = "H15Secours" & If(Hebdo, "H", "M")
-                       Appel("Créer_Session_Click", Nothing, EventArgs.Empty)
+                       Ui.Menu("Créer_Session_Click")
                        Dim Noms As Func(Of String())
                        If Hebdo Then
                            CType(OBase.FormParent, Form_AIN).ModelMORFImport(0)
-                           Appel("BackUpSess_MORF")
+                           Ui.Appel(OBase.FormParent, "BackUpSess_MORF")
                            Dim D As New BBase.Stk_Dgt
                            D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
                            BBase.Klsdgt.AjoutDgt(D, True)
                            Noms = Function() BBase.Klsdgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
                        Else
                            CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
-                           Appel("BackUpSess_FORM")
+                           Ui.Appel(OBase.FormParent, "BackUpSess_FORM")
                            Dim D As New Stc_Dgt
                            D.Init() : D.NomDgt = "DURAND" : D.PrenomDgt = "Eva"
                            OBase.ClsDgt.AjoutDgt(D, True)
                            Noms = Function() OBase.ClsDgt.lstDgt.Select(Function(X) X.NomDgt.Trim()).OrderBy(Function(N) N).ToArray()
                        End If
                        Assert.Contains("DURAND", Noms())
-                       Appel("TSMI_Rescue_Click", Nothing, EventArgs.Empty)
+                       Ui.Menu("TSMI_Rescue_Click")
                        ' The page lists the one back-up of this session, by its date.
                        Dim Liste = If(Hebdo, BBase.MorfPar.ComboBackUp, OBase.FormPar.ComboBackUp)
                        Assert.Equal(1, Liste.Items.Count)
@@ -70,7 +66,7 @@ Public Class RescueLicenceTests
         ' Here, in that process, the program has just started.
         Ui.Run(Sub()
                    Dim Main = CType(OBase.FormParent, Form_AIN)
-                   Appel("TSMI_Licence_Click", Nothing, EventArgs.Empty)
+                   Ui.Menu("TSMI_Licence_Click")
                    Dim Par = OBase.FormPar
                    Assert.True(Par.Visible)
                    Par.TextBox_NoLic.Text = "1234567890"
@@ -80,7 +76,7 @@ Public Class RescueLicenceTests
                    Assert.Contains(Ui.Vus.Skip(Avant), Function(V) V.Contains(LBase.Echec_Enreg_Txt))
                    Assert.False(OBase.LicenceOk)
                    Assert.False(Main.TSMI_CréerSession.Enabled)
-                   Appel("TSMI_LongDuCycle_Click", Nothing, EventArgs.Empty)
+                   Ui.Menu("TSMI_LongDuCycle_Click")
                    Assert.Equal(7, OBase.FormPar.ParEnCours)
                    Assert.True(OBase.FormPar.Visible)
                End Sub)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
@@ -7,12 +6,6 @@ Imports WindowsApplication
 ''' with the norms and skills set as their windows set them.
 ''' </summary>
 Public Class SearchTests
-    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-
-    Private Shared Sub Appel(Cible As Object, Nom As String, ParamArray Args() As Object)
-        Cible.GetType().GetMethod(Nom, Priv).Invoke(Cible, If(Args.Length = 0, Nothing, Args))
-    End Sub
-
     ' The day's norm (Prime0 is Monday's) requires one of each task given, as the services window
     ' sets it.
     Private Shared Sub Exiger(Jour As Integer, ParamArray Tâches() As String)
@@ -44,12 +37,12 @@ Public Class SearchTests
     ' The example's model, opened with the whole cycle selected.
     Private Shared Sub OuvrirModèle()
         CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
-        Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+        Ui.Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
     End Sub
 
     ' Runs the search window's button and lets the window thread run until the search has ended.
     Private Shared Sub Chercher(Fenêtre As Form, Finie As Func(Of Boolean))
-        Appel(Fenêtre, "Bttn_Che_Clicked", Nothing, EventArgs.Empty)
+        Ui.Appel(Fenêtre, "Bttn_Che_Clicked", Nothing, EventArgs.Empty)
         Dim Limite = Now.AddSeconds(30)
         Do Until Finie() OrElse Now > Limite
             Application.DoEvents()
@@ -86,9 +79,9 @@ Public Class SearchTests
                    Dim Main = CType(OBase.FormParent, Form_AIN)
                    Main.Ouvrir_Modèle_Form(False)
                    ' Modèle > Planification générale: the three staff stay planned in the model.
-                   Appel(Main, "TSMI_Planif_ModGénéral_Click", Nothing, EventArgs.Empty)
-                   Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
-                   Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+                   Ui.Menu("TSMI_Planif_ModGénéral_Click")
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
                    Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
                    Trouvées = OBase.ClsYll.NumDeSolFound
                    Jours = OBase.DernKoyll - OBase.PremKoyll + 1
@@ -110,16 +103,15 @@ Public Class SearchTests
         Dim Trouvées As Long, Lignes As Integer, Vu As List(Of String) = Nothing
         Ui.Run(Sub()
                    Préparer("H16Planning", True)
-                   Dim Main = CType(OBase.FormParent, Form_AIN)
                    ' Planning > Planification générale: each staff member's button, then OK.
-                   Appel(Main, "TSMI_ProlongePlanif_Click", Nothing, EventArgs.Empty)
-                   Dim Boutons = CType(GetType(Form_PAR).GetField("BttnAll_planif", Priv).GetValue(OBase.FormPar), Button())
+                   Ui.Menu("TSMI_ProlongePlanif_Click")
+                   Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
                    For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
-                       Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
+                       Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
                    Next
-                   Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
                    Lignes = OBase.LiDAllMax
-                   Appel(OBase.FormATT, "BttnSelecTout_Clicked")
+                   Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
                    Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
                    Trouvées = OBase.ClsAll.NumDeSolFound
                    With OBase.ClsAll
@@ -177,7 +169,7 @@ Public Class SearchTests
                        Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
                        Vus.AddRange(Ui.Vus.Skip(Avant))
                        Ouverte = OBase.FormDYS IsNot Nothing
-                       Appel(OBase.FormDYS, "BttnCalerVAD_Click", Nothing, EventArgs.Empty)
+                       Ui.Appel(OBase.FormDYS, "BttnCalerVAD_Click", Nothing, EventArgs.Empty)
                        Dim Id = OBase.ClsDgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim = "BERNARD")
                        Compte = OBase.ClsDgt.lstDgt(Id).VacApt(OBase.ClsDgt.lstDgt(Id).IdFromVacApt("M")).MaxAptParCyc
                        Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)

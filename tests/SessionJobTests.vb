@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
@@ -9,7 +8,7 @@ Public Class SessionJobTests
     ' Runs a menu handler of the main window, the next file or folder dialog answered with Nom.
     Private Shared Sub Menu(Handler As String, Optional Nom As String = Nothing)
         Ui.Fichier = Nom
-        OBase.FormParent.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(OBase.FormParent, {Nothing, EventArgs.Empty})
+        Ui.Menu(Handler)
     End Sub
 
     ' A session of its own made by Session > Create, with one staff member added as the staff window adds him.

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports WindowsApplication
 
 ''' <summary>
@@ -6,12 +5,6 @@ Imports WindowsApplication
 ''' Options > common slots of the weekly-cycle mode, which rebuilds that window.
 ''' </summary>
 Public Class TaskWindowTests
-    Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-
-    Private Shared Sub Menu(Handler As String)
-        OBase.FormParent.GetType().GetMethod(Handler, Priv).Invoke(OBase.FormParent, {Nothing, EventArgs.Empty})
-    End Sub
-
     ' Attend la fin de l'analyse de la fenêtre des normes (les boutons la refusent pendant), tape
     ' Nom dans la boîte des noms de la fenêtre puis presse son bouton Bouton (s'il y en a un).
     Private Shared Sub Saisir(Fenêtre As Form, Nom As String, Optional Bouton As String = Nothing)
@@ -50,7 +43,7 @@ Public Class TaskWindowTests
                    ExampleTests.Préparer("H13Taches" & If(Hebdo, "H", "M"), Hebdo)
                    Dim Main = CType(OBase.FormParent, Form_AIN)
                    If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
-                   Menu("TSMI_Tâches_Click")
+                   Ui.Menu("TSMI_Tâches_Click")
                    Dim Fenêtre As Form = If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
                    Saisir(Fenêtre, "H13Garde", "BttnAjoutVac")
                    Assert.Contains("H13Garde", Liste(Hebdo))
@@ -80,7 +73,7 @@ Public Class TaskWindowTests
                        Main.ModelMORFImport(0)
                        For Each Coché In {Not Avant, Avant}
                            Main.TSMI_CrenEnCom.Checked = Coché
-                           Menu("TSMI_CrenEnCom_Click")
+                           Ui.Menu("TSMI_CrenEnCom_Click")
                            Assert.Equal(Coché, WindowsApplication.My.Settings.CrenEnCom)
                            Assert.True(BBase.MorfVac.Visible)
                        Next
@@ -102,7 +95,7 @@ Public Class TaskWindowTests
                    Dim Main = CType(OBase.FormParent, Form_AIN)
                    Main.ModelMORFImport(0)
                    Main.Ouvrir_Modèle_Morf(False)
-                   Menu("TSMI_Personnel_Click")
+                   Ui.Menu("TSMI_Personnel_Click")
                    Dim Id = BBase.Klsdgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
                    BBase.MorfDgt.Montrer_Fiche(Id)
                    Assert.False(BBase.MorfDgt.CheckV(0).Checked)

@@ -76,6 +76,29 @@ Public NotInheritable Class Ui
         If Erreur IsNot Nothing Then Throw New Exception(Erreur.ToString(), Erreur)
     End Sub
 
+    Private Const Membres = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+
+    ''' <summary>Calls the method of that name on the object, private or not, with these arguments.</summary>
+    Public Shared Sub Appel(Cible As Object, Nom As String, ParamArray Args As Object())
+        Cible.GetType().GetMethod(Nom, Membres).Invoke(Cible, Args)
+    End Sub
+
+    ''' <summary>Calls a menu handler of the main window as its menu item does.</summary>
+    Public Shared Sub Menu(Handler As String)
+        Appel(OBase.FormParent, Handler, Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>The value of the object's field, or else property, of that name, private or not.</summary>
+    Public Shared Function Champ(Of T)(Cible As Object, Nom As String) As T
+        Dim F = Cible.GetType().GetField(Nom, Membres)
+        Return CType(If(F IsNot Nothing, F.GetValue(Cible), Cible.GetType().GetProperty(Nom, Membres).GetValue(Cible)), T)
+    End Function
+
+    ''' <summary>The controls within C, at every depth.</summary>
+    Public Shared Function Tous(C As Control) As IEnumerable(Of Control)
+        Return C.Controls.Cast(Of Control).SelectMany(Function(E) {E}.Concat(Tous(E)))
+    End Function
+
     Private Shared Sub Répondre(sender As Object, e As EventArgs)
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
             Dim Dia = TryCast(F, Form_DIA)

@@ -2,10 +2,6 @@ Imports System.Reflection
 Imports WindowsApplication
 
 Public Class WeeklyModeTests
-    Private Shared Function Tous(C As Control) As IEnumerable(Of Control)
-        Return C.Controls.Cast(Of Control).SelectMany(Function(E) {E}.Concat(Tous(E)))
-    End Function
-
     ''' <summary>
     ''' In the weekly-cycle mode the cell window and the distribution window are Morf_LLy and
     ''' Morf_DYS, where the monthly mode has Form_LLy and Form_DYS, and they show the session's staff.
@@ -20,11 +16,11 @@ Public Class WeeklyModeTests
                    Main.Ouvrir_Modèle_Morf(False)
                    Assert.True(OBase.CycleHebdo)
                    Assert.Null(OBase.FormLLy)
-                   Assert.Contains(Tous(BBase.MorfLLy), Function(C) C.Text.Contains("BERNARD"))
+                   Assert.Contains(Ui.Tous(BBase.MorfLLy), Function(C) C.Text.Contains("BERNARD"))
                    ' Model > Distribution.
                    Main.GetType().GetMethod("TSMI_DistributYll_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Nothing, EventArgs.Empty})
                    Assert.Null(OBase.FormDYS)
-                   Dim Textes = Tous(BBase.MorfDYS).Select(Function(C) C.Text).ToList()
+                   Dim Textes = Ui.Tous(BBase.MorfDYS).Select(Function(C) C.Text).ToList()
                    For Each Nom In {"BERNARD", "MARTIN", "PETIT"}
                        Assert.Contains(Nom, Textes)
                    Next

@@ -8,24 +8,12 @@ Imports WindowsApplication
 Public Class WindowTests
     Private Const Priv As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
-    Private Shared Sub Appel(Cible As Object, Nom As String, ParamArray Args As Object())
-        Cible.GetType().GetMethod(Nom, Priv).Invoke(Cible, Args)
-    End Sub
-
-    Private Shared Sub Menu(Handler As String)
-        Appel(OBase.FormParent, Handler, Nothing, EventArgs.Empty)
-    End Sub
-
     Private Shared Function Selon(Hebdo As Boolean, Mensuelle As Form, Hebdomadaire As Form) As Form
         Return If(Hebdo, Hebdomadaire, Mensuelle)
     End Function
 
-    Private Shared Function Tous(C As Control) As IEnumerable(Of Control)
-        Return C.Controls.Cast(Of Control).SelectMany(Function(E) {E}.Concat(Tous(E)))
-    End Function
-
     Private Shared Function Textes(F As Form) As HashSet(Of String)
-        Return Tous(F).Select(Function(C) C.Text.Trim()).ToHashSet()
+        Return Ui.Tous(F).Select(Function(C) C.Text.Trim()).ToHashSet()
     End Function
 
     ' A click of the mouse on a control, as the window's MouseClick or MouseDown handlers get it.
@@ -45,15 +33,15 @@ Public Class WindowTests
     Private Shared Sub Session(Nom As String, Hebdo As Boolean)
         WindowsApplication.My.Settings.MainBase = Not Hebdo
         Ui.Fichier = Nom
-        Menu("Créer_Session_Click")
+        Ui.Menu("Créer_Session_Click")
         Assert.Equal(Hebdo, OBase.CycleHebdo)
         ' Create shows the mission window in both modes.
         Assert.True(Selon(Hebdo, OBase.FormGnt, BBase.MorfGnt).Visible)
         Dim Main = CType(OBase.FormParent, Form_AIN)
         If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
         Dim Fiche = Selon(Hebdo, OBase.FormDgt, BBase.MorfDgt)
-        Appel(Fiche, "Montrer_Fiche", 0)
-        Appel(Fiche, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
+        Ui.Appel(Fiche, "Montrer_Fiche", 0)
+        Ui.Appel(Fiche, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
         Assert.Equal(1, OBase.LiDAllMax)
         Assert.True(OBase.ModAll)
     End Sub
@@ -90,8 +78,8 @@ Public Class WindowTests
     <Fact>
     Public Sub Distribution_FromThePlanningView_ShowsBothWindowsWithTheStaff()
         DeuxModes("W12Distrib", Sub(Hebdo)
-                                    Menu("TSMI_DistributAll_Click")
-                                    Menu("TSMI_DistributYll_Click")
+                                    Ui.Menu("TSMI_DistributAll_Click")
+                                    Ui.Menu("TSMI_DistributYll_Click")
                                     Vus(Selon(Hebdo, OBase.FormDAS, BBase.MorfDAS), Selon(Hebdo, OBase.FormDYS, BBase.MorfDYS))
                                 End Sub)
     End Sub
@@ -100,8 +88,8 @@ Public Class WindowTests
     <Fact>
     Public Sub Quotas_ShowBothWindowsWithTheTasks()
         DeuxModes("W12Quotas", Sub(Hebdo)
-                                   Menu("TSMI_Quotas_Click")
-                                   Menu("TSMI_Quotys_Click")
+                                   Ui.Menu("TSMI_Quotas_Click")
+                                   Ui.Menu("TSMI_Quotys_Click")
                                    For Each F In {Selon(Hebdo, OBase.FormQAS, BBase.MorfQAS), Selon(Hebdo, OBase.FormQYS, BBase.MorfQYS)}
                                        Assert.True(F.Visible, F.Name)
                                        Assert.Subset(Textes(F), {"M", "N", "S"}.ToHashSet())
@@ -127,8 +115,8 @@ Public Class WindowTests
     <Fact>
     Public Sub Competences_AClickChangesTheStoredCompetence()
         DeuxModes("W12Compet", Sub(Hebdo)
-                                   Menu("TSMI_Competas_Click")
-                                   Menu("TSMI_CompetYll_Click")
+                                   Ui.Menu("TSMI_Competas_Click")
+                                   Ui.Menu("TSMI_CompetYll_Click")
                                    Dim Planning = Selon(Hebdo, OBase.FormRAS, BBase.MorfRAS)
                                    Dim Modèle = Selon(Hebdo, OBase.FormRYS, BBase.MorfRYS)
                                    Vus(Planning, Modèle)
@@ -144,7 +132,7 @@ Public Class WindowTests
     End Sub
 
     Private Shared Function Cellule(Grille As Form, Col As Integer) As Button
-        Return CType(Grille.GetType().GetField("BttnLLC", Priv).GetValue(Grille), Button(,))(Col, 0)
+        Return Ui.Champ(Of Button(,))(Grille, "BttnLLC")(Col, 0)
     End Function
 
     ' A click on the grid's cell (Col, 0) as the grid's MouseDown handler gets it: the clicked cell
@@ -175,22 +163,22 @@ Public Class WindowTests
                                     Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "M"))
                                     Assert.Equal("M", Cellule(Grille, Col).Text.Trim())
 
-                                    Menu("TSMI_CycleEnCours_Click")
+                                    Ui.Menu("TSMI_CycleEnCours_Click")
                                     Col = OBase.ColCellEC
                                     Grille = Selon(Hebdo, OBase.FormYll, BBase.MorfYll)
                                     If Not Hebdo Then
-                                        Menu("TSMI_Prestations_Click")
+                                        Ui.Menu("TSMI_Prestations_Click")
                                         OBase.FormGnt.Montrer_Fiche(OBase.ClsYll.IdGnt_Col(Col))
-                                        Dim Requis As Array = GetType(Form_GNT).GetField("GntId", Priv).GetValue(OBase.FormGnt).VacPrs
+                                        Dim Requis As Array = Ui.Champ(Of Object)(OBase.FormGnt, "GntId").VacPrs
                                         OBase.FormGnt.UpDoV(Enumerable.Range(0, Requis.Length).First(Function(I) Requis.GetValue(I).NomPrs.Trim() = "M")).Value = 1
-                                        Menu("TSMI_CompetYll_Click")
+                                        Ui.Menu("TSMI_CompetYll_Click")
                                         Compétence(OBase.FormRYS)
                                     End If
                                     Cliquer(Grille, Col)
                                     Fenêtre = Selon(Hebdo, OBase.FormLLy, BBase.MorfLLy)
                                     Assert.True(Fenêtre.Visible)
                                     If Not Hebdo Then
-                                        Dim Choix = Tous(Fenêtre).OfType(Of Button).Single(Function(B) B.Name.StartsWith("Bttn_") AndAlso B.Visible AndAlso B.Text.Trim() = "M")
+                                        Dim Choix = Ui.Tous(Fenêtre).OfType(Of Button).Single(Function(B) B.Name.StartsWith("Bttn_") AndAlso B.Visible AndAlso B.Text.Trim() = "M")
                                         Choix.Focus()
                                         Choix.PerformClick()
                                         Assert.Equal("M", Cellule(Grille, Col).Text.Trim())
