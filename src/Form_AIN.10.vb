@@ -43,7 +43,7 @@ Partial Public Class Form_AIN
     ''' </summary>
     Private Sub prntDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrinDoc.PrintPage
         If My.Computer.FileSystem.FileExists(ImaChem) Then
-            PBoxForm.Image = Image.FromFile(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            PBoxForm.Image = Image.FromFile(Stc_Capt.CheminGdi(ImaChem))
             PBoxForm.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
             PBoxForm.Size = New Size(290, 200)
             PBoxForm.SizeMode = PictureBoxSizeMode.StretchImage

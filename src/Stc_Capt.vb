@@ -18,6 +18,14 @@ Public Structure Stc_Capt
     End Function
 
     ''' <summary>
+    ''' The path with the system's separator in place of "\": GDI+ (Image.Save, Image.FromFile)
+    ''' under Mono does not map "\" as the file functions do.
+    ''' </summary>
+    Friend Shared Function CheminGdi(Chemin As String) As String
+        Return Chemin.Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
+
+    ''' <summary>
     ''' Captures the planning windows. With ForPrint, the PNG goes to RepDeCaptation and its path is
     ''' left in ImaChem; otherwise a save dialog asks for the name. Reduct hides FormANT and shows
     ''' FormALE for the shot.
@@ -94,7 +102,7 @@ Public Structure Stc_Capt
                 ' to the path.
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(ImaChem), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
 
@@ -126,7 +134,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(FileName & ".png"), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
@@ -190,7 +198,7 @@ Public Structure Stc_Capt
                 ImaChem = RepDeCaptation & "\Tmp_" & DateCapt.ToString("MMddHHmmss") & ".png" ' stv dans répertoire des images de travail
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(ImaChem), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
             Else ' Pour une copie d'ecran on demande où et sous quel nom-----------------------
@@ -213,7 +221,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(FileName & ".png"), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
@@ -278,7 +286,7 @@ Public Structure Stc_Capt
                 ImaChem = RepDeCaptation & "\Tmp_" & DateCapt.ToString("MMddHHmmss") & ".png" ' stv dans répertoire des images de travail
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(ImaChem), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
             Else ' Pour une copie d'ecran on demande où et sous quel nom-----------------------
@@ -300,7 +308,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(FileName & ".png"), System.Drawing.Imaging.ImageFormat.Png)
                         ' Enforce image archivage 
                         ClsYll.CapturDirectory = My.Computer.FileSystem.GetParentPath(FileName)
                     Else
@@ -371,7 +379,7 @@ Public Structure Stc_Capt
 
                 If My.Computer.FileSystem.DirectoryExists(RepDeCaptation) Then
                     If Not My.Computer.FileSystem.FileExists(ImaChem) Then
-                        ImaForm.Save(ImaChem.Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(ImaChem), System.Drawing.Imaging.ImageFormat.Png)
                     End If
                 End If
 
@@ -395,7 +403,7 @@ Public Structure Stc_Capt
                                 FileName = FileName.Substring(0, FileName.Length - 4)
                             End If
                         End If
-                        ImaForm.Save((FileName & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Png)
+                        ImaForm.Save(CheminGdi(FileName & ".png"), System.Drawing.Imaging.ImageFormat.Png)
                     Else
                         MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)
                     End If
