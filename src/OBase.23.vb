@@ -260,7 +260,7 @@ Partial Module OBase
                 Next
             Next
             If FiVacHasChanged Then
-                For LZ As Integer = 0 To LiDAllMax - 1
+                For LZ As Integer = 0 To LidZonMax - 1
                     For C As Integer = 0 To ColMaxZon
                         LLcZon(C, LZ).IdTask = ClsVac.Index_LstVac(DpaVac(C, LZ).Trim(CharEsp))
                     Next
@@ -289,7 +289,7 @@ Partial Module OBase
                                     If Dep > -1 And LLcZon(C, LZ).Planif Then 'Prendre seulemnt si le traitement planif
                                         'On Initialise CeTte nouvelle donnée uniquement à la Place de Vac congés ou Vide
                                         ' et Single On initialise Ponctuellement les données
-                                        If (ZonExt(C, LZ).IdTask = ClsVac.Id_TouVa And PlnExt(C, LZ).ComptAnn = 0) _
+                                        If (ZonExt(C, LZ).IdTask = ClsVac.Id_TouVa And ZonExt(C, LZ).ComptAnn = 0) _
                                                 Or (ZonExt(C, LZ).DDispo = False) Then
                                             ZonExt(C, LZ).Init_FromCllExt(Blp.ZonBlc(ZindexOtt(C)).TabCll(ZindexJour(C), Dep))
                                         End If

@@ -35,6 +35,11 @@ Public Class SessionJobTests
         Return New Cls_BLC(OBase.ClsBlp.Nom_FiBlc, True).TabBlc(1).TabCll(5, 0).NomVac.Trim()
     End Function
 
+    ' A cell of MERCIER's planning line (the first) holding the task CP as an external cell.
+    Private Shared Function Lié() As Boolean
+        Return Enumerable.Range(0, OBase.ColMaxAll + 1).Any(Function(C) OBase.ClsAll.LLcPln(C, 0).Externe AndAlso OBase.ClsAll.LLcPln(C, 0).IdTask = OBase.ClsVac.Index_LstVac("CP"))
+    End Function
+
     ''' <summary>
     ''' Session > Clone planned, linked and unplanned: each clone is put in use under its name with
     ''' the session's staff; the planned and linked clones hold its cells, the linked clone's staff
@@ -44,23 +49,29 @@ Public Class SessionJobTests
     Public Sub Clone_HoldsTheStaff_AndWhenPlannedTheCells()
         Ui.Run(Sub()
                    Session("h17aSource", "MERCIER")
+                   ' MERCIER given planning lines by the staff window's Integrate button, so that the linked
+                   ' clone's planning loads his linked cells.
+                   CType(OBase.FormParent, Form_AIN).Ouvrir_FormDgt(OBase.ClsDgt.Index_LstDgt("MERCIER", "Léa"))
+                   Ui.Appel(OBase.FormDgt, "BttnIntegrer_Click", Nothing, EventArgs.Empty)
                    ' A planning cell of the session's first block.
                    With OBase.ClsBlp
-                       .TabBlc(1).TabCll(5, 0).NomVac = "SOIR"
+                       .TabBlc(1).TabCll(5, 0).NomVac = "CP"
                        .Enreg_Bloc(1)
                    End With
                    Menu("TMSI_ClonagePlanifiés_Click", "h17aPlanifie")
                    Assert.Equal("h17aPlanifie", OBase.NomSessEnCours)
                    Assert.True(Présent("MERCIER"))
-                   Assert.Equal("SOIR", Cellule())
+                   Assert.Equal("CP", Cellule())
                    Menu("TMSI_ClonageLiés_Click", "h17aLie")
                    Assert.Equal("h17aLie", OBase.NomSessEnCours)
-                   Assert.Equal("SOIR", Cellule())
+                   Assert.Equal("CP", Cellule())
+                   ' The linked session's cell is shown on MERCIER's planning line as an external cell.
+                   Assert.True(Lié())
                    Assert.Contains(Liens(), Function(A) A.Active AndAlso A.NomAff.Trim() = "h17aPlanifie")
                    Menu("TMSI_ClonageNonPlanifiés_Click", "h17aNonPlanifie")
                    Assert.Equal("h17aNonPlanifie", OBase.NomSessEnCours)
                    Assert.True(Présent("MERCIER"))
-                   Assert.NotEqual("SOIR", Cellule())
+                   Assert.NotEqual("CP", Cellule())
                    Assert.DoesNotContain(Liens(), Function(A) A.Active)
                End Sub)
     End Sub
