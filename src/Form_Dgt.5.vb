@@ -362,10 +362,11 @@ Partial Public Class Form_Dgt
                 ClsDgt.lstDgt(ClsDgt.Id_Dgt) = DgtId
                 ClsDgt.Enreg_EltDgt(ClsDgt.Id_Dgt)
                 DgtId = ClsDgt.lstDgt(ClsDgt.Id_Dgt)
+                ' A staff member with no line in the current view's grid (line -1) has no line to check or redraw.
 
                 If ModAll Then
-                    ClsAll.ContrôlLin(ClsAll.Lin_DgtAll(DgtId), True)
-                    If FormAll IsNot Nothing Then FormAll.ColorLin_BttnLLc(ClsAll.Lin_DgtAll(DgtId))
+                    If ClsAll.Lin_DgtAll(DgtId) > -1 Then ClsAll.ContrôlLin(ClsAll.Lin_DgtAll(DgtId), True)
+                    If FormAll IsNot Nothing And ClsAll.Lin_DgtAll(DgtId) > -1 Then FormAll.ColorLin_BttnLLc(ClsAll.Lin_DgtAll(DgtId))
                     If FormLLa IsNot Nothing Then FormLLa.Rafraichir()
 
                     ' When PECVacRep_Changed is set, the whole view is reopened; otherwise only
@@ -374,7 +375,7 @@ Partial Public Class Form_Dgt
                     If FormDAS IsNot Nothing And DASExtens Then
                         If FormDAS.PECVacRep_Changed Then
                             Form_AIN.Ouvrir_DAS()
-                        Else
+                        ElseIf ClsAll.Lin_DgtAll(DgtId) > -1 Then
                             FormDAS.RafraichirLin_ForCheckV(ClsAll.Lin_DgtAll(DgtId))
                         End If
                     End If
@@ -385,19 +386,19 @@ Partial Public Class Form_Dgt
                         End If
                     End If
 
-                    If FormRAS IsNot Nothing And RASExtens Then
+                    If FormRAS IsNot Nothing And RASExtens And ClsAll.Lin_DgtAll(DgtId) > -1 Then
                         FormRAS.Colorer_BttnMAD(ClsAll.Lin_DgtAll(DgtId), No)
                     End If
 
                 Else
-                    ClsYll.ContrôlLin(ClsYll.Lin_DgtYll(DgtId), True)
-                    If FormYll IsNot Nothing Then FormYll.ColorLin_BttnLLc(ClsYll.Lin_DgtYll(DgtId))
+                    If ClsYll.Lin_DgtYll(DgtId) > -1 Then ClsYll.ContrôlLin(ClsYll.Lin_DgtYll(DgtId), True)
+                    If FormYll IsNot Nothing And ClsYll.Lin_DgtYll(DgtId) > -1 Then FormYll.ColorLin_BttnLLc(ClsYll.Lin_DgtYll(DgtId))
                     If FormLLy IsNot Nothing Then FormLLy.Rafraichir()
 
                     If FormDYS IsNot Nothing And DYSExtens Then
                         If FormDYS.PECVacRep_Changed Then
                             Form_AIN.Ouvrir_DYS()
-                        Else
+                        ElseIf ClsYll.Lin_DgtYll(DgtId) > -1 Then
                             FormDYS.RafraichirLin_ForCheckV(ClsYll.Lin_DgtYll(DgtId))
                         End If
                     End If
@@ -408,7 +409,7 @@ Partial Public Class Form_Dgt
                         End If
                     End If
 
-                    If FormRYS IsNot Nothing And RYSExtens Then
+                    If FormRYS IsNot Nothing And RYSExtens And ClsYll.Lin_DgtYll(DgtId) > -1 Then
                         FormRYS.Colorer_BttnMAD(ClsYll.Lin_DgtYll(DgtId), No)
                     End If
                 End If

@@ -190,6 +190,41 @@ Public Class ModelGridTests
         Assert.Equal(N, Revenu)
     End Sub
 
+    ''' <summary>
+    ''' Staff window: a competence ticked, in the planning view then in the model view, for a staff
+    ''' member added by the window, with no line on the planning nor on the model, is stored.
+    ''' </summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub StaffWindow_CompetenceTicked_ForStaffWithNoLine_IsStored(Hebdo As Boolean)
+        Dim Stockés As New List(Of Boolean)
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("20Coche" & Hebdo.ToString, Hebdo)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
+                   Dim Fiche = Function() If(Hebdo, CType(BBase.MorfDgt, Form), OBase.FormDgt)
+                   Ui.Champ(Of ComboBox)(Fiche(), "ComboNomDgt").Text = "DURAND" : Ui.Champ(Of TextBox)(Fiche(), "TxtPrenomDgt").Text = "Léa"
+                   Ui.Appel(Fiche(), "BttnAjoutDgt_Click", Nothing, EventArgs.Empty)
+                   Dim Id = If(Hebdo, BBase.Klsdgt.Id_Dgt, OBase.ClsDgt.Id_Dgt)
+                   For Each Modèle In {False, True}
+                       If Modèle Then If Hebdo Then Main.Ouvrir_Modèle_Morf(False) Else Main.Ouvrir_Modèle_Form(False)
+                       If Hebdo Then Main.Ouvrir_MorfDgt(Id) Else Main.Ouvrir_FormDgt(Id)
+                       Assert.Equal(Not Modèle, OBase.ModAll)
+                       Dim Case0 = Ui.Champ(Of CheckBox())(Fiche(), "CheckV")(0)
+                       Case0.Focus()
+                       Case0.Checked = True
+                       ' Read back from the session's staff file.
+                       If Hebdo Then
+                           With New BBase.Kls_dgt(OBase.NomSessEnCours).lstDgt(Id).VakApt(0) : Stockés.Add(If(Modèle, .AcqPourCyc, .AcqPourPln)) : End With
+                       Else
+                           With New OBase.Cls_Dgt(OBase.NomSessEnCours).lstDgt(Id).VacApt(0) : Stockés.Add(If(Modèle, .AcqPourCyc, .AcqPourPln)) : End With
+                       End If
+                   Next
+               End Sub)
+        Assert.Equal({True, True}, Stockés)
+    End Sub
+
     ' Sélection des colonnes Prem à Dern du planning : clic sur l'en-tête Prem, puis Maj+clic sur l'en-tête Dern.
     Private Shared Sub Sélectionner(Prem As Integer, Dern As Integer)
         Dim Entêtes = Ui.Champ(Of Button())(OBase.FormAll, "BttnPrs")
