@@ -516,6 +516,8 @@ Partial Public Class Form_PAR
             .TextAlign = ContentAlignment.MiddleLeft
             .Text = ClsDgt.lstDgt(ClsAll.IdDgt_Lin(Lin)).PrenomDgt & "  " & ClsDgt.lstDgt(ClsAll.IdDgt_Lin(Lin)).NomDgt
             .Font = New Font("Book Antiqua", 12, FontStyle.Regular)
+            ' The 12 pt name needs more than LblLLC_Hau: a label too low for its line shows nothing under Mono.
+            .Height = .PreferredSize.Height
             .Visible = True
         End With
         Me.Controls.Add(LblDgtAll(Lin))

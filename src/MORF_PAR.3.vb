@@ -479,6 +479,8 @@ Partial Public Class Morf_PAR
             .TextAlign = System.Drawing.ContentAlignment.MiddleLeft
             .Text = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)).PrenomDgt & "  " & Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)).NomDgt
             .Font = New System.Drawing.Font("Book Antiqua", 12.0!, System.Drawing.FontStyle.Regular)
+            ' The 12 pt name needs more than LblLLC_Hau: a label too low for its line shows nothing under Mono.
+            .Height = .PreferredSize.Height
             .Visible = True
         End With
 

@@ -19,7 +19,7 @@ Public Class ModelGridTests
     End Sub
 
     ' Prépare une session de l'exemple, du mode choisi, dont le planning tient les trois agents (bouton Intégrer de la fenêtre des agents).
-    Private Shared Function Session(Nom As String, Hebdo As Boolean) As Form_AIN
+    Friend Shared Function Session(Nom As String, Hebdo As Boolean) As Form_AIN
         ExampleTests.Préparer(Nom, Hebdo)
         Dim Main = CType(OBase.FormParent, Form_AIN)
         If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
