@@ -120,7 +120,7 @@ Partial Class Form_ALL
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.AutoScroll = True
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
         Me.ClientSize = New System.Drawing.Size(442, 284)
         Me.ContextMenuStrip = Me.ContextMS_ALL

@@ -2155,6 +2155,9 @@ Public Class Form_ALL
         ' parent between the left and right windows.
         Me.MaximumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormALL)
         Me.MinimumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormALL)
+        ' Windows shrinks the wider form to MaximumSize, Mono does not; AutoSize is off, Mono's
+        ' would grow the form past MaximumSize to fit all its columns.
+        Me.Size = Me.MaximumSize
         Me.Location = New Point(LarFormANT, 0)
     End Sub
 

@@ -2110,6 +2110,7 @@ Partial Public Class Form_YLL
         ' and both side windows. Example: 1600 - 20 - 200 - 150 = 1230.
         Me.MaximumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormYLL)
         Me.MinimumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormYLL)
+        Me.Size = Me.MaximumSize ' Windows shrinks the wider form to MaximumSize, Mono does not
         Me.Location = New Point(LarFormANT, 0)
     End Sub
 

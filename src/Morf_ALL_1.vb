@@ -2018,6 +2018,9 @@ Partial Public Class Morf_ALL
     Public Sub Ajustage()
         Me.MaximumSize = New Size(OBase.FormParent.Size.Width - 20 - OBase.LarFormANT - OBase.LarFormATT, OBase.HauFormALL)
         Me.MinimumSize = New Size(OBase.FormParent.Size.Width - 20 - OBase.LarFormANT - OBase.LarFormATT, OBase.HauFormALL)
+        ' Windows shrinks the wider form to MaximumSize, Mono does not; AutoSize is off, Mono's
+        ' would grow the form past MaximumSize to fit all its columns.
+        Me.Size = Me.MaximumSize
         Me.Location = New Point(OBase.LarFormANT, 0)
     End Sub
     Public Sub Rafraichir_Titre()

@@ -2098,6 +2098,7 @@ Public Class Morf_YLL
         ' and 20 px, so it cannot be resized.
         MaximumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormYLL)
         MinimumSize = New Size(FormParent.Size.Width - 20 - LarFormANT - LarFormATT, HauFormYLL)
+        Size = MaximumSize ' Windows shrinks the wider form to MaximumSize, Mono does not
         Location = New Point(LarFormANT, 0)
     End Sub
 

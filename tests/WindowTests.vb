@@ -49,12 +49,16 @@ Public Class WindowTests
     ' Runs the job over a new session of each mode; then the windows it opened are closed.
     Private Shared Sub DeuxModes(Nom As String, Job As Action(Of Boolean))
         Ui.Run(Sub()
+                   ' The main window fills the screen, as a window manager maximises it (Xvfb has none).
+                   Dim Place = OBase.FormParent.Bounds
+                   OBase.FormParent.Bounds = Screen.PrimaryScreen.WorkingArea
                    Try
                        For Each Hebdo In {False, True}
                            Session(Nom & Hebdo.ToString(), Hebdo)
                            Job(Hebdo)
                        Next
                    Finally
+                       OBase.FormParent.Bounds = Place
                        For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) {"_DAS", "_DYS", "_QAS", "_QYS", "_RAS", "_RYS"}.Any(Function(S) W.Name.EndsWith(S))).ToList()
                            F.Close()
                        Next
@@ -142,6 +146,12 @@ Public Class WindowTests
         Souris(Cellule(Grille, Col), "OnMouseDown", MouseButtons.Right)
     End Sub
 
+    ' The window lies within the screen, where the user sees it.
+    Private Shared Sub ÀLÉcran(Fenêtre As Form)
+        Dim Place = Fenêtre.Parent.RectangleToScreen(Fenêtre.Bounds)
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(Place), Fenêtre.Name & " " & Place.ToString())
+    End Sub
+
     ''' <summary>
     ''' A first click on a planning cell shows the planning's cell window, where the cell is made
     ''' unavailable and a task chosen in its list lands in the cell. A first click on a model cell
@@ -158,6 +168,7 @@ Public Class WindowTests
                                     Cliquer(Grille, Col)
                                     Dim Fenêtre = Selon(Hebdo, OBase.FormLLa, BBase.MorfLLa)
                                     Assert.True(Fenêtre.Visible)
+                                    ÀLÉcran(Fenêtre)
                                     CType(Fenêtre.Controls.Find("CheckDDispo", True).Single(), CheckBox).Checked = False
                                     Dim Liste = CType(Fenêtre.Controls.Find("ComboVac", True).Single(), ComboBox)
                                     Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "M"))
@@ -177,6 +188,7 @@ Public Class WindowTests
                                     Cliquer(Grille, Col)
                                     Fenêtre = Selon(Hebdo, OBase.FormLLy, BBase.MorfLLy)
                                     Assert.True(Fenêtre.Visible)
+                                    ÀLÉcran(Fenêtre)
                                     If Not Hebdo Then
                                         Dim Choix = Ui.Tous(Fenêtre).OfType(Of Button).Single(Function(B) B.Name.StartsWith("Bttn_") AndAlso B.Visible AndAlso B.Text.Trim() = "M")
                                         Choix.Focus()
