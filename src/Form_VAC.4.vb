@@ -45,7 +45,7 @@ Partial Public Class Form_VAC
             End While 'Rech la font max
             TailleFontYllBttnLLc -= 1 : .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             ' A single letter gives the one-line button height used by InitHauForm.
-            .Text = "A" : BttnYllLLc_Hau = .Size.Height : InitHauForm()
+            .Text = "A" : BttnYllLLc_Hau = .PreferredSize.Height : InitHauForm()
         End With
     End Sub
 

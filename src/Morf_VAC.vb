@@ -255,6 +255,9 @@ Public Class Morf_VAC
         ' task names.
         BttnMaVac.Visible = False
         BttnMaVac.AutoSize = True
+        ' The model's cell size is fitted to the session's tasks here, so that the model's
+        ' distribution and competences opened before the model view find BttnYllLLc_Hau.
+        IniTailleFont_BttnYllLLc()
         RecalFormVac = False
         Verrouilled = False
         ' Tooltips are built only when the setting is on; otherwise BullAide stays Nothing.
@@ -1273,8 +1276,8 @@ Public Class Morf_VAC
             For mc_1_0 = 1 To Klsvac.LstVak.Count - 1
                 If Klsvac.LstVak(mc_1_0).EstActivée Then
                     .Text = Klsvac.LstVak(mc_1_0).NomVac
-                    If .Size.Width > Lc_1_2 Then
-                        Lc_1_2 = .Size.Width
+                    If .PreferredSize.Width > Lc_1_2 Then
+                        Lc_1_2 = .PreferredSize.Width
                         Lc_1_0 = mc_1_0
                     End If
                 End If
