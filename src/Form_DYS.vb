@@ -151,8 +151,6 @@ Public Class Form_DYS
 
 
     Public Sub InitDim()
-        ' Before the model view is shown, the tasks window gives the model's cell height.
-        If OBase.BttnYllLLc_Hau = 0 Then Form_AIN.Ouvrir_FormVac(1)
         BttnNom_Hau = OBase.BttnYllLLc_Hau * CoeffDistAff 'Hauteur bouton nom
         BttnNom_Lar = OBase.BttnNom_LarDef * CoeffDistAff 'Largeur bouton nom
         BttnPre_Lar = OBase.BttnPre_LarDef * CoeffDistAff 'Largeur bouton prénom

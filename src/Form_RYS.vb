@@ -81,8 +81,6 @@ Public Class Form_RYS
     ''' wide with a 122 step, cells are 60 wide, and cells sit 30 from their title's left edge.
     ''' </summary>
     Public Sub InitDim()
-        ' Before the model view is shown, the tasks window gives the model's cell height.
-        If OBase.BttnYllLLc_Hau = 0 Then Form_AIN.Ouvrir_FormVac(1)
         BttnNom_Hau = OBase.BttnYllLLc_Hau * OBase.CoeffDistAff
         BttnNom_Lar = OBase.BttnNom_LarDef * OBase.CoeffDistAff
         BttnPre_Lar = OBase.BttnPre_LarDef * OBase.CoeffDistAff

@@ -115,9 +115,6 @@ Partial Class Form_VAC
         AutoSizeMode = AutoSizeMode.GrowAndShrink
         BttnMaVac.Visible = False
         BttnMaVac.AutoSize = True
-        ' The model's cell size is fitted to the session's tasks here, so that the model's
-        ' distribution and competences opened before the model view find BttnYllLLc_Hau.
-        IniTailleFont_BttnYllLLc()
         RecalFormVac = False
         Verrouilled = False
         If My.Settings.InfoBulles Then BullAide_init()

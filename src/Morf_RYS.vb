@@ -48,8 +48,6 @@ Public Class Morf_RYS
         End Try
     End Sub
     Public Sub InitDim()
-        ' Before the model view is shown, the tasks window gives the model's cell height.
-        If BttnYllLLc_Hau = 0 Then Form_AIN.Ouvrir_MorfVac(1)
         BttnNom_Hau = CInt(BttnYllLLc_Hau * CoeffDistAff)
         BttnNom_Lar = CInt(BttnNom_LarDef * CoeffDistAff)
         BttnPre_Lar = CInt(BttnPre_LarDef * CoeffDistAff)

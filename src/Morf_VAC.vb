@@ -255,9 +255,6 @@ Public Class Morf_VAC
         ' task names.
         BttnMaVac.Visible = False
         BttnMaVac.AutoSize = True
-        ' The model's cell size is fitted to the session's tasks here, so that the model's
-        ' distribution and competences opened before the model view find BttnYllLLc_Hau.
-        IniTailleFont_BttnYllLLc()
         RecalFormVac = False
         Verrouilled = False
         ' Tooltips are built only when the setting is on; otherwise BullAide stays Nothing.

@@ -30,6 +30,15 @@ Public Class TaskWindowTests
         Return Text.Encoding.ASCII.GetString(File.ReadAllBytes(If(Hebdo, BBase.Klsvac.Nom_FiVac, OBase.ClsVac.Nom_FiVac)))
     End Function
 
+    ' La fenêtre des tâches (menu Tâches) sur la session exemple importée sous le nom Nom.
+    Private Shared Function Exemple(Nom As String, Hebdo As Boolean) As Form
+        ExampleTests.Préparer(Nom & If(Hebdo, "H", "M"), Hebdo)
+        Dim Main = CType(OBase.FormParent, Form_AIN)
+        If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
+        Ui.Menu("TSMI_Tâches_Click")
+        Return If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
+    End Function
+
     ''' <summary>
     ''' On the imported example session, a task typed in the window and added with its add button is in the task list and its
     ''' file; renamed, then removed with the window's buttons, the list and the file follow, and
@@ -40,11 +49,7 @@ Public Class TaskWindowTests
     <InlineData(True)>
     Public Sub AddRenameRemove_ThroughTheTasksWindow_ReachTheListAndItsFile(Hebdo As Boolean)
         Ui.Run(Sub()
-                   ExampleTests.Préparer("H13Taches" & If(Hebdo, "H", "M"), Hebdo)
-                   Dim Main = CType(OBase.FormParent, Form_AIN)
-                   If Hebdo Then Main.ModelMORFImport(0) Else Main.ModelFORMImport(0)
-                   Ui.Menu("TSMI_Tâches_Click")
-                   Dim Fenêtre As Form = If(Hebdo, CType(BBase.MorfVac, Form), OBase.FormVac)
+                   Dim Fenêtre = Exemple("H13Taches", Hebdo)
                    Saisir(Fenêtre, "H13Garde", "BttnAjoutVac")
                    Assert.Contains("H13Garde", Liste(Hebdo))
                    Assert.Contains("H13Garde  ", Fichier(Hebdo))
@@ -56,6 +61,30 @@ Public Class TaskWindowTests
                    Saisir(Fenêtre, "H13Veille", "BttnSupprVac")
                    Assert.DoesNotContain("H13Veille", Liste(Hebdo))
                    Assert.DoesNotContain("H13Veille", Fichier(Hebdo))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' In both modes, on the imported example session (planning view), the task N renamed in the
+    ''' tasks window to a name far longer than the others: the window fits the model's cell font
+    ''' again, so that this name fits the model cell width, and the cell height is one line at that
+    ''' font (the fitting read the stale Size of its hidden button: the weekly mode fitted the first
+    ''' name, the monthly mode kept the old height).
+    ''' </summary>
+    <Fact>
+    Public Sub LongTaskName_ThroughTheTasksWindow_RefitsTheModelCells()
+        Ui.Run(Sub()
+                   For Each Hebdo In {False, True}
+                       Dim Fenêtre = Exemple("H20Cellule", Hebdo)
+                       Saisir(Fenêtre, "N")
+                       Saisir(Fenêtre, "Veille", "BttnRenomVac")
+                       ' Measured as the window measures: a flat button that fits its text.
+                       Dim Mesure As New Button With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .FlatStyle = FlatStyle.Flat,
+                           .Text = "Veille", .Font = New Drawing.Font("century", OBase.TailleFontYllBttnLLc)}
+                       Assert.InRange(Mesure.PreferredSize.Width, 1, OBase.BttnYllLLc_Lar)
+                       Mesure.Text = "A"
+                       Assert.Equal(Mesure.PreferredSize.Height, OBase.BttnYllLLc_Hau)
+                   Next
                End Sub)
     End Sub
 
