@@ -1273,8 +1273,8 @@ Public Class Morf_VAC
             For mc_1_0 = 1 To Klsvac.LstVak.Count - 1
                 If Klsvac.LstVak(mc_1_0).EstActivée Then
                     .Text = Klsvac.LstVak(mc_1_0).NomVac
-                    If .Size.Width > Lc_1_2 Then
-                        Lc_1_2 = .Size.Width
+                    If .PreferredSize.Width > Lc_1_2 Then
+                        Lc_1_2 = .PreferredSize.Width
                         Lc_1_0 = mc_1_0
                     End If
                 End If
