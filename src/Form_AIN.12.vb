@@ -238,12 +238,14 @@ Partial Public Class Form_AIN
     ''' </summary>
     Private Sub DistributAll()
         If CycleHebdo Then
+            If KlsAll.ReMiser Then KlsAll.MisEnAll() : KlsAll.ReMiser = True
             If MorfDAS Is Nothing Then
                 Ouvrir_INIDAS()
             Else
                 MorfDAS.Focus()
             End If
         Else
+            If ClsAll.ReMiser Then ClsAll.MisEnAll() : ClsAll.ReMiser = True
             If FormDAS Is Nothing Then
                 Ouvrir_INIDAS()
             Else
