@@ -350,15 +350,16 @@ Partial Public Class Form_Dgt
             ' Read again after saving, so the checks and views below work on the stored entry.
             DgtId = ClsDgt.lstDgt(ClsDgt.Id_Dgt)
             ' A staff member with no line in the current view's grid (line -1) has no line to check or redraw.
+            Dim Lin As Integer = If(ModAll, ClsAll.Lin_DgtAll(DgtId), ClsYll.Lin_DgtYll(DgtId))
             If ModAll Then
-                If ClsAll.Lin_DgtAll(DgtId) > -1 Then ClsAll.ContrôlLin(ClsAll.Lin_DgtAll(DgtId), True)
-                If FormAll IsNot Nothing And ClsAll.Lin_DgtAll(DgtId) > -1 Then FormAll.ColorLin_BttnLLc(ClsAll.Lin_DgtAll(DgtId))
+                If Lin > -1 Then ClsAll.ContrôlLin(Lin, True)
+                If FormAll IsNot Nothing And Lin > -1 Then FormAll.ColorLin_BttnLLc(Lin)
                 If FormANT IsNot Nothing Then FormANT.Colorer_Bttn_Che()
                 If FormLLa IsNot Nothing Then FormLLa.Rafraichir()
                 If FormSta IsNot Nothing Then FormSta.Rafraichir_FromALL(0, ColMaxAll)
             Else
-                If ClsYll.Lin_DgtYll(DgtId) > -1 Then ClsYll.ContrôlLin(ClsYll.Lin_DgtYll(DgtId), True)
-                If FormYll IsNot Nothing And ClsYll.Lin_DgtYll(DgtId) > -1 Then FormYll.ColorLin_BttnLLc(ClsYll.Lin_DgtYll(DgtId))
+                If Lin > -1 Then ClsYll.ContrôlLin(Lin, True)
+                If FormYll IsNot Nothing And Lin > -1 Then FormYll.ColorLin_BttnLLc(Lin)
                 If FormYNT IsNot Nothing Then FormYNT.Colorer_Bttn_Che()
                 If FormLLy IsNot Nothing Then FormLLy.Rafraichir()
             End If
@@ -373,22 +374,22 @@ Partial Public Class Form_Dgt
                 If FormDAS IsNot Nothing And DASExtens Then
                     If FormDAS.PECVacRep_Changed Then
                         Form_AIN.Ouvrir_DAS()
-                    ElseIf ClsAll.Lin_DgtAll(DgtId) > -1 Then
-                        FormDAS.RafraichirLin_ForCheckV(ClsAll.Lin_DgtAll(DgtId))
+                    ElseIf Lin > -1 Then
+                        FormDAS.RafraichirLin_ForCheckV(Lin)
                     End If
                 End If
                 If FormQAS IsNot Nothing And QASExtens Then If FormQAS.PECVacRep_Changed Then Form_AIN.Ouvrir_QAS()
-                If FormRAS IsNot Nothing And RASExtens And ClsAll.Lin_DgtAll(DgtId) > -1 Then FormRAS.Colorer_BttnMAD(ClsAll.Lin_DgtAll(DgtId), No)
+                If FormRAS IsNot Nothing And RASExtens And Lin > -1 Then FormRAS.Colorer_BttnMAD(Lin, No)
             Else
                 If FormDYS IsNot Nothing And DYSExtens Then
                     If FormDYS.PECVacRep_Changed Then
                         Form_AIN.Ouvrir_DYS()
-                    ElseIf ClsYll.Lin_DgtYll(DgtId) > -1 Then
-                        FormDYS.RafraichirLin_ForCheckV(ClsYll.Lin_DgtYll(DgtId))
+                    ElseIf Lin > -1 Then
+                        FormDYS.RafraichirLin_ForCheckV(Lin)
                     End If
                 End If
                 If FormQYS IsNot Nothing And QYSExtens Then If FormQYS.PECVacRep_Changed Then Form_AIN.Ouvrir_QYS()
-                If FormRYS IsNot Nothing And RYSExtens And ClsYll.Lin_DgtYll(DgtId) > -1 Then FormRYS.Colorer_BttnMAD(ClsYll.Lin_DgtYll(DgtId), No)
+                If FormRYS IsNot Nothing And RYSExtens And Lin > -1 Then FormRYS.Colorer_BttnMAD(Lin, No)
             End If
 
             If FormGnt IsNot Nothing Then FormGnt.MAJ_SinceFormDgt()

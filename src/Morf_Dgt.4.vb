@@ -114,16 +114,17 @@ Partial Public Class Morf_Dgt
             Klsdgt.Enreg_EltDgt(Klsdgt.Id_Dgt)
             DgtId = Klsdgt.lstDgt(Klsdgt.Id_Dgt)
             ' A staff member with no line in the current view's grid (line -1) has no line to check or redraw.
+            Dim Lin As Integer = If(ModAll, Klsall.Lin_DgtAll(DgtId), KlsYll.Lin_DgtYll(DgtId))
             If ModAll Then
                 ' The line number is looked up again after saving, and every refresh below uses
                 ' the line of the stored record.
-                If Klsall.Lin_DgtAll(DgtId) > -1 Then Klsall.ContrôlLin(Klsall.Lin_DgtAll(DgtId), True)
-                If MorfAll IsNot Nothing And Klsall.Lin_DgtAll(DgtId) > -1 Then MorfAll.ColorLin_BttnLLc(Klsall.Lin_DgtAll(DgtId))
+                If Lin > -1 Then Klsall.ContrôlLin(Lin, True)
+                If MorfAll IsNot Nothing And Lin > -1 Then MorfAll.ColorLin_BttnLLc(Lin)
                 If MorfLLa IsNot Nothing Then MorfLLa.Rafraichir()
                 If MorfSta IsNot Nothing Then MorfSta.Rafraichir_FromALL(0, ColMaxAll)
             Else
-                If KlsYll.Lin_DgtYll(DgtId) > -1 Then KlsYll.ContrôlLin(KlsYll.Lin_DgtYll(DgtId), True)
-                If MorfYll IsNot Nothing And KlsYll.Lin_DgtYll(DgtId) > -1 Then MorfYll.ColorLin_BttnLLc(KlsYll.Lin_DgtYll(DgtId))
+                If Lin > -1 Then KlsYll.ContrôlLin(Lin, True)
+                If MorfYll IsNot Nothing And Lin > -1 Then MorfYll.ColorLin_BttnLLc(Lin)
                 If MorfLLy IsNot Nothing Then MorfLLy.Rafraichir()
             End If
             ' The aptitude view is refreshed only when the VAD option for the active mode is on.
@@ -136,15 +137,15 @@ Partial Public Class Morf_Dgt
                     ' person's line is refreshed.
                     If MorfDAS.PECVacRep_Changed Then
                         My.Forms.Form_AIN.Ouvrir_DAS()
-                    ElseIf Klsall.Lin_DgtAll(DgtId) > -1 Then
-                        MorfDAS.RafraichirLin_ForCheckV(Klsall.Lin_DgtAll(DgtId))
+                    ElseIf Lin > -1 Then
+                        MorfDAS.RafraichirLin_ForCheckV(Lin)
                     End If
                 End If
                 If MorfQAS IsNot Nothing And QASExtens Then
                     If MorfQAS.PECVacRep_Changed Then My.Forms.Form_AIN.Ouvrir_QAS()
                 End If
-                If MorfRAS IsNot Nothing And RASExtens And Klsall.Lin_DgtAll(DgtId) > -1 Then
-                    MorfRAS.Colorer_BttnMAD(Klsall.Lin_DgtAll(DgtId), No)
+                If MorfRAS IsNot Nothing And RASExtens And Lin > -1 Then
+                    MorfRAS.Colorer_BttnMAD(Lin, No)
                 End If
             Else
                 If MorfDYS IsNot Nothing And DYSExtens Then
@@ -152,15 +153,15 @@ Partial Public Class Morf_Dgt
                         ' In this mode, reopening DYS also reopens QYS, so both stay consistent.
                         My.Forms.Form_AIN.Ouvrir_DYS()
                         My.Forms.Form_AIN.Ouvrir_QYS()
-                    ElseIf KlsYll.Lin_DgtYll(DgtId) > -1 Then
-                        MorfDYS.RafraichirLin_ForCheckV(KlsYll.Lin_DgtYll(DgtId))
+                    ElseIf Lin > -1 Then
+                        MorfDYS.RafraichirLin_ForCheckV(Lin)
                     End If
                 End If
                 If MorfQYS IsNot Nothing And QYSExtens Then
                     If MorfQYS.PECVacRep_Changed Then My.Forms.Form_AIN.Ouvrir_QYS()
                 End If
-                If MorfRYS IsNot Nothing And RYSExtens And KlsYll.Lin_DgtYll(DgtId) > -1 Then
-                    MorfRYS.Colorer_BttnMAD(KlsYll.Lin_DgtYll(DgtId), No)
+                If MorfRYS IsNot Nothing And RYSExtens And Lin > -1 Then
+                    MorfRYS.Colorer_BttnMAD(Lin, No)
                 End If
             End If
             If MorfGnt IsNot Nothing Then

@@ -439,29 +439,30 @@ Partial Public Class Morf_Dgt
                 ' DgtId is re-read from the list after saving so that it matches what was stored.
                 DgtId = Klsdgt.lstDgt(Klsdgt.Id_Dgt)
                 ' A staff member with no line in the current view's grid (line -1) has no line to check or redraw.
+                Dim Lin As Integer = If(ModAll, KlsAll.Lin_DgtAll(DgtId), KlsYll.Lin_DgtYll(DgtId))
                 If ModAll
-                    If KlsAll.Lin_DgtAll(DgtId) > -1 Then KlsAll.ContrôlLin(KlsAll.Lin_DgtAll(DgtId), True)
-                    If MorfAll IsNot Nothing And KlsAll.Lin_DgtAll(DgtId) > -1 Then MorfAll.ColorLin_BttnLLc(KlsAll.Lin_DgtAll(DgtId))
+                    If Lin > -1 Then KlsAll.ContrôlLin(Lin, True)
+                    If MorfAll IsNot Nothing And Lin > -1 Then MorfAll.ColorLin_BttnLLc(Lin)
                     If MorfLLa IsNot Nothing Then MorfLLa.Rafraichir()
                     ' When the extension view reports a changed setting it is reopened in full.
                     ' Otherwise only this member's line is redrawn.
                     If MorfDAS IsNot Nothing And DASExtens Then
                         If MorfDAS.PECVacRep_Changed
                             Form_AIN.Ouvrir_DAS() : Form_AIN.Ouvrir_QAS()
-                        ElseIf KlsAll.Lin_DgtAll(DgtId) > -1 Then
-                            MorfDAS.RafraichirLin_ForCheckV(KlsAll.Lin_DgtAll(DgtId))
+                        ElseIf Lin > -1 Then
+                            MorfDAS.RafraichirLin_ForCheckV(Lin)
                         End If
                     End If
                     If MorfQAS IsNot Nothing  And QASExtens Then If MorfQAS.PECVacRep_Changed Then Form_AIN.Ouvrir_QAS()
                 Else
-                    If KlsYll.Lin_DgtYll(DgtId) > -1 Then KlsYll.ContrôlLin(KlsYll.Lin_DgtYll(DgtId), True)
-                    If MorfYll IsNot Nothing And KlsYll.Lin_DgtYll(DgtId) > -1 Then MorfYll.ColorLin_BttnLLc(KlsYll.Lin_DgtYll(DgtId))
+                    If Lin > -1 Then KlsYll.ContrôlLin(Lin, True)
+                    If MorfYll IsNot Nothing And Lin > -1 Then MorfYll.ColorLin_BttnLLc(Lin)
                     If MorfLLy IsNot Nothing Then MorfLLy.Rafraichir()
                     If MorfDYS IsNot Nothing And DYSExtens Then
                         If MorfDYS.PECVacRep_Changed
                             Form_AIN.Ouvrir_DYS() : Form_AIN.Ouvrir_QYS()
-                        ElseIf KlsYll.Lin_DgtYll(DgtId) > -1 Then
-                            MorfDYS.RafraichirLin_ForCheckV(KlsYll.Lin_DgtYll(DgtId))
+                        ElseIf Lin > -1 Then
+                            MorfDYS.RafraichirLin_ForCheckV(Lin)
                         End If
                     End If
                     If MorfQYS IsNot Nothing  And QYSExtens Then If MorfQYS.PECVacRep_Changed Then Form_AIN.Ouvrir_QYS()
