@@ -188,6 +188,7 @@ Partial Module OBase
                 End If
                 '
                 If Not My.Computer.FileSystem.FileExists(Nompp.Trim(CType(" ", Char))) Then ' si le fichier n'existe pas déjà
+                    Dim RefAppExcel As Microsoft.Office.Interop.Excel.Application = Nothing
                     Try
                         Ouvrir_ProgressBar_PourExcel()
 
@@ -196,7 +197,7 @@ Partial Module OBase
                         BarreProYll.ProBar.Maximum = ((nDerCol - nPremCol) + 1) * LiDYllMax
                         BarreProYll.ProBar.Step = 1
 
-                        Dim RefAppExcel As New Microsoft.Office.Interop.Excel.Application  'ouvre  une instance d'excel
+                        RefAppExcel = New Microsoft.Office.Interop.Excel.Application  'ouvre  une instance d'excel
                         RefAppExcel.Workbooks.Add()                          'crée un classeur
                         ' Stops Excel from asking for confirmation during SaveAs while it runs
                         ' hidden.
@@ -282,6 +283,14 @@ Partial Module OBase
                     Catch ex As Exception
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt & ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
+                        If RefAppExcel IsNot Nothing Then
+                            Try
+                                RefAppExcel.DisplayAlerts = False
+                                RefAppExcel.Quit()
+                            Catch
+                            End Try
+                            RefAppExcel = Nothing
+                        End If
                     End Try
                 Else
                     MonDial_Ok(Copie_Cancelled_Txt, Copie_Existe_Txt, "", Ico_Finger)  ' il existe déjà
