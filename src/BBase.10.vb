@@ -103,6 +103,8 @@ Partial Module BBase
                     My.Computer.FileSystem.DeleteFile(Nom_fic)
                 Next
             Catch ex As Exception
+                FileClose(No_FiDgt)
+                If NdRimport > 0 Then FileClose(NdRimport)
                 MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FicCourant,
                   "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -551,6 +553,7 @@ Partial Module BBase
                     FileClose(No_FiGntRef)
                 Next
             Catch ex As Exception
+                If No_FiGntRef > 0 Then FileClose(No_FiGntRef)
                 ' An error stops the remaining files, but the list is still reloaded below.
                 MsgBox(ex.ToString)
             End Try
