@@ -257,7 +257,7 @@ Partial Module BBase
         End Function
 
         Public Sub MAJ_ParOldGnt(NomSes As String)
-            Dim NFich As String
+            Dim NFich As String = ""
             Dim TNFich As Integer
             Dim LstFichs As New List(Of String)
             Dim NomF As String
@@ -295,6 +295,7 @@ Partial Module BBase
                     'd'ecriture directe possible dans la liste (que en consultation).
                     NFich = Fn
                     NomF = Fn
+                    If Est_NouvFormat(Fn) Then Continue For
                     ' Each file with either extension is renamed to "_old". A new file is then
                     ' written under the original name, one converted record per old record.
                     My.Computer.FileSystem.RenameFile(NFich, Path.GetFileName(NFich) & "_old")
@@ -315,9 +316,29 @@ Partial Module BBase
                     My.Computer.FileSystem.DeleteFile(NFich)
                 Next
             Catch
+                FileClose(No_FiGnt)
+                If TNFich > 0 Then FileClose(TNFich)
+                If NFich <> NomF AndAlso My.Computer.FileSystem.FileExists(NFich) Then
+                    If My.Computer.FileSystem.FileExists(NomF) Then My.Computer.FileSystem.DeleteFile(NomF)
+                    My.Computer.FileSystem.RenameFile(NFich, Path.GetFileName(NomF))
+                End If
                 MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbNewLine & vbNewLine & NomF, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Sub
+
+        Private Function Est_NouvFormat(Fichier As String) As Boolean
+            Dim MngGnt As New Stk_Gnt
+            Dim NumFi As Integer = FreeFile()
+            Try
+                FileOpen(NumFi, Fichier, OpenMode.Binary, , , Taille_StkGnt)
+                FileGet(NumFi, MngGnt, 1 + Taille_StkGnt)
+                Return MngGnt.ValidStruc()
+            Catch
+                Return False
+            Finally
+                FileClose(NumFi)
+            End Try
+        End Function
 
         Public Sub Reborn()
             If My.Computer.FileSystem.FileExists(Nom_FiGnt) Then
