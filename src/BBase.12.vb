@@ -545,6 +545,7 @@ Partial Module BBase
                 Me.TotEcarot = Lst.TotEcarot
                 Me.TotEcarQuot = Lst.TotEcarQuot
 
+                Me.NivAgregaMix = Lst.NivAgregaMix
                 For iCell = 0 To OBase.LiDAllMax - 1 Step 1
                     For jCol = 0 To OBase.ColMaxAll Step 1
                         Me.KolPln(jCol, iCell) = Lst.KolPln(jCol, iCell)
@@ -851,7 +852,6 @@ Partial Module BBase
                                     TypOfBloc.Insert(NbrOfBloc.Count, jBK)
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(jCol, iCell, jBK))
                                 End If
-                                NumDeSolRet += 1
 
                             Else
 
