@@ -288,9 +288,9 @@ Partial Module BBase
             PreNom = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
 
             NomNom = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' A name of 21 or more characters is cut to its first 19; a name of exactly 20 is kept
+            ' A name of 21 or more characters is cut to its first 20; a name of exactly 20 is kept
             ' whole.
-            If NomNom.Length > 20 Then NomNom = NomNom.Substring(0, 19)
+            If NomNom.Length > 20 Then NomNom = NomNom.Substring(0, 20)
 
             RefAppExcel.Cells(PreLinExc_PourAll + 2 * Lin, 1) = PreNom & ". " & NomNom
 
