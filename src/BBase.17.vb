@@ -70,7 +70,7 @@ Partial Module BBase
             Dim Cpt As Integer = 1, Ok As Boolean
             While Col >= Cpt
                 With LLcPln(Col - Cpt, Lin)
-                    If .IdTask = Klsvac.Id_TouVa And .DDispo And .Planif AndAlso (Col - Cpt + 1) Mod EcarKren > 0 Then    'Mais, si la case en est déjà au début d' EcarKren, il y a bien un CYCLE, mais il n'est plus possible de le voir...
+                    If .IdTask = Klsvac.Id_TouVa And Not .DDispo And .Planif AndAlso (Col - Cpt + 1) Mod EcarKren > 0 Then    'Mais, si la case en est déjà au début d' EcarKren, il y a bien un CYCLE, mais il n'est plus possible de le voir...
                         Ok = CrenOccu_PourConsec(Col - Cpt, Lin)                                                                    'mais s'il est relié à une zone occupée ayant contribué au max autorisé, on doit quand même l'inclure !!!!
                     End If 'Soit la case a été forcée, soit le test de zone occupée est OK
                     If (.IdTask <> Klsvac.Id_TouVa Or Ok) AndAlso Not .DDispo AndAlso .Planif AndAlso (Col - Cpt + 1) Mod EcarKren > 0 Then Cpt = Cpt + 1 Else Exit While
