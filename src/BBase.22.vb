@@ -445,11 +445,11 @@ Partial Module BBase
                     If tmpSecondes > 0 Then
                         If tmpSecondes > 36000 Then tmpSecondes = 36000 'MaxiLoop_de_t -----12 09 2010
                         MaxTimeForNewSol = tmpSecondes * 1000
-                        ' The mark is recorded before the restart, so the next prompt comes after
-                        ' that mark plus the new wait. Example: 50,000 ms elapsed and an answer of
-                        ' 30 gives a next prompt at 80,000 ms on the restarted chrono, unless a
-                        ' new solution moves the mark first.
-                        TimeSinceLastSol = CInt(KhronoAllQuest.ElapsedMilliseconds)
+                        ' The mark is reset with the restart, so the next prompt comes after
+                        ' the new wait. Example: an answer of 30 gives a next prompt at
+                        ' 30,000 ms on the restarted chrono, unless a new solution moves the
+                        ' mark first.
+                        TimeSinceLastSol = 0
                         KhronoAllQuest.Restart()
                     Else
                         BarreProAll_Closing = True    '-------------------------------------------------- c'est pour éviter un erreur d'oublie lors du retorwkske 20160114
@@ -582,10 +582,10 @@ Partial Module BBase
             For Col As Integer = PremKoall To DernKoall
                 LeSol = 0
                 For Lin As Integer = 0 To LiDAllMax - 1
-                    ' Each column becomes one number with a digit position per day: IdTask 3 on
-                    ' day 0, 1 on day 1 and 2 on day 2 give 3 + 10 + 200 = 213. The key reads as
-                    ' one digit per day only while every IdTask is between 0 and 9.
-                    LeSol += CType(LLcPln(Col, Lin).IdTask * 10 ^ Lin, BigInteger)
+                    ' Each column becomes one number with a base 2^32 position per day, each
+                    ' holding IdTask shifted by the Integer range, so distinct columns give
+                    ' distinct keys.
+                    LeSol += New BigInteger(CLng(LLcPln(Col, Lin).IdTask) - Integer.MinValue) * BigInteger.Pow(New BigInteger(4294967296L), Lin)
                 Next Lin
                 SolComb.Add(LeSol)
             Next Col
