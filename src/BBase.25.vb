@@ -104,6 +104,7 @@ Partial Module BBase
             ' AndAlso binds looser than And, so the range test runs only when LstBackSol exists.
             If LstBackSol Is Nothing = False AndAlso IdBackEnCours >= 0 And IdBackEnCours < LstBackSol.Count Then
                 LstBackSol.RemoveAt(IdBackEnCours)
+                BackLib.RemoveAt(IdBackEnCours)
                 NumDeBackSol.RemoveAt(IdBackEnCours)
                 NivDeProfBack.RemoveAt(IdBackEnCours)
                 PremKoallBack.RemoveAt(IdBackEnCours)
@@ -801,8 +802,6 @@ Partial Module BBase
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(Col, Lin, TypB))
 
                                 End If
-
-                                NumDeSolRet += 1
 
                             Else
 
