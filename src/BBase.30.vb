@@ -42,8 +42,8 @@ Partial Module BBase
                 Dim Tpv As String = Brp.FileName
                 ' An existing file is never overwritten; the user gets the cancel dialog instead.
                 If My.Computer.FileSystem.FileExists(Tpv.Trim(" "c)) = False Then
+                    Dim FileStream_PDF As FileStream = Nothing
                     Try
-                        Dim FileStream_PDF As FileStream
                         Dim PdfWriter_PDF As iTextSharp.text.pdf.PdfWriter
                         Dim Fnt_Titre_PDF As iTextSharp.text.Font
                         Dim TxTitre_Paraf As iTextSharp.text.Paragraph
@@ -69,7 +69,7 @@ Partial Module BBase
                             If Tcont.Length > 15 Then Tcont = Tcont.Substring(0, 15)
                             ' The ".pdf" ending is stripped and added back on the next line, so
                             ' the file always ends in exactly one ".pdf".
-                            If Tpv.Substring(Tpv.Length - 4, 4) = ".pdf" Then Tpv = Tpv.Substring(0, Tpv.Length - 4)
+                            If Tpv.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then Tpv = Tpv.Substring(0, Tpv.Length - 4)
                         End If
                         FileStream_PDF = New FileStream(Tpv & ".pdf", FileMode.Create)
                         PdfWriter_PDF = iTextSharp.text.pdf.PdfWriter.GetInstance(Doc_PDF, FileStream_PDF)
@@ -108,10 +108,10 @@ Partial Module BBase
                         Dim TLrgCellDgt As Single
                         Dim TLrgCellObj As Single
 
-                        TLrgTotalCol = iTextSharp.text.PageSize.A4.Width
+                        TLrgTotalCol = Doc_PDF.PageSize.Width
                         ' RCF is the sum of the relative widths. Each width is scaled by it to an
-                        ' absolute width on A4.Width at 95%. With 28 slots RCF = 100, so the name
-                        ' cell gets 7/100 × 595 × 0.95 ≈ 39.6 pt. These values only guide
+                        ' absolute width on the landscape page width at 95%. With 28 slots RCF = 100,
+                        ' so the name cell gets 7/100 × 842 × 0.95 ≈ 56.0 pt. These values only guide
                         ' AjustTextToCell; SetWidths still uses the relative array.
                         RCF = (TabLrg(0) + (NbCol - 2) * TabLrg(1) + TabLrg(NbCol - 1))
                         TLrgCellDgt = TabLrg(0) / RCF * TLrgTotalCol * TabPDFPln.WidthPercentage / 100
@@ -181,11 +181,11 @@ Partial Module BBase
                         TabPDFPln.AddCell("")
 
                         For l = 0 To LiDYllMax - 1 Step 1
-                            ' An empty first name throws here. The Catch below then reports a
-                            ' conversion error and no table is written.
-                            PrenDgt = Klsdgt.lstDgt(IdDgt_Lin(l)).PrenomDgt.Substring(0, 1)
+                            ' An empty first name leaves the initial empty.
+                            PrenDgt = Klsdgt.lstDgt(IdDgt_Lin(l)).PrenomDgt
+                            If PrenDgt.Length > 1 Then PrenDgt = PrenDgt.Substring(0, 1)
                             NDgt = Klsdgt.lstDgt(IdDgt_Lin(l)).NomDgt
-                            If NDgt.Length > 20 Then NDgt = NDgt.Substring(0, 19)
+                            If NDgt.Length > 20 Then NDgt = NDgt.Substring(0, 20)
                             ContTb_Dgt = PrenDgt & ". " & NDgt
                             UneCellDgt_PDF = New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(ContTb_Dgt))
                             UneCellDgt_PDF.BackgroundColor = BaseColor.WHITE
@@ -295,6 +295,10 @@ Partial Module BBase
                         Doc_PDF.Close()
 
                     Catch ex As Exception
+                        If FileStream_PDF IsNot Nothing Then
+                            FileStream_PDF.Dispose()
+                            File.Delete(Tpv & ".pdf")
+                        End If
                         MonDial_Ok($"{FormANT_Bttn_Che_v1_Txt}.", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                     End Try
                 Else
