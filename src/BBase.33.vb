@@ -303,7 +303,7 @@ Partial Module BBase
                         If VoulezVous_reChercher > 36000 Then VoulezVous_reChercher = 36000
                         ' This converts seconds to ms: a reply of 120 gives 120,000.
                         MaxTimeForNewSol = VoulezVous_reChercher * 1000
-                        TimeSinceLastSol = CInt(KhronoYllQuest.ElapsedMilliseconds)
+                        TimeSinceLastSol = 0
                         KhronoYllQuest.Restart()
                     Else
                         BarreProYll_Closing = True
@@ -361,6 +361,7 @@ Partial Module BBase
                 Dim NivAgregaMix As Integer = 0
                 '-------------------------------------
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For IndexOldSol = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(IndexOldSol).TotEcarot Then '4 9
                             IndexNewSol = IndexOldSol
@@ -432,7 +433,7 @@ Partial Module BBase
             For Col = PremKoyll To DernKoyll
                 a_Big_Comb = CType(0, BigInteger)
                 For Lin = 0 To LiDYllMax - 1
-                    a_Big_Comb += CType(LLcPln(Col, Lin).IdTask * (10 ^ Lin), BigInteger)
+                    a_Big_Comb += New BigInteger(CLng(LLcPln(Col, Lin).IdTask) And &HFFFFFFFFL) << (32 * Lin)
                 Next
                 SolComb.Add(a_Big_Comb)
             Next
@@ -514,6 +515,7 @@ Partial Module BBase
                 Dim NivAgregaMix As Integer = 0
                 '-------------------------------------
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For IndexOldSol = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(IndexOldSol).TotEcarot Then '4 9
                             IndexNewSol = IndexOldSol
