@@ -621,6 +621,7 @@ Partial Module BBase
                 ' Removing the only entry leaves IdBackEnCours at -1.
                 If IdBackEnCours >= 0 And IdBackEnCours < LstBackSol.Count Then
                     LstBackSol.RemoveAt(IdBackEnCours)
+                    BackLib.RemoveAt(IdBackEnCours)
                     NumDeBackSol.RemoveAt(IdBackEnCours)
                     NivDeProfBack.RemoveAt(IdBackEnCours)
                     PremKoyllBack.RemoveAt(IdBackEnCours)
