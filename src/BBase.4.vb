@@ -438,10 +438,12 @@ Partial Module BBase
                     Next i
 
                     FileClose(No_Fich)
+                    No_Fich = 0
                 Next
 
             Catch ex As Exception
                 ' An exception stops the remaining files; TabBlc is still reloaded below.
+                If No_Fich > 0 Then FileClose(No_Fich)
                 MsgBox(ex.ToString)
             End Try
 
