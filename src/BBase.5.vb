@@ -434,7 +434,7 @@ Partial Module BBase
                 ped = LstAnc.FindIndex(Function(Anc As Stk_Quo) String.Equals(Anc.NomQuo, NomCherche))
                 If ped > -1 Then
                     StcQuo = LstAnc(ped)
-                    StcQuo.IdLst = tpo - 1
+                    StcQuo.IdLst = tpo
                 Else
                     StcQuo.Init_ParVac(Klsvac.LstVak(tpo))
                 End If
@@ -589,6 +589,11 @@ Partial Module BBase
                     My.Computer.FileSystem.DeleteFile(NomFiQuo)
 
                 Catch ex As Exception
+                    FileClose(No_FiQuo)
+                    If JocJok <> 0 Then FileClose(JocJok)
+                    If NomFiQuo.EndsWith("_old") AndAlso My.Computer.FileSystem.FileExists(NomFiQuo) Then
+                        My.Computer.FileSystem.RenameFile(NomFiQuo, System.IO.Path.GetFileName(NomFiQuo.Substring(0, NomFiQuo.Length - 4)))
+                    End If
                     MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiQuo, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
