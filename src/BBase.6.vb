@@ -385,7 +385,7 @@ Partial Module BBase
                 Next
             Next
             Papos(9).Init()
-            NivBanOp = NivBanOp - 1
+            If Lin <= NivBanOp And NivBanOp > 0 Then NivBanOp = NivBanOp - 1
         End Sub
 
         Public Sub FiltrerBan()
