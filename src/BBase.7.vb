@@ -167,6 +167,8 @@ Partial Module BBase
                 My.Computer.FileSystem.RenameFile(NomFic0, IO.Path.GetFileName(Nom_FiVac))
 
             Catch ex As Exception
+                If KF <> 0 Then FileClose(KF)
+                MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiVac, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Sub
 
@@ -232,6 +234,7 @@ Partial Module BBase
         Public Sub Copie_FiVac()
             Dim K As Integer, IdF As Integer
             Dim KF As Integer = FreeFile()
+            If My.Computer.FileSystem.FileExists(Rep_RePlan & "TList2L" & Extens_FiVak) Then My.Computer.FileSystem.DeleteFile(Rep_RePlan & "TList2L" & Extens_FiVak)
             FileOpen(KF, Rep_RePlan & "TList2L" & Extens_FiVak, OpenMode.Binary, , , Taille_StkVak)
             IdF = 1
             For K = 0 To LstVak.Count - 1
@@ -347,6 +350,7 @@ Partial Module BBase
             Dim Nbr_Elt_InitVak As Integer = LstVak.Count
             Dim KF As Integer = FreeFile()
             FileOpen(KF, FiVacExt, OpenMode.Binary, , , Taille_StkVak)
+            Try
             Dim Nb_Elts As Integer = FileLen(FiVacExt) / Taille_StkVak
             For I = 1 To Nb_Elts
                 FileGet(KF, VakEnLec, 1 + (I - 1) * Taille_StkVak)
@@ -361,7 +365,9 @@ Partial Module BBase
                     End If
                 End If
             Next
+            Finally
             FileClose(KF)
+            End Try
             ' The file is saved only when at least one entry was added.
             If LstVak.Count > Nbr_Elt_InitVak Then
                 Enreg_FiVac()
@@ -414,8 +420,8 @@ Partial Module BBase
             Dim FiVacNOLD As String = Rep_RePlan &
                 IO.Path.GetFileNameWithoutExtension(Nom_FiVac) & Extens_FiVak
             If My.Computer.FileSystem.FileExists(FiVacNOLD) Then
+                Dim KF As Integer
                 Try
-                    Dim KF As Integer
 
                     Dim MHr As New Stc_Mhr
                     MHr.init(0, 0)
@@ -454,6 +460,8 @@ Partial Module BBase
                     FileClose(KF)
                     My.Computer.FileSystem.DeleteFile(FiVacNOLD)
                 Catch ex As Exception
+                    FileClose(No_FiVac)
+                    If KF <> 0 Then FileClose(KF)
                     MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiVac,
                         "Planificotron  ⭍ ⭍ ",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
