@@ -552,7 +552,7 @@ Partial Module BBase
             'BBase * 1 F#IdFromVakApt()
             '------------------------------------
             'Funct ne sert qu'à la conversion ponctuelle des anciens OldDgt vers Dgt actuels
-            For I = 0 To 18
+            For I = 0 To 19
                 If VakApt(I).NomApt = UnVac.Trim(" "c) Then Return I
             Next I
             Return -1
