@@ -68,6 +68,7 @@ Partial Module BBase
                 Next Unfic
 
             Catch ex As Exception
+                If LeFic > 0 Then FileClose(LeFic)
                 MsgBox(ex.ToString)
             End Try
             Lire_FiDgt()
@@ -360,7 +361,7 @@ Partial Module BBase
         ''' <summary>
         ''' Writes the whole list to a temporary file, then replaces the data file with it.
         ''' RenameFile keeps the temporary file's folder, so the result lands at Nom_FiDgt only when
-        ''' that file lives in RepDeSession. Errors here are ignored.
+        ''' that file lives in RepDeSession. Errors here are reported.
         ''' </summary>
         Public Sub MajObj_FiDgt(ByVal BaseHor As Integer)
 
@@ -397,7 +398,8 @@ Partial Module BBase
                 My.Computer.FileSystem.RenameFile(Tmp_FicDgt, Path.GetFileName(Nom_FiDgt))
 
             Catch ex As Exception
-
+                If TmPno_FiDgt > 0 Then FileClose(TmPno_FiDgt)
+                MsgBox(ex.ToString)
             End Try
 
         End Sub
@@ -450,8 +452,11 @@ Partial Module BBase
 
             TmPno_FiDgt = FreeFile()
 
-            ' Binary mode does not shorten an existing file; a longer target keeps its trailing
-            ' old records.
+            ' Binary mode does not shorten an existing file, so an existing target is removed
+            ' first.
+            If My.Computer.FileSystem.FileExists(New_FicDgt.Trim(" ")) Then
+                My.Computer.FileSystem.DeleteFile(New_FicDgt.Trim(" "))
+            End If
             FileOpen(TmPno_FiDgt, New_FicDgt.Trim(" "), OpenMode.Binary, , , Taille_StkDgt)
 
             Pos = 1
@@ -479,6 +484,7 @@ Partial Module BBase
 
             TmPno_FiDgt = FreeFile()
 
+            If My.Computer.FileSystem.FileExists(New_FicDgt.Trim(" ")) Then My.Computer.FileSystem.DeleteFile(New_FicDgt.Trim(" "))
             FileOpen(TmPno_FiDgt, New_FicDgt.Trim(" "), OpenMode.Binary, , , Taille_StkDgt)
 
             Pos = 1
@@ -501,6 +507,7 @@ Partial Module BBase
 
             TmPno_FiDgt = FreeFile()
 
+            If My.Computer.FileSystem.FileExists(New_FicDgt.Trim(" ")) Then My.Computer.FileSystem.DeleteFile(New_FicDgt.Trim(" "))
             FileOpen(TmPno_FiDgt, New_FicDgt.Trim(" "), OpenMode.Binary, , , Taille_StkDgt)
 
             Pos = 1
