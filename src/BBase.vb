@@ -447,7 +447,11 @@ Partial Module BBase
                         ProgressYll.Location = New Point(ProgressAll.Location.X + ProgressAll.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressYll.Size.Height)
                     End If
                 Else
-                    ProgressAll.Location = New Point(MorfCop.Location.X + MorfCop.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressAll.Size.Height)
+                    If MorfCop Is Nothing Then
+                        ProgressAll.Location = New Point(0, MorfAll.Location.Y + MorfAll.Size.Height + StKGntLetMax)
+                    Else
+                        ProgressAll.Location = New Point(MorfCop.Location.X + MorfCop.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressAll.Size.Height)
+                    End If
                 End If
             ElseIf ProgressYll IsNot Nothing And Not (BarreProYllVis) Then
                 If MorfCop Is Nothing Then
@@ -467,7 +471,11 @@ Partial Module BBase
                         ProgressYll.Location = New Point(ProgressAll.Location.X + ProgressAll.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressYll.Size.Height)
                     End If
                 Else
-                    ProgressAll.Location = New Point(MorfCop.Location.X + MorfCop.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressAll.Size.Height)
+                    If MorfCop Is Nothing Then
+                        ProgressAll.Location = New Point(0, MorfYll.Location.Y + MorfYll.Size.Height + StKGntLetMax)
+                    Else
+                        ProgressAll.Location = New Point(MorfCop.Location.X + MorfCop.Size.Width, (MorfCop.Location.Y + MorfCop.Size.Height) - ProgressAll.Size.Height)
+                    End If
                 End If
             ElseIf ProgressYll IsNot Nothing And Not (BarreProYllVis) Then
                 If MorfCop Is Nothing Then
