@@ -208,10 +208,10 @@ Partial Module BBase
             PInpProd.Init()
             Nom_Fipln = Nom_Fipln.Trim(" ")
             TaillFil = Len(PInpProd)
-            NbreElts = CInt(FileLen(Nom_Fipln) / TaillFil)
             NoFichier = FreeFile()
 
             If My.Computer.FileSystem.FileExists(Nom_Fipln) Then
+                NbreElts = CInt(FileLen(Nom_Fipln) / TaillFil)
                 FileOpen(NoFichier, Nom_Fipln, OpenMode.Binary, , , TaillFil)
 
                 TrprPro = 1
@@ -248,7 +248,7 @@ Partial Module BBase
                                     End If
                                 End With
                             Else
-                                LLcPln(Coln, Lign).IdTask = Klsvac.Id_TouVa
+                                If (Coln >= PremKoall) And (Coln <= DernKoall) Then LLcPln(Coln, Lign).IdTask = Klsvac.Id_TouVa
                             End If
                             TrprPro += 1
                         Next
