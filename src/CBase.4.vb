@@ -22,8 +22,8 @@ Partial Module CBase
             'Données
 
             NomClr = RefOrig.NomClr.Trim(" "c)
-            Inutile1 = RefOrig.Inutile2
-            Inutile1 = RefOrig.Inutile2
+            Inutile1 = RefOrig.Inutile1
+            Inutile2 = RefOrig.Inutile2
 
             'La couleur dans un format de fichier INI,
             'ça sera plus pratique pour l'effacement multiple
@@ -105,27 +105,27 @@ Partial Module CBase
 
             'Couleurs de fiche de vacation Modèle Y
 
-            BCoulFormVacModY.InitParCoul(RefOrig.BCoulFormVacModA)
-            FCoulFormVacModY.InitParCoul(RefOrig.FCoulFormVacModA)
-            BCoulFormVacModYPanelDep.InitParCoul(RefOrig.BCoulFormVacModAPanelDep)
-            FCoulFormVacModYPanelDep.InitParCoul(RefOrig.FCoulFormVacModAPanelDep)
-            BCoulFormVacModYPanelDebFin.InitParCoul(RefOrig.BCoulFormVacModAPanelDebFin)
-            FCoulFormVacModYPanelDebFin.InitParCoul(RefOrig.FCoulFormVacModAPanelDebFin)
+            BCoulFormVacModY.InitParCoul(RefOrig.BCoulFormVacModY)
+            FCoulFormVacModY.InitParCoul(RefOrig.FCoulFormVacModY)
+            BCoulFormVacModYPanelDep.InitParCoul(RefOrig.BCoulFormVacModYPanelDep)
+            FCoulFormVacModYPanelDep.InitParCoul(RefOrig.FCoulFormVacModYPanelDep)
+            BCoulFormVacModYPanelDebFin.InitParCoul(RefOrig.BCoulFormVacModYPanelDebFin)
+            FCoulFormVacModYPanelDebFin.InitParCoul(RefOrig.FCoulFormVacModYPanelDebFin)
             'Qutot
-            BCoulFormVacModYPanelRepoQuot.InitParCoul(RefOrig.BCoulFormVacModAPanelRepoQuot)
-            FCoulFormVacModYPanelRepoQuot.InitParCoul(RefOrig.FCoulFormVacModAPanelRepoQuot)
+            BCoulFormVacModYPanelRepoQuot.InitParCoul(RefOrig.BCoulFormVacModYPanelRepoQuot)
+            FCoulFormVacModYPanelRepoQuot.InitParCoul(RefOrig.FCoulFormVacModYPanelRepoQuot)
             'PanelAltern
-            BCoulFormVacModYPanelAlter.InitParCoul(RefOrig.BCoulFormVacModAPanelAlter)
-            FCoulFormVacModYPanelAlter.InitParCoul(RefOrig.FCoulFormVacModAPanelAlter)
+            BCoulFormVacModYPanelAlter.InitParCoul(RefOrig.BCoulFormVacModYPanelAlter)
+            FCoulFormVacModYPanelAlter.InitParCoul(RefOrig.FCoulFormVacModYPanelAlter)
             'PanelDétailHr
-            BCoulFormVacModYPanelHrDetail.InitParCoul(RefOrig.BCoulFormVacModAPanelHrDetail)
-            FCoulFormVacModYPanelHrDetail.InitParCoul(RefOrig.FCoulFormVacModAPanelHrDetail)
-            FCoulFormVacModYLblHrDetail.InitParCoul(RefOrig.FCoulFormVacModALblHrDetail)
+            BCoulFormVacModYPanelHrDetail.InitParCoul(RefOrig.BCoulFormVacModYPanelHrDetail)
+            FCoulFormVacModYPanelHrDetail.InitParCoul(RefOrig.FCoulFormVacModYPanelHrDetail)
+            FCoulFormVacModYLblHrDetail.InitParCoul(RefOrig.FCoulFormVacModYLblHrDetail)
             'PanelBornage
-            BCoulFormVacModYJplus.InitParCoul(RefOrig.BCoulFormVacModAJplus)
-            FCoulFormVacModYJplus.InitParCoul(RefOrig.FCoulFormVacModAJplus)
-            BCoulFormVacModYJmoins.InitParCoul(RefOrig.BCoulFormVacModAJmoins)
-            FCoulFormVacModYJmoins.InitParCoul(RefOrig.FCoulFormVacModAJmoins)
+            BCoulFormVacModYJplus.InitParCoul(RefOrig.BCoulFormVacModYJplus)
+            FCoulFormVacModYJplus.InitParCoul(RefOrig.FCoulFormVacModYJplus)
+            BCoulFormVacModYJmoins.InitParCoul(RefOrig.BCoulFormVacModYJmoins)
+            FCoulFormVacModYJmoins.InitParCoul(RefOrig.FCoulFormVacModYJmoins)
 
             'PanelDurE!
             BCoulFormVacModYPanelDurEtCren.InitParCoul(RefOrig.BCoulFormVacModYPanelDurEtCren)
@@ -212,12 +212,12 @@ Partial Module CBase
             FCoulFormCopModYPanel4.InitParCoul(RefOrig.FCoulFormCopModYPanel4)
 
 
-            BCoulOptInfo_Good.InitParCoul(BCoulOptInfo_Good)
-            FCoulOptInfo_Good.InitParCoul(FCoulOptInfo_Good)
-            BCoulOptInfo_MiGood.InitParCoul(BCoulOptInfo_MiGood)
-            FCoulOptInfo_MiGood.InitParCoul(FCoulOptInfo_MiGood)
-            BCoulOptInfo_NoGood.InitParCoul(BCoulOptInfo_NoGood)
-            FCoulOptInfo_NoGood.InitParCoul(FCoulOptInfo_NoGood)
+            BCoulOptInfo_Good.InitParCoul(RefOrig.BCoulOptInfo_Good)
+            FCoulOptInfo_Good.InitParCoul(RefOrig.FCoulOptInfo_Good)
+            BCoulOptInfo_MiGood.InitParCoul(RefOrig.BCoulOptInfo_MiGood)
+            FCoulOptInfo_MiGood.InitParCoul(RefOrig.FCoulOptInfo_MiGood)
+            BCoulOptInfo_NoGood.InitParCoul(RefOrig.BCoulOptInfo_NoGood)
+            FCoulOptInfo_NoGood.InitParCoul(RefOrig.FCoulOptInfo_NoGood)
 
 
             BCoulFormAll.InitParCoul(RefOrig.BCoulFormAll)
