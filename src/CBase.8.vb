@@ -189,10 +189,11 @@ Partial Module CBase
             Enreg_FiClr()
             Lire_FiClr()
 
-            QlsClr.Id_Thème = 0
+            Dim IdNouv As Integer = IdClrParNom(RefClr.NomClr)
+            QlsClr.Id_Thème = IdNouv
 
-            ThèmEnCours.InitParClr(lstClr(0))
-            MonThème = lstClr(0)
+            ThèmEnCours.InitParClr(lstClr(IdNouv))
+            MonThème = lstClr(IdNouv)
 
         End Sub
 
@@ -206,14 +207,16 @@ Partial Module CBase
             ' becomes [D,A,B,C,D], then [D,A,B,C].
             lstClr.Insert(0, lstClr(Id_Thème))
             lstClr.RemoveAt(Id_Thème + 1)
+            Dim NomDéfaut As String = lstClr(0).NomClr
 
             Enreg_FiClr()
             Lire_FiClr()
 
-            QlsClr.Id_Thème = 0
+            Dim IdDéfaut As Integer = IdClrParNom(NomDéfaut)
+            QlsClr.Id_Thème = IdDéfaut
 
-            ThèmEnCours.InitParClr(lstClr(0))
-            MonThème = lstClr(0)
+            ThèmEnCours.InitParClr(lstClr(IdDéfaut))
+            MonThème = lstClr(IdDéfaut)
 
         End Sub
 
@@ -227,6 +230,7 @@ Partial Module CBase
 
             NewFic = NewFic.Trim(" ") + Extens_FiClr
 
+            If My.Computer.FileSystem.FileExists(NewFic) Then My.Computer.FileSystem.DeleteFile(NewFic)
             Fs = FreeFile()
             FileOpen(Fs, NewFic, OpenMode.Binary, , , Taille_StcClr)
             ADR = 1
