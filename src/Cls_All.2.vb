@@ -636,9 +636,9 @@ Partial Module OBase
                     Next
                 End If
 
-                ' The rest checks below read col-1 and col+1 directly, so both columns must
-                ' exist for any col passed in.
-                If Not (LLcPln(col - 1, Lin).IdTask = ClsVac.Id_TouVa Or Not LLcPln(col - 1, Lin).DDispo) Then
+                ' The rest checks below read col-1 and col+1 only when those columns
+                ' exist.
+                If col > 0 AndAlso Not (LLcPln(col - 1, Lin).IdTask = ClsVac.Id_TouVa Or Not LLcPln(col - 1, Lin).DDispo) Then
 
                     If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).VacDeNuit = Vc.VacDeNuit Then
                         If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).ZoneRep > MnsParJour + Vc.PoinDeb Then
@@ -653,7 +653,7 @@ Partial Module OBase
                 End If
                 '---------------------------consecutif
 
-                If Not (LLcPln(col + 1, Lin).IdTask = ClsVac.Id_TouVa Or Not LLcPln(col + 1, Lin).DDispo) Then
+                If col < ColMaxAll AndAlso Not (LLcPln(col + 1, Lin).IdTask = ClsVac.Id_TouVa Or Not LLcPln(col + 1, Lin).DDispo) Then
 
                     If ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).VacDeNuit = Vc.VacDeNuit Then
                         If Vc.ZoneRep > MnsParJour + ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).PoinDeb Then
@@ -754,7 +754,7 @@ Partial Module OBase
             ' 2] gives 3 + 10 + 200 = 213. Entries of 10 or more spill into the next digit.
             Dim Nmb As Numerics.BigInteger = 0
             For Px As Integer = 0 To MaKolLst.Count - 1
-                Nmb = Nmb + (MaKolLst(Px) * (10 ^ Px))
+                Nmb = Nmb + (MaKolLst(Px) * Numerics.BigInteger.Pow(10, Px))
             Next
 
             Return Nmb
