@@ -51,6 +51,7 @@ Partial Module OBase
 
             Catch ex As Exception
 
+                If Newfic <> 0 Then FileClose(Newfic)
                 Exit Sub
 
             End Try
@@ -77,13 +78,16 @@ Partial Module OBase
                 LIndic = 1
 
 
+                Try
                 For i = 0 To lstDgt.Count - 1
                     MisAuxNormes(lstDgt(i), True, i)
                     Apt_Synchronisation(lstDgt(i))
                     FilePut(Newfic, lstDgt(i), LIndic)
                     LIndic = LIndic + Taille_StcDgt
                 Next
-                FileClose(Newfic)
+                Finally
+                    FileClose(Newfic)
+                End Try
 
                 My.Computer.FileSystem.DeleteFile(Nom_FiDgt)
                 My.Computer.FileSystem.RenameFile(nomNewFic, Path.GetFileName(Nom_FiDgt))
@@ -222,9 +226,25 @@ Partial Module OBase
 
         End Sub
 
+        Private Function EstAncienFormat(UnFic As String) As Boolean
+            Dim RefComp As New Stc_Dgt
+            RefComp.Init()
+            If FileLen(UnFic) = 0 Then Return False
+            Dim NoFic As Integer = FreeFile()
+            FileOpen(NoFic, UnFic, OpenMode.Binary, , , Taille_StcDgt)
+            Try
+                FileGet(NoFic, RefComp, 1)
+                Return Not RefComp.ValidStruc
+            Catch ex As Exception
+                Return True
+            Finally
+                FileClose(NoFic)
+            End Try
+        End Function
+
         ''' <summary>
-        ''' Converts every file with Extens_FiDgt under Rep_RePlan, including subfolders, from the
-        ''' old record layout. Each file is renamed to name_old and rebuilt under its old name, and
+        ''' Converts every file with Extens_FiDgt under Rep_RePlan, including subfolders, that is
+        ''' still in the old record layout. Each file is renamed to name_old and rebuilt under its old name, and
         ''' the _old copy is then deleted. On error, the file being processed is named in the
         ''' message. Files already converted stay converted.
         ''' </summary>
@@ -237,7 +257,7 @@ Partial Module OBase
             Try
 
                 For Each Newfic As String In Directory.GetFiles(Rep_RePlan, "*" & Extens_FiDgt, SearchOption.AllDirectories)
-                    ListeDesOldFic.Add(Newfic)
+                    If EstAncienFormat(Newfic) Then ListeDesOldFic.Add(Newfic)
                 Next
 
                 Dim NewObjOldDgt As Stc_OldDgt
@@ -273,6 +293,7 @@ Partial Module OBase
                     FileOpen(No_FiDgt, UnFic, OpenMode.Binary, , , Taille_StcDgt)
 
                     Dim No_OldFic As Integer = FreeFile()
+                    Try
                     FileOpen(No_OldFic, NomFiTemp, OpenMode.Binary, , , NewLongueur)
 
                     Dim Nbr_Enreg As Integer = FileLen(NomFiTemp) / NewLongueur
@@ -287,8 +308,10 @@ Partial Module OBase
 
                     Next
 
-                    FileClose(No_FiDgt)
-                    FileClose(No_OldFic)
+                    Finally
+                        FileClose(No_FiDgt)
+                        FileClose(No_OldFic)
+                    End Try
                     My.Computer.FileSystem.DeleteFile(NomFiTemp)
                 Next
             Catch ex As Exception
@@ -310,8 +333,8 @@ Partial Module OBase
         End Sub
 
         ''' <summary>
-        ''' Checks the first record only. If it fails ValidStruc or cannot be read, every file is
-        ''' converted. An empty file is left alone. FileLen throws if the file is missing, which is
+        ''' Checks the first record only. If it fails ValidStruc or cannot be read, every file still
+        ''' in the old layout is converted. An empty file is left alone. FileLen throws if the file is missing, which is
         ''' why New calls this only for an existing file.
         ''' </summary>
         Public Sub TestDeMAJ()
