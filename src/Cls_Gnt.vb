@@ -209,7 +209,7 @@ Partial Module OBase
         Public Sub MisEnReq()
             NbrDeReq = 0
 
-            Array.Clear(PrsReq, 0, TAI_MaxitMaxit - 1)
+            Array.Clear(PrsReq, 0, TAI_MaxitMaxit)
 
             For G = 0 To TAI_MaxitMaxit - 1   ' On réactualise les prs requis
                 For T = 1 To VacPrs(G).Requis
@@ -366,7 +366,7 @@ Partial Module OBase
             ' Renames in both the slot names and the required list, matching trimmed names.
             For I = 0 To TAI_MaxitMaxit - 1
                 If String.Equals(EltGnt.VacPrs(I).NomPrs.Trim(" "c), OldNom.Trim(" "c)) Then EltGnt.VacPrs(I).NomPrs = NewNom.Trim(" "c)
-                If String.Equals(EltGnt.PrsReq(I).NomReq.Trim(" "c), OldNom.Trim(" "c)) Then EltGnt.PrsReq(I).NomReq = NewNom.Trim(" "c)
+                If EltGnt.PrsReq(I).NomReq IsNot Nothing AndAlso String.Equals(EltGnt.PrsReq(I).NomReq.Trim(" "c), OldNom.Trim(" "c)) Then EltGnt.PrsReq(I).NomReq = NewNom.Trim(" "c)
             Next
 
         End Sub
