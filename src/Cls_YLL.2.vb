@@ -42,6 +42,7 @@ Partial Module OBase
                 ' An existing file is never overwritten. The user gets a message instead.
                 If Not My.Computer.FileSystem.FileExists(fname.Trim(" ")) Then
 
+                    Dim fs As FileStream = Nothing
                     Try
                         If String.IsNullOrEmpty(fname) Then
                             Dte_DNow = Now
@@ -59,7 +60,7 @@ Partial Module OBase
                             End If
                         End If
 
-                        Dim fs As New FileStream(fname + ".pdf", FileMode.Create)
+                        fs = New FileStream(fname + ".pdf", FileMode.Create)
 
                         Dim writer As PdfWriter = PdfWriter.GetInstance(Docum, fs)
 
@@ -109,7 +110,7 @@ Partial Module OBase
                             Next
 
                             ' Élément verticaux
-                            Dim SizeP As iTextSharp.text.Rectangle = iTextSharp.text.PageSize.A4
+                            Dim SizeP As iTextSharp.text.Rectangle = iTextSharp.text.PageSize.A4.Rotate()
                             Dim A4Width As Single = SizeP.Width
                             Dim TemW As Single
                             Dim ColuW_Gnt, ColuW_JoR, ColuW_Tot As Single
@@ -332,6 +333,7 @@ Partial Module OBase
                     Catch err As Exception
                         ' Every failure in the export, including too-short names, ends here with
                         ' the same conversion message.
+                        If fs IsNot Nothing Then fs.Dispose()
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt + ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                     End Try
                 Else
