@@ -48,8 +48,8 @@ Public Class Form_AID
         ' scrolling.
         Me.PicturBoxAID.Size = New System.Drawing.Size(Me.Size.Width, Me.Size.Height - (TS_AID.Size.Height + 5) + 50)
         PicturBoxAID.Anchor = AnchorStyles.Bottom
-        PicturBoxAID.Anchor = AnchorStyles.Left
-        PicturBoxAID.Anchor = AnchorStyles.Right
+        PicturBoxAID.Anchor = PicturBoxAID.Anchor Or AnchorStyles.Left
+        PicturBoxAID.Anchor = PicturBoxAID.Anchor Or AnchorStyles.Right
         ' Hidden for the contract; Voir_Aide shows them again.
         TSLbl_Index.Visible = False
         TSCombo_Index.Visible = False
@@ -110,8 +110,8 @@ Public Class Form_AID
         Me.PicturBoxAID.Location = New System.Drawing.Point(0, TS_AID.Location.Y + TS_AID.Size.Height + 5)
         Me.PicturBoxAID.Size = New System.Drawing.Size(Me.Size.Width, Me.Size.Height - (TS_AID.Size.Height + 5) + 50)
         PicturBoxAID.Anchor = AnchorStyles.Bottom
-        PicturBoxAID.Anchor = AnchorStyles.Left
-        PicturBoxAID.Anchor = AnchorStyles.Right
+        PicturBoxAID.Anchor = PicturBoxAID.Anchor Or AnchorStyles.Left
+        PicturBoxAID.Anchor = PicturBoxAID.Anchor Or AnchorStyles.Right
         ' Unlike the contract view, the index and the help button are shown.
         TSLbl_Index.Visible = True
         TSCombo_Index.Visible = True
@@ -2072,6 +2072,7 @@ Public Class Form_AID
     ''' outside 0 to 6 changes neither.
     ''' </summary>
     Private Sub Saisir_Image(No As Integer)
+        Dim ancienneImage As Image = PicturBoxAID.Image
         Select Case My.Settings.ChoixLangue
             Case 0
                 ' Entry 3 (code 7) on page 3 reads "Page - 3 / 5".
@@ -2096,6 +2097,7 @@ Public Class Form_AID
                 TSLbl_NoPage.Text = "Sayfa -" & No.ToString & " / " & Nbr_Images(Corresp_Index(No_Index)).ToString
                 Saisir_ImagIn_TR(No)
         End Select
+        If ancienneImage IsNot Nothing AndAlso ancienneImage IsNot PicturBoxAID.Image Then ancienneImage.Dispose()
     End Sub
 
     ''' <summary>
