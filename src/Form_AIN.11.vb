@@ -51,18 +51,20 @@ Partial Public Class Form_AIN
     ''' were.
     ''' </summary>
     Public Sub OpenDialogPAL1()
-        Dim MorfPa1 As New Form_PA1
+        Using MorfPa1 As New Form_PA1
         If MorfPa1.ShowDialog = Windows.Forms.DialogResult.OK Then
             CoulForB = MorfPa1.CoulForBack
             ChoiCoul = MorfPa1.CoulEnCours
         End If
+        End Using
     End Sub
     Public Sub OpenDialogPAL2()
-        Dim MorfPa2 As New Form_PA2
+        Using MorfPa2 As New Form_PA2
         If MorfPa2.ShowDialog = Windows.Forms.DialogResult.OK Then
             CoulForB = MorfPa2.CoulForBack
             ChoiCoul = MorfPa2.CoulEnCours
         End If
+        End Using
     End Sub
 #End Region
 
