@@ -514,7 +514,7 @@ Partial Public Class Form_AIN
 
     Private Sub TSMI_FicheDgtCompact_Click(sender As Object, e As EventArgs)
         ' The setting is toggled before the window is rebuilt, so the rebuild reads the new value.
-        My.Settings.ModEdiTeam = Not My.Settings.ModEdiTeam
+        My.Settings.FDgtPrime = Not My.Settings.FDgtPrime
         RedimFormMorf_Dgt()
     End Sub
 
