@@ -59,8 +59,8 @@ Partial Public Class Form_AIN
                     FormDgt.Rafraichir_ComboWeekOtt()
                     FormDgt.Rafraichir(True)
                 End If
+                NeedToExt = ClsAll.Noone_OnCol()
             End If
-            NeedToExt = ClsAll.Noone_OnCol()
         End If
         If LiDAllMax > 0 And NeedToExt = True Then
             MonDial_Ok(Extend_Planning_Txt, Effectif_Planning_Txt, "", Ico_Information)
@@ -694,12 +694,12 @@ Partial Public Class Form_AIN
     Private Sub TSMI_EffacerZonPlanning_Click(sender As Object, e As EventArgs) Handles TSMI_EffacerZoneselect.Click
         If ModAll = True Then
             ' Nothing is cleared while a task runs. PLANSUSPEND(True) follows only after a clear.
-            If ClsAll.TachEnCours = False Then
+            If If(CycleHebdo, KlsAll.TachEnCours, ClsAll.TachEnCours) = False Then
                 Effacer_ZonPlanning()
                 PLANSUSPEND(True)
             End If
         Else
-            If ClsYll.TachEnCours = False Then
+            If If(CycleHebdo, KlsYll.TachEnCours, ClsYll.TachEnCours) = False Then
                 Effacer_ZonModèle()
                 PLANSUSPEND(True)
             End If
