@@ -219,6 +219,7 @@ Partial Public Class Form_AIN
                     My.Computer.FileSystem.CopyFile(RepDeSessionBackUp & "TList2L" & Extens_FiVac, ClsVac.Nom_FiVac)
                 Catch ex As Exception
                     Imposs = True
+                    System.Windows.Forms.MessageBox.Show(ex.Message, Veuillez_confirmer_Txt, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 End Try
             End If
 
@@ -284,6 +285,7 @@ Partial Public Class Form_AIN
                     My.Computer.FileSystem.CopyFile(RepDeSessionBackUp & "TList2L" & Extens_FiVak, Klsvac.Nom_FiVac)
                 Catch ex As Exception
                     Imposs = True
+                    System.Windows.Forms.MessageBox.Show(ex.Message, Veuillez_confirmer_Txt, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 End Try
             End If
 
