@@ -497,6 +497,7 @@ Partial Public Class Form_AIN
                 If System.IO.Path.GetFileNameWithoutExtension(NomFic) = "0=1-1" Then 'Ops! par incident
                     OUVRIR_PARAMS(TypParamsAIN.ModalType.CodAdm)
 
+                    ImNotReady = False
                     Exit Sub
                 End If
 
