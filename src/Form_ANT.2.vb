@@ -361,12 +361,14 @@ Partial Public Class Form_ANT
                 End If
             End If
 
-            FormCop.Rafraichir()
-            FormCop.BackColor = BCoulOptInfo_Rech
-            FormCop.ForeColor = FCoulOptInfo_Rech
-            FormCop.Refresh()
-            MemLocX = FormCop.Location.X
-            MemLocY = FormCop.Location.Y
+            If FormCop IsNot Nothing Then
+                FormCop.Rafraichir()
+                FormCop.BackColor = BCoulOptInfo_Rech
+                FormCop.ForeColor = FCoulOptInfo_Rech
+                FormCop.Refresh()
+                MemLocX = FormCop.Location.X
+                MemLocY = FormCop.Location.Y
+            End If
 
             Bttn_Sol_AuMax(0)
             With Bttn_Sol
