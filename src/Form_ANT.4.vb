@@ -239,6 +239,7 @@ Partial Public Class Form_ANT
                 If UpDo_MaxDeTouVa(x1).Minimum > .MaxDeTouVa Then OBase.ClsDgt.Modiff_MaxDeTouVa(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeTouVa(x1).Minimum)
                 If UpDo_MaxDeTouVa(x1).Maximum < .MaxDeTouVa Then OBase.ClsDgt.Modiff_MaxDeTouVa(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeTouVa(x1).Maximum)
                 UpDo_MaxDeTouVa(x1).Value = .MaxDeTouVa
+                Colorer_MaxDeTouVa(x1)
             End With
         Next x1
         SaisieActive = True
@@ -306,8 +307,8 @@ Partial Public Class Form_ANT
                 OBase.ClsDgt.Enreg_EltDgt(OBase.ClsAll.IdDgt_Lin(x1))
                 Colorer_Bttn_Nom(x1)
 
-                OBase.FormAll.Afficher_Compteurs()
-                OBase.FormAll.ColorLin_LblLLc(x1)
+                If OBase.FormAll IsNot Nothing Then OBase.FormAll.Afficher_Compteurs()
+                If OBase.FormAll IsNot Nothing Then OBase.FormAll.ColorLin_LblLLc(x1)
                 Colorer_Bttn_Nom(x1)
                 Rafraichir_EcarDeVisOtt()
                 Colorer_Bttn_EcarDeVis(x1)
