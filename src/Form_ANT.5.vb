@@ -323,15 +323,8 @@ Partial Public Class Form_ANT
                     Rafraichir_EcarDeVisOtt()
                 End If
                 If FormDgt IsNot Nothing Then FormDgt.Actua_BloqLin()
-                If FormDAS IsNot Nothing Then
-                    ' When the toggle leaves the lock set, FormDAS gets no BloqAll_FromEx call;
-                    ' Form_AIN.Ouvrir_MEMDistrib is called instead.
-                    If Bttn_BloqAll_Lock Then
-                        Form_AIN.Ouvrir_MEMDistrib()
-                    Else
-                        FormDAS.BloqAll_FromEx()
-                    End If
-                End If
+                ' FormDAS gets a BloqAll_FromEx call whichever way the toggle leaves the lock.
+                If FormDAS IsNot Nothing Then FormDAS.BloqAll_FromEx()
                 If FormRAS IsNot Nothing Then FormRAS.BloqAll_FromEx()
                 Colorer_Bttn_Che()
             End If
