@@ -388,8 +388,8 @@ Partial Public Class Form_ATT
                 .Name = "UpDoHr_CptVis" & Lin
                 .Font = New Drawing.Font("Courier New", TailleFont9, FontStyle.Regular)
                 .TextAlign = HorizontalAlignment.Center
-                ' Hours are capped at 999. Rafraichir_CptVisOtt clamps to this;
-                ' Rafraichir_CptVisOtt_Lin does not, and NumericUpDown rejects a Value above
+                ' Hours are capped at 999. Rafraichir_CptVisOtt and Rafraichir_CptVisOtt_Lin
+                ' clamp to this, since NumericUpDown rejects a Value above
                 ' Maximum.
                 .Maximum = 999
                 .Minimum = 0
@@ -1027,7 +1027,11 @@ Partial Public Class Form_ATT
     Public Sub Rafraichir_CptVisOtt_Lin(Lin As Integer)
         SaisieActive = False
         ' The stored minutes split back into hours and minutes: 2250 gives 37 and 30.
-        UpDoHr_CptVis(Lin).Value = ClsAll.CptVisOtt(Lin) \ 60
+        If ClsAll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then
+            UpDoHr_CptVis(Lin).Value = ClsAll.CptVisOtt(Lin) \ 60
+        Else
+            UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
+        End If
         UpDoMn_CptVis(Lin).Value = ClsAll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
