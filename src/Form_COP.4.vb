@@ -461,12 +461,12 @@ Partial Public Class Form_COP
 
     Public Sub RestitFormDéfaut()
         If ModAll = True Then
-            BackColor = QlsClr.ThèmEnCours.BCoulFormCopModY
-            ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModY
-            Text = "  " + FormCOP_MainTit_Txt
-        Else
             BackColor = QlsClr.ThèmEnCours.BCoulFormCopModA
             ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModA
+            Text = "  " + FormCOP_MainTit_Txt
+        Else
+            BackColor = QlsClr.ThèmEnCours.BCoulFormCopModY
+            ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModY
             Text = "  " + FormCOP_MainTit_Txt
         End If
     End Sub
