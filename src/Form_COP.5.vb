@@ -167,6 +167,7 @@ Partial Public Class Form_COP
 
 
             Visible = True
+            BttnQuotas.Visible = CheckQuotas.Visible And CheckQuotas.Checked
 
             Colorer_UpDoBifur()
             Colorer_UpDoRelance()
