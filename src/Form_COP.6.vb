@@ -33,7 +33,7 @@ Partial Public Class Form_COP
                     FormAll.Colorer_ZoneSelect() 'pour positionner le CheckBox MaxUnsolWE
                 End If
                 'Le ContrôlZon_LLcPln() englobe tous les cas, et notamment les allers-retours entre With et Without VAD.
-                FormAll.ContrôlZon_LLcPln(PremKoall, DernKoall)
+                If FormAll Is Nothing = False Then FormAll.ContrôlZon_LLcPln(PremKoall, DernKoall)
                 ' Turning VAD on opens the distribution window. Turning it off closes the matching
                 ' window if it is open.
                 If My_Settings_OptaVAD = True Then
@@ -49,7 +49,7 @@ Partial Public Class Form_COP
                     FormYll.Colorer_ZoneSelect() 'pour positionner le CheckBox MaxUnsolWE
                 End If
                 'Le ContrôlZon_LLcPln() englobe tous les cas, et notamment les allers-retours entre With et Without VAD.
-                FormYll.ContrôlZon_LLcPln(PremKoyll, DernKoyll)
+                If FormYll Is Nothing = False Then FormYll.ContrôlZon_LLcPln(PremKoyll, DernKoyll)
                 If My_Settings_OptyVAD = True Then
                     Form_AIN.Ouvrir_MEMDistrib()
                 Else
@@ -549,7 +549,7 @@ Partial Public Class Form_COP
         End With
         With CheckUniWE
             .BackColor = Panel2.BackColor
-            .ForeColor = Panel3.ForeColor
+            .ForeColor = Panel2.ForeColor
         End With
         With CheckAgrég
             .BackColor = Panel2.BackColor
@@ -704,7 +704,7 @@ Partial Public Class Form_COP
                     'SAUVEGARDE APRES MODIF
                     If ModèleCyclique = True Then
                         PremKoyll = .PreColRet
-                        DernKoyll = .PreColRet
+                        DernKoyll = .DerColRet
                         .PreColRet = 7
                         .DerColRet = ColMaxYll - 7
                     Else
