@@ -59,7 +59,8 @@ Partial Public Class Form_COP
     End Sub
 
     Private Sub UpDoBifur_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpDoBifur.ValueChanged
-        ' Snapping runs before the SaisieActive check, so it applies even while input is inactive.
+        If Not SaisieActive Then Exit Sub
+        ' Snapping runs after the SaisieActive check, so it applies only while input is active.
         If Old_UpDoBifur > UpDoBifur.Value Then
             If UpDoBifur.Value = 0 Then ' Seul cas où on a besoin de répercuter la modif un le contrôle.
                 SaisieActive = False
