@@ -897,7 +897,7 @@ Public Class Form_DAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For Lin As Integer = 0 To LiDAllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = Not Verrou And ClsAll.DgtLib(Lin)
                 For No As Integer = 0 To ClsVac.RangDerAct
                     UpDoMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -1386,6 +1386,10 @@ Public Class Form_DAS
         ' Clears the shared reference, so tests of FormDAS against Nothing report the window as
         ' closed.
         FormDAS = Nothing
+        If BullAide IsNot Nothing Then
+            BullAide.Dispose()
+            BullAide = Nothing
+        End If
     End Sub
 
     Private Sub BttnCalerVAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnCalerVAD.Click
