@@ -25,6 +25,7 @@ Public Class Form_DIA
     Dim OldLar As Integer                                       'Pour Liste Modifiable
     Dim OldHau As Integer                                       'Cad Reopen si + grand
     Public NewDim As Boolean
+    Dim PoliceMess02 As System.Drawing.Font                     'Police italique de Message_02
 
 
     Public Sub Actu_Mess1(Mess_01 As String)
@@ -280,14 +281,19 @@ Public Class Form_DIA
                     Index = Index + 1
                     ' The three large lists share one index layout, so ImageIndex stays valid
                     ' whichever list is swapped in.
-                    Select Case (Index Mod 3)                       '3 états pour le clignotement
-                        Case 0
-                            Me.BttnImage.ImageList = Me.GrosIconList1
-                        Case 1
-                            Me.BttnImage.ImageList = Me.GrosIconList2
-                        Case 2
-                            Me.BttnImage.ImageList = Me.GrosIconList3
-                    End Select
+                    Dim Etat As Integer = Index Mod 3
+                    If Me.IsHandleCreated Then
+                        Me.BeginInvoke(New MethodInvoker(Sub()
+                                                             Select Case Etat                       '3 états pour le clignotement
+                                                                 Case 0
+                                                                     Me.BttnImage.ImageList = Me.GrosIconList1
+                                                                 Case 1
+                                                                     Me.BttnImage.ImageList = Me.GrosIconList2
+                                                                 Case 2
+                                                                     Me.BttnImage.ImageList = Me.GrosIconList3
+                                                             End Select
+                                                         End Sub))
+                    End If
                     Binnn = False
                 End If
             Else
@@ -319,7 +325,7 @@ Public Class Form_DIA
     Public Sub Clignotant_ReadyToGo()
         'Parano / déjà utiliser
         ClignotEnFond = New System.ComponentModel.BackgroundWorker
-        AddHandler ClignotEnFond.RunWorkerCompleted, AddressOf AttenDeFond_RunWorkerCompleted
+        AddHandler ClignotEnFond.RunWorkerCompleted, AddressOf ClignotEnFond_RunWorkerCompleted
         AddHandler ClignotEnFond.DoWork, AddressOf ClignotEnFond_DoWork
         ClignotEnFond.WorkerSupportsCancellation = True
         ClignotEnCours = True
@@ -419,7 +425,10 @@ Public Class Form_DIA
             Message_02.Visible = False 'Plus simple que  Me ? Avec 2 Options enregistrer
         Else
             If TypeIcon = OBase.Ico_EnregistrAll Or TypeIcon = OBase.Ico_EnregistrYll Or TaillIcon = 2 Then   'Pour difference avec option Normale
-                Message_02.Font = New System.Drawing.Font("Mongolian Baiti", 12, System.Drawing.FontStyle.Italic)
+                If PoliceMess02 Is Nothing Then
+                    PoliceMess02 = New System.Drawing.Font("Mongolian Baiti", 12, System.Drawing.FontStyle.Italic)
+                End If
+                Message_02.Font = PoliceMess02
             End If
 
             '            Titre Play                    '   
