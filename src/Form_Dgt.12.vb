@@ -25,6 +25,7 @@ Partial Public Class Form_Dgt
             ' The combo is zero-based and the blocks are one-based. If nothing is selected,
             ' SelectedIndex is -1 and this gives 0.
             IdxBlc = ComboWeekOtt.SelectedIndex + 1
+            If IdxBlc < 1 Then Exit Sub
 
             ' ModAll selects the planning blocks (ClsBlp) over the model blocks (ClsByc).
             If OBase.ModAll Then
