@@ -169,7 +169,7 @@ Partial Public Class Form_Dgt
 
     Public Sub Rafraichir_ComboWeekOtt()
         Dim Semen As Integer
-        Dim TxtBack As String = ComboWeekOtt.Text.Trim(" "c)
+        Dim TxtBack As String = ComboWeekOtt.Text
 
         SaisieActive = False
 
