@@ -173,8 +173,8 @@ Partial Public Class Form_Dgt
 
                                 If ClsYll.NoVADForAll(VacId) Then
                                     .Text = LBase.FormDGT_LblVAPourv_v5_Txt
-                                    .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModYAnomalie
-                                    .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModYAnomalie
+                                    .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModYLblVac
+                                    .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModYLblVac
                                 Else
                                     .Text = LBase.FormDGT_LblVAPourv_v4_Txt
                                     .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModYSuffis
