@@ -155,7 +155,7 @@ Partial Public Class Form_Dgt
         End If
         iCompt += 1
         For iReste As Integer = iCompt To 19
-            IndexVacApt(iCompt) = -1
+            IndexVacApt(iReste) = -1
         Next
 
         ' The trimmed text of all 20 rows is kept in ComboTextBack, including rows left unfilled.
