@@ -11,17 +11,18 @@ Partial Public Class Form_Dgt
         With ClsDgt
             ' With one person or none there is nowhere else to go, so nothing moves.
             If .lstDgt.Count > 1 Then
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt -= 1
                 ' Steps back one place, wrapping from the first entry to the last, and keeps
                 ' stepping until it reaches a person planned in the current mode.
                 If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                 If ModAll Then
-                    Do Until ClsAll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt <= -1
+                    Do Until ClsAll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt = IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     Loop
                 Else
-                    Do Until ClsYll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt <= -1
+                    Do Until ClsYll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt = IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     Loop
@@ -34,17 +35,18 @@ Partial Public Class Form_Dgt
     Private Sub BttnSuiv_Click(sender As Object, e As EventArgs) Handles BttnDgtSuiv.Click
         With ClsDgt
             If .lstDgt.Count > 1 Then
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt += 1
                 ' Steps forward, wrapping from the last entry to the first, until it reaches a
                 ' person planned in the current mode.
                 If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                 If ModAll Then
-                    Do Until ClsAll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt >= .lstDgt.Count
+                    Do Until ClsAll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt = IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     Loop
                 Else
-                    Do Until ClsYll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt >= .lstDgt.Count
+                    Do Until ClsYll.Dgt_EstPlanifié(ClsDgt.lstDgt(.Id_Dgt)) = True Or .Id_Dgt = IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     Loop
@@ -267,6 +269,7 @@ Partial Public Class Form_Dgt
                     ' Without the block file nothing can be saved, so the program exits.
                     If My.Computer.FileSystem.FileExists(.Nom_FiBlc) = False Then Form_AIN.PROGRAMMEXIT()
                     LinLoc = .TabBlc(IdSem).Contient(DgtId)
+                    If LinLoc = -1 Then Exit Sub
                     ' The chosen week's minimum becomes the minimum for every week in which the
                     ' person appears.
                     MinLocMns = .TabBlc(IdSem).MinMnsHebdom(LinLoc)
@@ -301,6 +304,7 @@ Partial Public Class Form_Dgt
                 With ClsByc
                     If My.Computer.FileSystem.FileExists(.Nom_FiBlc) = False Then Form_AIN.PROGRAMMEXIT()
                     LinLoc = .TabBlc(IdSem).Contient(DgtId)
+                    If LinLoc = -1 Then Exit Sub
                     MinLocMns = .TabBlc(IdSem).MinMnsHebdom(LinLoc)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StcBlc)
                     For I = 1 To .BlcParSes
@@ -340,6 +344,7 @@ Partial Public Class Form_Dgt
                 With ClsBlp
                     If My.Computer.FileSystem.FileExists(.Nom_FiBlc) = False Then Form_AIN.PROGRAMMEXIT()
                     LinLoc = .TabBlc(IdSem).Contient(DgtId)
+                    If LinLoc = -1 Then Exit Sub
                     MaxLocMns = .TabBlc(IdSem).MaxMnsHebdom(LinLoc)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StcBlc)
                     NoFiBlc = FileLen(.Nom_FiBlc) / .Taille_StcBlc
@@ -368,6 +373,7 @@ Partial Public Class Form_Dgt
                 With ClsByc
                     If My.Computer.FileSystem.FileExists(.Nom_FiBlc) = False Then Form_AIN.PROGRAMMEXIT()
                     LinLoc = .TabBlc(IdSem).Contient(DgtId)
+                    If LinLoc = -1 Then Exit Sub
                     MaxLocMns = .TabBlc(IdSem).MaxMnsHebdom(LinLoc)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StcBlc)
                     For I = 1 To .BlcParSes
@@ -403,7 +409,7 @@ Partial Public Class Form_Dgt
     Public Sub Rafraichir_BttnSurPlus(WithMessage As Boolean)
         Dim SMin As Integer
         Dim NoSem As Integer = ComboWeekOtt.SelectedIndex + 1
-        If NoSem > -1 Then
+        If NoSem > 0 Then
             If ModAll Then
                 SMin = ClsAll.Cpt_SurplusPourSem(NoSem)
             Else
@@ -433,7 +439,7 @@ Partial Public Class Form_Dgt
     Public Sub Rafraichir_BttnDeficit(WithMessage As Boolean)
         Dim DMin As Integer
         Dim NoSem As Integer = ComboWeekOtt.SelectedIndex + 1
-        If NoSem > -1 Then
+        If NoSem > 0 Then
             If ModAll Then
                 DMin = ClsAll.Cpt_DeficitPourSem(NoSem)
             Else
@@ -469,7 +475,7 @@ Partial Public Class Form_Dgt
 
             If ModAll Then
                 LinLoc = ClsBlp.TabBlc(FenLoc).Contient(DgtId)
-                If FenLoc > -1 And LinLoc > -1 Then
+                If FenLoc > 0 And LinLoc > -1 Then
                     ' The combo index is the number of hours, e.g. index 38 gives 2280 minutes.
                     ClsBlp.TabBlc(FenLoc).MaxMnsHebdom(LinLoc) = ComboHebMax.SelectedIndex * 60
                     ' A maximum below the current minimum pulls the minimum down with it, so
@@ -488,7 +494,7 @@ Partial Public Class Form_Dgt
                 If FormLLa IsNot Nothing Then FormLLa.Rafraichir_MaxMinHeb()
             Else
                 LinLoc = ClsByc.TabBlc(FenLoc).Contient(DgtId)
-                If FenLoc > -1 And LinLoc > -1 Then
+                If FenLoc > 0 And LinLoc > -1 Then
                     ClsByc.TabBlc(FenLoc).MaxMnsHebdom(LinLoc) = ComboHebMax.SelectedIndex * 60
                     If ClsByc.TabBlc(FenLoc).MinMnsHebdom(LinLoc) > ClsByc.TabBlc(FenLoc).MaxMnsHebdom(LinLoc) Then
                         ClsByc.TabBlc(FenLoc).MinMnsHebdom(LinLoc) = ClsByc.TabBlc(FenLoc).MaxMnsHebdom(LinLoc)
