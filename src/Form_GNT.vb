@@ -12,6 +12,12 @@ Public Class Form_GNT
     ''' </summary>
     Private TestDeFond As BackgroundWorker
     ''' <summary>
+    ''' Worker running the search on the current thread, so each search reads its own cancel
+    ''' request.
+    ''' </summary>
+    <ThreadStatic()>
+    Private Shared TravailFond As BackgroundWorker
+    ''' <summary>
     ''' Public because the recursive search reads it as its stop signal. Setting it to False unwinds
     ''' the search.
     ''' </summary>
@@ -496,9 +502,9 @@ Public Class Form_GNT
     'Application des compétences pour une Vacation ( tous ensemble si plusieurs compétences acquises
     Public Sub KolOverAllOne(ByRef Base As List(Of Integer), ByRef Resu As List(Of Integer))
         'controle si l'implantation est active
-        If TestEnCours = False Then
-            ' TestEnCours is the only stop signal the search reads. CancelAsync on the worker does
-            ' not stop it, but clearing TestEnCours makes every level return.
+        If RechercheAnnulée() Then
+            ' Clearing TestEnCours, or CancelAsync on the worker running this search, makes every
+            ' level return.
             Exit Sub
         End If
         ' Depth-first search for a full covering of the day. Resu holds one entry per person line
@@ -518,7 +524,7 @@ Public Class Form_GNT
                 LimCpt = (Base.Count = 0)
             End If
         End With
-        If LimCpt And (Resu.Count = OBase.LiDAllMax) Then
+        If LimCpt And (Resu.Count = OBase.LiDAllMax) And Not RechercheAnnulée() Then
             SubIndex = 1
             Exit Sub
         End If
@@ -555,9 +561,13 @@ Public Class Form_GNT
         End If
     End Sub
 
+    Private Function RechercheAnnulée() As Boolean
+        Return TestEnCours = False OrElse (TravailFond IsNot Nothing AndAlso TravailFond.CancellationPending)
+    End Function
+
     Public Sub KolOverYllOne(ByRef Base As List(Of Integer), ByRef Resu As List(Of Integer))
         'controle si l'implantation est active
-        If TestEnCours = False Then
+        If RechercheAnnulée() Then
             Exit Sub
         End If
         ' Same search as KolOverAllOne, run over the Yll person lines with AptEst_AcqForCyc and
@@ -574,7 +584,7 @@ Public Class Form_GNT
                 LimCpt = (Base.Count = 0)
             End If
         End With
-        If LimCpt And (Resu.Count = OBase.LiDYllMax) Then
+        If LimCpt And (Resu.Count = OBase.LiDYllMax) And Not RechercheAnnulée() Then
             SubIndex = 1
             Exit Sub
         End If
@@ -606,6 +616,7 @@ Public Class Form_GNT
     Private Sub TestDeFond_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         ' Runs on the worker thread. Base gets one task index for each PrsReq entry up to
         ' NbrDeReq.
+        TravailFond = CType(sender, BackgroundWorker)
         Dim Base As New List(Of Integer)
         Dim Resu As New List(Of Integer)
         Dim PosInPen As Integer
@@ -650,6 +661,9 @@ Public Class Form_GNT
     Private Sub TestDeFond_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         ' Raised on the UI thread, also after a cancel. It restores the title that
         ' Rafraichir_BttnMissOk replaced while the check ran.
+        If sender IsNot TestDeFond Then
+            Exit Sub
+        End If
         Colorer_BttnMissOk()
         Text = " " & LBase.FormGNT_MainTit_Txt
         TestEnCours = False
@@ -658,8 +672,8 @@ Public Class Form_GNT
     Public Sub Rafraichir_BttnMissOk()
         'controle si l'implantation est active
         If TestEnCours Then
-            ' A check still running is abandoned before a new one starts. Clearing TestEnCours
-            ' makes the old recursion unwind.
+            ' A check still running is abandoned before a new one starts. CancelAsync makes the
+            ' old recursion unwind.
             TestDeFond.CancelAsync()
             TestDeFond.Dispose()
             TestEnCours = False
@@ -1968,7 +1982,6 @@ Public Class Form_GNT
                 If Titr_VacReq.Location.X + Titr_VacReq.Size.Width > largeur Then
                     largeur = Titr_VacReq.Location.X + Titr_VacReq.Size.Width
                 End If
-                largeur = PanelJour.Location.X + PanelJour.Size.Width
             End If
             ' LblReq rows exist only in label mode, which is the only mode that calls this.
             hauteur = LblReq(OBase.ClsVac.RangDerAct).Location.Y + FramMargeV + 34
