@@ -437,9 +437,10 @@ Public Class Form_IMP
 
         Rafraichir_LstBoxImport()
 
-        ' Loads the last listed file; with an empty list nothing is imported and SaisieActive
-        ' stays False.
+        ' Loads the last listed file; with an empty list nothing is imported, and SaisieActive
+        ' is turned on here either way.
         Importer_Fichier(ListBoxImport.Items.Count - 1) ' Plan /Mod le plus récent (m-ai-liste)
+        SaisieActive = True
 
         BttnPrec.Enabled = ListBoxImport.Items.Count > 0
         BttnSuiv.Enabled = ListBoxImport.Items.Count > 0
