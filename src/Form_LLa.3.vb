@@ -120,11 +120,11 @@ Partial Public Class Form_LLa
                 ' point to a valid cell before this runs. Forced cells that are not external get
                 ' the v2 button text.
                 If ClsAll.LLcPln(ColCellEC, LinCellEC).Forced And Not ClsAll.LLcPln(ColCellEC, LinCellEC).Externe Then
-                    For IndColor = 0 To 18
+                    For IndColor = 0 To 19
                         .SetToolTip(BttnApt(IndColor), BullAid_BttnApt_v2_Txt)
                     Next
                 Else
-                    For IndColor = 0 To 18
+                    For IndColor = 0 To 19
                         .SetToolTip(BttnApt(IndColor), BullAid_BttnApt_v1_Txt)
                     Next
                 End If
@@ -151,7 +151,7 @@ Partial Public Class Form_LLa
                 .InitialDelay = 2000 ' 2 sec
                 .ReshowDelay = 500 ' 1/2 sec
                 Dim IndColor As Integer
-                For IndColor = 0 To 18
+                For IndColor = 0 To 19
                     .SetToolTip(CheckApt(IndColor), BullAid_CheckApt_Txt)
                     .SetToolTip(LblPrs(IndColor), BullAid_LblPrs_Txt)
                 Next
@@ -429,6 +429,7 @@ Partial Public Class Form_LLa
         If LLaTest_X + ComboPrestLar > LLa_Width Then LLa_Width = LLaTest_X + ComboPrestLar
 
         Dim WrkWid As Integer
+        Dim TxtForced As String = CheckForced.Text
 
         CheckForced.Text = FormLLa_CheckForced_v1_Txt
         ' The width is taken as the larger of the two texts so CheckForced, right-aligned at
@@ -436,12 +437,15 @@ Partial Public Class Form_LLa
         WrkWid = CheckForced.Size.Width
         CheckForced.Text = FormLLa_CheckForced_v2_Txt
         If CheckForced.Size.Width > WrkWid Then WrkWid = CheckForced.Size.Width
+        CheckForced.Text = TxtForced
         If LLaTest_X + CheckExterne.Size.Width + 4 + WrkWid > LLa_Width Then LLa_Width = LLaTest_X + CheckExterne.Size.Width + 4 + WrkWid
         ' Déterminer la largeur entre les étiquettes CheckBloqued, au cas la ComboGnt ne sera pas suffisanteee
+        Dim TxtBloqued As String = CheckBloqued.Text
         CheckBloqued.Text = FormLLa_CheckBloqued_v1_Txt
         Dim LargLibre As Integer = CheckBloqued.Size.Width
         CheckBloqued.Text = FormLLa_CheckBloqued_v2_Txt
         If CheckBloqued.Size.Width > LargLibre Then LargLibre = CheckBloqued.Size.Width
+        CheckBloqued.Text = TxtBloqued
         If LLaTest_X + LargLibre > LLa_Width Then LLa_Width = LLaTest_X + LargLibre
 
         ' Puis définir le rectangle de fond
