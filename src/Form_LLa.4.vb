@@ -436,7 +436,7 @@ Partial Public Class Form_LLa
                 For j As Integer = 0 To .NbrDeReq - 1 Step 1
                     RefApt = ClsVac.Index_LstVac(.PrsReq(j).NomReq)
                     If Not (RefApt = RefVacJaV) And RefApt > -1 Then
-                        If CheckApt(j).Checked And ClsVac.RangAptDeTask(RefApt) > -1 Then
+                        If CheckApt(j).Visible And CheckApt(j).Checked And ClsVac.RangAptDeTask(RefApt) > -1 Then
                             ' Math.Pow returns a Double, and CInt throws an OverflowException once
                             ' the sum passes Integer.MaxValue, which a rank of 31 already does.
                             ValFiltraV = CInt(ValFiltraV + Math.Pow(2, ClsVac.RangAptDeTask(RefApt)))
