@@ -615,7 +615,7 @@ Partial Public Class Form_LLa
                 ' A cell that depends on an external one cannot change its availability.
                 MonDial_Ok(Action_Cancelled_Txt, LaCellulEstliée_Txt, "", Ico_Interdiction)
                 SaisieActive = False
-                CheckDDispo.Checked = False
+                CheckDDispo.Checked = ClsAll.LLcPln(ColCellEC, LinCellEC).DDispo
                 SaisieActive = True
             End If
         End If
@@ -648,6 +648,8 @@ Partial Public Class Form_LLa
                     Sv = True
                 Catch ex As Exception
                     Sv = False
+                    MessageBox.Show(ex.Message, "Erreur dans Form_LLa.SaveBloc()",
+                                   MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End With
