@@ -192,7 +192,7 @@ Partial Public Class Form_LLy
             .AutoPopDelay = 6000
             .InitialDelay = 2000
             .ReshowDelay = 500
-            For i As Integer = 0 To 18
+            For i As Integer = 0 To 19
                 .SetToolTip(BttnApt(i), BullAid_BttnApt_v1_Txt)
                 .SetToolTip(LblPrs(i), BullAid_LblPrs_Txt)
             Next
@@ -1036,7 +1036,7 @@ Partial Public Class Form_LLy
                         ClsByc.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = ClsVac.lstVac(.IdTask).NomVac
                         ClsByc.Enreg_Bloc(.RefCll.IdBlc)
                         ' Rtour becomes True only when the block was written. With Plantempo set,
-                        ' nothing is saved and the caller skips RefreshAll.
+                        ' nothing is saved and False is returned.
                         Rtour = True     'Pour forcer à refaire le calcul des compteurs
                     End If
                     If ModèleCyclique And Rtour Then
@@ -1066,9 +1066,9 @@ Partial Public Class Form_LLy
                         End If
                     End If
                 Catch ex As Exception
-                    ' Any failure while writing blocks returns False, so the caller does not
-                    ' refresh.
+                    ' Any failure while writing blocks is reported and returns False.
                     Rtour = False
+                    MessageBox.Show(ex.Message, "Form_LLy.SaveBloc()", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End Try
             End If
         End With
@@ -1124,7 +1124,8 @@ Partial Public Class Form_LLy
                         If ColCellEC - JrsParCyc >= 0 Then ClsYll.ACTU_PrsPln(ColCellEC - JrsParCyc)
                     End If
                     'ENREGISTREMENT EN MODE POINT (Re)  DE LA CLS BLOC D'ORIGINE
-                    If SaveBloc() Then RefreshAll()
+                    SaveBloc()
+                    RefreshAll()
                 End If
             End With
         Else
@@ -1636,10 +1637,10 @@ Partial Public Class Form_LLy
                         ControlNameSelected = "Pass"
                     End If
                 Else
-                    ControlNameSelected = "FormAll"
+                    ControlNameSelected = "FormYll"
                 End If
             Else
-                ControlNameSelected = "Bloqued"
+                ControlNameSelected = "Bloqué"
             End If
         End With
     End Sub
