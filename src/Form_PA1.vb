@@ -188,8 +188,8 @@ Public Class Form_PA1
 
         Me.Size = New Size(Larg_PnlCoul + 15, Haut_PnlCoul + 15)
 
-        CoulEnCours = BttnCoul(0).BackColor
         AttriCoul_ABttn()
+        CoulEnCours = BttnCoul(0).BackColor
         Affiche_BttnForeBack()
 
     End Sub
