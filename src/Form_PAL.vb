@@ -51,8 +51,8 @@ Public Class Form_PAL
         ' Decodes from the highest digit down, removing each digit's weight before taking the
         ' next.
         For i As Integer = 9 To 1 Step -1
-            No_Thème(i) = X \ Puiss(TMax, i)
-            X = X - No_Thème(i) * Puiss(TMax, i)
+            No_Thème(i) = (X \ Puiss(TMax, i)) Mod TMax
+            X = X Mod Puiss(TMax, i)
         Next
         No_Thème(0) = X
 
@@ -112,7 +112,7 @@ Public Class Form_PAL
         With PicBox(i)
             If No_Thème(i) > 0 Then
                 ' Image values start at 1, so the list index is one less.
-                .Image = BGList(No_Thème(i) - 1)
+                .BackgroundImage = BGList(No_Thème(i) - 1)
                 .Visible = True
             Else
                 .Visible = False
