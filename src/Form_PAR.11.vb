@@ -318,7 +318,11 @@ FinSel:
         '
         My.Settings.CalendAjust = UpDoCalend.Value : Call Refresh_LblOTT()
         ' ModAll selects which plan form refreshes its labels.
-        If ModAll = True Then : Call FormAll.Refresh_AllLblOTT() : Else : Call FormYll.Refresh_AllLblOTT() : End If
+        If ModAll = True Then
+            If FormAll IsNot Nothing Then Call FormAll.Refresh_AllLblOTT()
+        Else
+            If FormYll IsNot Nothing Then Call FormYll.Refresh_AllLblOTT()
+        End If
     End Sub
 
     Private Sub BttnControl_Compt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Compt.Click
@@ -424,23 +428,23 @@ FinSel:
                     ' not touched.
                     If ModèleCyclique = True Then
                         If ColCellEC + JrsParCyc <= ColMaxAll Then
-                            ' These copies take ComboGnt.SelectedIndex, not ValeurTEMP.
-                            ClsYll.IdGnt_Col(ColCellEC + JrsParCyc) = ComboGnt.SelectedIndex : Call ClsYll.ACTU_PrsPln(ColCellEC + JrsParCyc)
+                            ' These copies take ValeurTEMP, the looked-up index.
+                            ClsYll.IdGnt_Col(ColCellEC + JrsParCyc) = ValeurTEMP : Call ClsYll.ACTU_PrsPln(ColCellEC + JrsParCyc)
                             If ClsYll.SolutEnCours = False And ClsYll.Plantempo = False Then
                                 For ii = 0 To 20
                                     With ClsYll.LLcPln(ColCellEC + JrsParCyc, ii).RefCll
-                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ComboGnt.SelectedIndex
+                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ValeurTEMP
                                     End With
                                 Next
                                 Call ClsByc.Enreg_Bloc(ClsYll.LLcPln(ColCellEC + JrsParCyc, LinCellEC).RefCll.IdBlc)
                             End If
                         End If
                         If ColCellEC - JrsParCyc >= 0 Then
-                            ClsYll.IdGnt_Col(ColCellEC - JrsParCyc) = ComboGnt.SelectedIndex : Call ClsYll.ACTU_PrsPln(ColCellEC - JrsParCyc)
+                            ClsYll.IdGnt_Col(ColCellEC - JrsParCyc) = ValeurTEMP : Call ClsYll.ACTU_PrsPln(ColCellEC - JrsParCyc)
                             If ClsYll.SolutEnCours = False And ClsYll.Plantempo = False Then
                                 For ii = 0 To 20
                                     With ClsYll.LLcPln(ColCellEC - JrsParCyc, ii).RefCll
-                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ComboGnt.SelectedIndex
+                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ValeurTEMP
                                     End With
                                 Next
                                 Call ClsByc.Enreg_Bloc(ClsYll.LLcPln(ColCellEC - JrsParCyc, LinCellEC).RefCll.IdBlc)
