@@ -1166,6 +1166,7 @@ Partial Public Class Form_PAR
             .LarCellExcel = 15
             .HauCellExcel = 15
             .TFontExcel = 5
+            OBase.AjustFontExcel = .TFontExcel - 3
 
             ' Input is switched off so setting the trackbars does not save each value again
             ' through the Scroll handlers.
