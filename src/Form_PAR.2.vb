@@ -281,7 +281,7 @@ Partial Public Class Form_PAR
         With ModBttnLLC(i)
             .AutoSize = False
             ' Each button sits one button height plus 30 below the previous one.
-            .Location = New Point(Lbl_Const01_12pt.Location.Y + Lbl_Const01_12pt.Size.Width + BttnRad_1.Size.Width + 60, Lbl_Const01_12pt.Location.Y - 8 + i * (BttnRad_1.Size.Height + 30))
+            .Location = New Point(Lbl_Const01_12pt.Location.X + Lbl_Const01_12pt.Size.Width + BttnRad_1.Size.Width + 60, Lbl_Const01_12pt.Location.Y - 8 + i * (BttnRad_1.Size.Height + 30))
             .Size = New Size(50, 40)
             ' This name must match a Case in ModBttnLLc_Paint3D.
             .Name = "Bttn" & i
