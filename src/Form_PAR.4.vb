@@ -55,6 +55,8 @@ Partial Public Class Form_PAR
         ' The button's text, font and paint handler follow the same ProlongPlanif flag as the
         ' label's background, so both show the row's state together.
         With BttnAll_planif(Lin)
+            RemoveHandler .Paint, AddressOf Bttn_Paint3D
+            RemoveHandler .Paint, AddressOf Bttn_PaintD3
             If ModAll Then
                 If ClsAll.ProlongPlanif(Lin) Then
                     .Text = COMForm_Inclure_Txt
@@ -588,9 +590,11 @@ Partial Public Class Form_PAR
                 End If
             End If
 
-            ' The grand count is written only when it is positive.
+            ' The grand count is left blank when it is zero.
             If NbrTotalTaskRep > 0 Then
                 LblVacTot(ClsVac.RangDerAct + 1).Text = NbrTotalTaskRep.ToString
+            Else
+                LblVacTot(ClsVac.RangDerAct + 1).Text = ""
             End If
         End If
     End Sub
