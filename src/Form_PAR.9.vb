@@ -8,10 +8,6 @@ Partial Public Class Form_PAR
         ' back afterwards. Keep that pairing when a new value load is added, or the load is taken
         ' for user input.
         SaisieActive = False
-        ' AutoScroll is recalculated on every call: it is on only when choix is 15 and off for
-        ' every other page, so a page that needs scrolling cannot inherit it from the previous
-        ' page.
-        Me.AutoScroll = (choix = 15)
         ' Every control on the form is hidden first, including labels and track bars added at run
         ' time by earlier calls. Each case then shows only its own controls, so a control it
         ' forgets to show stays hidden.
@@ -24,6 +20,11 @@ Partial Public Class Form_PAR
         If choix = EnumForm_PAR.TOUS_PARAM Then
             choix = ParEnCours
         End If
+
+        ' AutoScroll is recalculated on every call: it is on only when choix is 15 and off for
+        ' every other page, so a page that needs scrolling cannot inherit it from the previous
+        ' page.
+        Me.AutoScroll = (choix = 15)
 
         ' ParEnCours is updated before the colouring, language and tooltip helpers run, so
         ' anything they read from it already sees the new page.
@@ -107,9 +108,11 @@ Partial Public Class Form_PAR
 
                 BttnRefOttOk.BackColor = Color.Gainsboro
                 BttnRefOttOk.ForeColor = Color.Black
+                RemoveHandler BttnRefOttOk.Paint, AddressOf Bttn_Paint3D
                 AddHandler BttnRefOttOk.Paint, AddressOf Bttn_Paint3D
                 Bttn_Defaut.BackColor = Color.Gainsboro
                 Bttn_Defaut.ForeColor = Color.Black
+                RemoveHandler Bttn_Defaut.Paint, AddressOf Bttn_Paint3D
                 AddHandler Bttn_Defaut.Paint, AddressOf Bttn_Paint3D
 
                 BttnCan.Visible = True
@@ -520,8 +523,8 @@ Partial Public Class Form_PAR
                 PanelEnreg.ForeColor = Color.Black
 
                 Lbl_Enr1.Location = New Point(10, 15)
-                Lbl_Enr2.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr1.Location.X + Lbl_Enr1.Size.Height + 25)
-                Lbl_Enr3.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr2.Location.X + Lbl_Enr2.Size.Height + 55)
+                Lbl_Enr2.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr1.Location.Y + Lbl_Enr1.Size.Height + 25)
+                Lbl_Enr3.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr2.Location.Y + Lbl_Enr2.Size.Height + 55)
                 Bttn_Contact.Location = New Point(Lbl_Enr1.Location.X + Lbl_Enr1.Size.Width + 20, Lbl_Enr1.Location.Y - 2)
 
                 Lbl_TitrNoLic.Location = New Point(Lbl_TitrNoUt.Location.X, PanelEnreg.Location.Y + PanelEnreg.Size.Height + 25)
@@ -582,6 +585,7 @@ Partial Public Class Form_PAR
                     End If
                 Next
                 Lar_ComboDYll = Lar_ComboDYll + 4
+                ListeAll.Dispose()
 
                 LblCycle.Location = New Point(marge + LarMax_LblDgtAll + 20, EcarBord)
                 ' The OK button's right edge is set to LblCycle.X plus the measured combo width.
@@ -819,6 +823,7 @@ Partial Public Class Form_PAR
                         LarMax_LblDgtAll = ListeAll.Size.Width
                     End If
                 Next
+                ListeAll.Dispose()
 
                 BttnProlongOk.Location = New Point(marge + LarMax_LblDgtAll + 20, EcarBord)
                 BttnCan.Location = New Point(BttnProlongOk.Location.X + Lar_BttnAll - BttnCan.Size.Width, EcarBord)
@@ -837,7 +842,7 @@ Partial Public Class Form_PAR
 
                 Lar = BttnCan.Location.X + BttnCan.Size.Width + 20
                 If ClsDgt.lstDgt.Count > 0 Then
-                    Hau = BttnAll_planif(ClsDgt.lstDgt.Count - 1).Location.Y + BttnAll_planif(ClsDgt.lstDgt.Count - 1).Size.Height + 42
+                    Hau = BttnAll_planif(Math.Min(ClsDgt.lstDgt.Count, 99) - 1).Location.Y + BttnAll_planif(Math.Min(ClsDgt.lstDgt.Count, 99) - 1).Size.Height + 42
                 Else
                     Hau = LblPlanning.Location.Y + LblPlanning.Size.Height + 50
                 End If
@@ -1196,6 +1201,7 @@ Partial Public Class Form_PAR
                 ' Labels, track bars and value labels are created anew on each call and added to
                 ' Controls. Rows are 40 pixels apart, and the last row is bold 11 pt.
                 For CptModZoom = 0 To MaxModZoom
+                    If LblZoomMod(CptModZoom) IsNot Nothing Then LblZoomMod(CptModZoom).Dispose()
                     LblZoomMod(CptModZoom) = New Label
                     With LblZoomMod(CptModZoom)
                         .AutoSize = True
@@ -1229,6 +1235,7 @@ Partial Public Class Form_PAR
                 Next
 
                 For CptModZoom = 0 To MaxModZoom
+                    If TrackBarZoomMod(CptModZoom) IsNot Nothing Then TrackBarZoomMod(CptModZoom).Dispose()
                     TrackBarZoomMod(CptModZoom) = New TrackBar
                     With TrackBarZoomMod(CptModZoom)
                         .Location = New Point(2 * marge + LargTitr, EcarBord + CptModZoom * 40)
@@ -1262,6 +1269,7 @@ Partial Public Class Form_PAR
                 TrackBarZoomMod(6).Value = CInt(CoeffDistAff * 100)
 
                 For CptMod = 0 To MaxModZoom
+                    If LblValZoomMod(CptMod) IsNot Nothing Then LblValZoomMod(CptMod).Dispose()
                     LblValZoomMod(CptMod) = New Label
                     With LblValZoomMod(CptMod)
                         .Location = New Point(TrackBarZoomMod(CptMod).Location.X + TrackBarZoomMod(CptMod).Size.Width + 20, EcarBord + CptMod * 40)
