@@ -832,7 +832,7 @@ Public Class Form_QAS
 
         ' Several clamped rows rewrite the whole quota file. A single one saves only one element,
         ' and none saves nothing.
-        If NbDiff > 1 Then OBase.ClsQta.Enreg_FiQuo() Else If NbDiff > 0 Then OBase.ClsQta.Enreg_EltQuo(OBase.ClsQta.LstQuo(No))
+        If NbDiff > 1 Then OBase.ClsQta.Enreg_FiQuo() Else If NbDiff > 0 Then OBase.ClsQta.Enreg_EltQuo(OBase.ClsQta.LstQuo(OBase.ClsVac.IdAptDansLstVac(No)))
 
     End Sub
 
