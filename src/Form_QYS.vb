@@ -1274,7 +1274,7 @@ Public Class Form_QYS
             OBase.ClsQty.Enreg_FiQuo()
         Else
 
-            If NbModif > 0 Then OBase.ClsQty.Enreg_EltQuo(OBase.ClsQty.LstQuo(NoModif))
+            If NbModif > 0 Then OBase.ClsQty.Enreg_EltQuo(OBase.ClsQty.LstQuo(OBase.ClsVac.IdAptDansLstVac(NoModif)))
         End If
     End Sub
 
