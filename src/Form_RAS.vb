@@ -328,6 +328,7 @@ Public Class Form_RAS
         ' on Externe cells.
         If Not ClsAll.DgtLib(vIdL) Then
             ClsAll.VADonc(vIdL) = True
+            Colorer_BttnPre(vIdL)
             For iCol As Integer = DebColAll To FinColAll
                 If Not ClsAll.LLcPln(iCol, vIdL).Forced And ClsAll.LLcPln(iCol, vIdL).DDispo Then
                     ClsAll.LLcPln(iCol, vIdL).LLibre = False
@@ -595,7 +596,7 @@ Public Class Form_RAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For iL As Integer = 0 To LiDAllMax - 1
                 Bttn_BloqLin(iL).Enabled = Not Verrou
-                Bttn_Pre(iL).Enabled = Not Verrou
+                Bttn_Pre(iL).Enabled = ClsAll.DgtLib(iL) And Not Verrou
                 For iAp As Integer = 0 To ClsVac.RangDerAct
                     BttnMAD(iAp, iL).Enabled = Not Verrou
                 Next
@@ -630,9 +631,7 @@ Public Class Form_RAS
         Rafraichir_BttnCalerVAD()
         ' Tooltips are set on row buttons, so they are skipped when there are no rows.
         If LiDAllMax > 0 Then
-            If My.Settings.InfoBulles Then
-                BullAide_init()
-            End If
+            BullAide_init()
         End If
     End Sub
     Public Sub Colorer_Bttn_Nom(iLin As Integer)
