@@ -607,7 +607,7 @@ Public Class Form_RYS
 
             For Lin As Integer = 0 To OBase.LiDYllMax - 1
                 Me.Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Me.Bttn_Pre(Lin).Enabled = Not Verrou
+                Me.Bttn_Pre(Lin).Enabled = Not Verrou And OBase.ClsYll.DgtLib(Lin)
                 For No As Integer = 0 To OBase.ClsVac.RangDerAct
                     Me.BttnMAD(No, Lin).Enabled = Not Verrou
                 Next No
