@@ -501,6 +501,7 @@ Public Class Form_STA
             i += 1
             LimInfTable = LblVac(n).Location.Y
             LblVac(n).Text = DgtId.VacApt(n).NomApt
+            LblVac(n).Visible = True
             ' Every count label is hidden first, and Rafraichir_VAttribs shows only those whose
             ' count is above zero.
             LblCptApt(n).Visible = False
