@@ -153,21 +153,23 @@ Partial Public Class Form_VAC
     ''' leaves CoulForB and ChoiCoul unchanged.
     ''' </summary>
     Private Sub OpenDialogPAL1() 'Paramétrage Charte Couleur
-        Dim Form_DG As New Form_PA1
-        If Form_DG.ShowDialog() = DialogResult.OK Then
-            OBase.CoulForB = Form_DG.CoulForBack
-            OBase.ChoiCoul = Form_DG.CoulEnCours
-        End If
+        Using Form_DG As New Form_PA1
+            If Form_DG.ShowDialog() = DialogResult.OK Then
+                OBase.CoulForB = Form_DG.CoulForBack
+                OBase.ChoiCoul = Form_DG.CoulEnCours
+            End If
+        End Using
     End Sub
     ''' <summary>
     ''' Same contract as OpenDialogPAL1, using the Form_PA2 dialog.
     ''' </summary>
     Private Sub OpenDialogPAL2() 'Paramétrage Charte Couleur
-        Dim Form_DG As New Form_PA2
-        If Form_DG.ShowDialog() = DialogResult.OK Then
-            OBase.CoulForB = Form_DG.CoulForBack
-            OBase.ChoiCoul = Form_DG.CoulEnCours
-        End If
+        Using Form_DG As New Form_PA2
+            If Form_DG.ShowDialog() = DialogResult.OK Then
+                OBase.CoulForB = Form_DG.CoulForBack
+                OBase.ChoiCoul = Form_DG.CoulEnCours
+            End If
+        End Using
     End Sub
 
     ''' <summary>
