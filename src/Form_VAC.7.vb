@@ -250,7 +250,7 @@ Partial Public Class Form_VAC
                             ' RangDerAct has not yet been refreshed by Init_IdAptDansLstVac here,
                             ' so a value of 0 means this shift was the only active one. The
                             ' horizontal extension is then closed.
-                            If ClsVac.RangDerAct = 0 Then ExtensHOk = False
+                            If IsAffect AndAlso ClsVac.RangDerAct = 0 Then ExtensHOk = False
                         Else 'VacId.EstActivée
                             ' Ranks start at 0, so a last rank below 19 leaves room for one more,
                             ' with at most 20 active, as the dialog states.
