@@ -1148,6 +1148,7 @@ Partial Public Class Form_YLL
                     Rafraichir_LLcEnCours()
                 Else
                     .CRespect = Cr_
+                    .LLibre = Not .LLibre
                 End If
             End With
         End If
@@ -2089,6 +2090,7 @@ Partial Public Class Form_YLL
 
         Rafraichir_Titre()
         Refresh_AllLblOTT()
+        CadreColForYll(Deb, Fin)
         For Col As Integer = Deb To Fin
             For Lin As Integer = 0 To LiDYllMax - 1
                 BttnLLC(Col, Lin).Text = ClsVac.lstVac(ClsYll.LLcPln(Col, Lin).IdTask).NomVac
@@ -2750,10 +2752,10 @@ Partial Public Class Form_YLL
                                 Case 4
                                     If CycleMensuel Then
                                         If Col - ClsByc.DerColOtt > 0 Then
-                                            SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.DerColOtt, Lin).ComptJ
+                                            SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.DerColOtt, Lin).ComptJ
                                         Else
                                             If Col - ClsByc.PreColOtt >= 0 Then
-                                                SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.PreColOtt, Lin).ComptJ
+                                                SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.PreColOtt - 1, Lin).ComptJ
                                             Else
                                                 SubCpt = 0
                                             End If
@@ -2788,10 +2790,10 @@ Partial Public Class Form_YLL
                                 Case 4
                                     If CycleMensuel Then
                                         If Col - ClsByc.DerColOtt > 0 Then
-                                            SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.DerColOtt, Lin).ComptN
+                                            SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.DerColOtt, Lin).ComptN
                                         Else
                                             If Col - ClsByc.PreColOtt >= 0 Then
-                                                SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.PreColOtt, Lin).ComptN
+                                                SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.PreColOtt - 1, Lin).ComptN
                                             Else
                                                 SubCpt = 0
                                             End If
@@ -2870,6 +2872,10 @@ Partial Public Class Form_YLL
                 With ClsYll
                     ' Cellule is the folded copy of Col and Ccll the folded copy of the period
                     ' base. Both are used only to read tasks from SolTry.
+                    If TypeCompt = 2 Then
+                        Col00 = .JrsPln(Col).DayOfWeek
+                        If Col00 = 0 Then Col00 = 7
+                    End If
                     Cellule = Col
                     Ccll = Col - Col00
                     If ModèleCyclique Then
@@ -3050,11 +3056,13 @@ Partial Public Class Form_YLL
                         If .SolTry.KolPln(Cellule, Lin) <> ClsVac.Id_TouVa Then
                             If Col < FinColYll Then
                                 Ccll = Col + 1
-                                If Ccll < ClsByc.PreColOtt Then
-                                    Ccll += JrsParCyc
-                                Else
-                                    If Ccll > ClsByc.DerColOtt Then
-                                        Ccll -= JrsParCyc
+                                If ModèleCyclique Then
+                                    If Ccll < ClsByc.PreColOtt Then
+                                        Ccll += JrsParCyc
+                                    Else
+                                        If Ccll > ClsByc.DerColOtt Then
+                                            Ccll -= JrsParCyc
+                                        End If
                                     End If
                                 End If
                                 If .SolTry.KolPln(Ccll, Lin) = ClsVac.Id_TouVa Then
