@@ -494,13 +494,15 @@ Partial Public Class Form_YNT
             .ReadyForReset = False
             Montrer_BttnReset()
 
-            FormCop.Rafraichir()
-            FormCop.BackColor = BCoulOptInfo_Rech
-            FormCop.ForeColor = FCoulOptInfo_Rech
-            FormCop.Refresh()
-            ' The copy window's position is saved here and put back by RestitutionDeSol.
-            MemLocX = FormCop.Location.X
-            MemLocY = FormCop.Location.Y
+            If FormCop IsNot Nothing Then
+                FormCop.Rafraichir()
+                FormCop.BackColor = BCoulOptInfo_Rech
+                FormCop.ForeColor = FCoulOptInfo_Rech
+                FormCop.Refresh()
+                ' The copy window's position is saved here and put back by RestitutionDeSol.
+                MemLocX = FormCop.Location.X
+                MemLocY = FormCop.Location.Y
+            End If
 
             Bttn_Sol_AuMax(0)
             With Bttn_Sol
