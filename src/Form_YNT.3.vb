@@ -334,7 +334,7 @@ Partial Public Class Form_YNT
             Dim fDgt As Stc_Dgt = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i))
             If (UpDo_MyxDeTouVa(i).Minimum > fDgt.MyxDeTouVa) Then ClsDgt.Modiff_MyxDeTouVa(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), UpDo_MyxDeTouVa(i).Minimum)
             If (UpDo_MyxDeTouVa(i).Maximum < fDgt.MyxDeTouVa) Then ClsDgt.Modiff_MyxDeTouVa(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), UpDo_MyxDeTouVa(i).Maximum)
-            UpDo_MyxDeTouVa(i).Value = fDgt.MyxDeTouVa
+            UpDo_MyxDeTouVa(i).Value = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)).MyxDeTouVa
             fDgt = Nothing
         Next
         SaisieActive = True
@@ -347,7 +347,7 @@ Partial Public Class Form_YNT
             Dim fDgt As Stc_Dgt = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i))
             If (UpDo_MyxDeWELC(i).Minimum > fDgt.MyxDeWELC) Then ClsDgt.Modiff_MyxDeWELC(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), UpDo_MyxDeWELC(i).Minimum)
             If (UpDo_MyxDeWELC(i).Maximum < fDgt.MyxDeWELC) Then ClsDgt.Modiff_MyxDeWELC(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), UpDo_MyxDeWELC(i).Maximum)
-            UpDo_MyxDeWELC(i).Value = fDgt.MyxDeWELC
+            UpDo_MyxDeWELC(i).Value = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)).MyxDeWELC
             fDgt = Nothing
         Next
         SaisieActive = True
@@ -360,7 +360,7 @@ Partial Public Class Form_YNT
             Dim fDgt As Stc_Dgt = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i))
             If (UpDo_MyxDeWECT(i).Minimum > fDgt.MyxDeWECT) Then ClsDgt.Modiff_MyxDeWECT(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), CInt(UpDo_MyxDeWECT(i).Minimum))
             If (UpDo_MyxDeWECT(i).Maximum < fDgt.MyxDeWECT) Then ClsDgt.Modiff_MyxDeWECT(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), CInt(UpDo_MyxDeWECT(i).Maximum))
-            UpDo_MyxDeWECT(i).Value = fDgt.MyxDeWECT
+            UpDo_MyxDeWECT(i).Value = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)).MyxDeWECT
             fDgt = Nothing
         Next
         SaisieActive = True
@@ -373,7 +373,7 @@ Partial Public Class Form_YNT
             Dim fDgt As Stc_Dgt = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i))
             If (UpDo_MyxDeWET(i).Minimum > fDgt.MyxDeWET) Then ClsDgt.Modiff_MyxDeWET(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), CInt(UpDo_MyxDeWET(i).Minimum))
             If (UpDo_MyxDeWET(i).Maximum < fDgt.MyxDeWET) Then ClsDgt.Modiff_MyxDeWET(ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)), CInt(UpDo_MyxDeWET(i).Maximum))
-            UpDo_MyxDeWET(i).Value = fDgt.MyxDeWET
+            UpDo_MyxDeWET(i).Value = ClsDgt.lstDgt(ClsYll.IdDgt_Lin(i)).MyxDeWET
             fDgt = Nothing
         Next
         SaisieActive = True
