@@ -665,7 +665,7 @@ Partial Public Class Form_YTT
         ' the value back into the model.
         SaisieActive = False
         ' Integer division and Mod split minutes back into the two spinners: 450 gives 7 and 30.
-        UpDoHr_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) \ 60
+        If ClsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
@@ -808,7 +808,7 @@ Partial Public Class Form_YTT
 
     Public Sub Rafraichir_Thème()
         Colorer_Me() : ColorAll_CptVis() : ColorAll_CptAtt()
-        Rafraichir_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
+        Afficher_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
         Me.Refresh()
     End Sub
     Private Sub MAJ_Thème()
