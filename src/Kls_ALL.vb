@@ -70,6 +70,7 @@ Partial Module BBase
                         KooAll2 = OBase.DernKoall
                     End If
 
+                    Dim app As Microsoft.Office.Interop.Excel.Application = Nothing
                     Try
                         Ouvrir_ProgressBar_PourExcel()
                         ' One step per person per slot, matching the single PerformStep in the
@@ -77,7 +78,7 @@ Partial Module BBase
                         OBase.BarreProAll.ProBar.Maximum = (KooAll2 - Koall1 + 1) * OBase.LiDAllMax
                         OBase.BarreProAll.ProBar.Step = 1
 
-                        Dim app As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application()
+                        app = New Microsoft.Office.Interop.Excel.Application()
                         With app
                             'A. CONFIGURATION DE LA FEUILLE EXCEL
 
@@ -196,6 +197,11 @@ Partial Module BBase
                         ' closed progress bar.
                         OBase.MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt + ".", LBase.Form_AIN_ConversERROR, "", OBase.Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
+                        If app IsNot Nothing Then
+                            app.DisplayAlerts = False
+                            app.Quit()
+                            app = Nothing
+                        End If
 
                     End Try
 
@@ -220,6 +226,7 @@ Partial Module BBase
             If MorfAll.TypeCompt = 2 Then  'type 2, tribs, pas type 1 (visé,max,ecart,quotaou ecartmin)
 
                 If iCol Mod EcarKren = EcarKren - 1 Then Return iTextSharp.text.BaseColor.RED
+                Return iTextSharp.text.BaseColor.BLACK
             Else
                 Return iTextSharp.text.BaseColor.BLACK
             End If
@@ -260,6 +267,7 @@ Partial Module BBase
 
                 fi = SavFiledi.FileName
                 If Not My.Computer.FileSystem.FileExists(fi.Trim(" ")) Then
+                    Dim FileStream As System.IO.FileStream = Nothing
                     Try
 
                         If String.IsNullOrEmpty(fi) Then
@@ -272,7 +280,7 @@ Partial Module BBase
                         End If
 
 
-                        Dim FileStream As New System.IO.FileStream(fi + ".pdf", IO.FileMode.Create)
+                        FileStream = New System.IO.FileStream(fi + ".pdf", IO.FileMode.Create)
                         Dim pdfWrite As iTextSharp.text.pdf.PdfWriter = iTextSharp.text.pdf.PdfWriter.GetInstance(adoc, FileStream)
 
 
@@ -398,9 +406,8 @@ Partial Module BBase
                         Dim pptt As String
                         'Les titres et boucle du planning
                         For rglig = 0 To OBase.LiDAllMax - 1
-                            ' An empty first name throws here, and the whole export ends in the
-                            ' error dialog.
-                            pptt = Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt.Substring(0, 1)
+                            ' An empty first name gives an empty initial.
+                            pptt = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt, 1)
 
                             Dim titi_tit As String = Klsdgt.lstDgt(IdDgt_Lin(rglig)).NomDgt
                             ' Names longer than 20 characters are cut to 19.
@@ -523,6 +530,11 @@ Partial Module BBase
                         adoc.Close()
 
                     Catch ex As Exception
+                        Try
+                            If adoc.IsOpen() Then adoc.Close()
+                        Catch
+                        End Try
+                        If FileStream IsNot Nothing Then FileStream.Close()
 
                         OBase.MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt + ".", LBase.Form_AIN_ConversERROR, "", OBase.Ico_ExclamaRouge)
                     End Try
