@@ -65,6 +65,7 @@ Partial Public Class Kls_Yll
 
             Catch ex As Exception
                 Reponse = False
+                MonDial_Ok(Copie_Cancelled_Txt, ex.Message, "", Ico_Finger)
             End Try
             If Reponse Then
                 Nxt = 1
@@ -141,8 +142,8 @@ Partial Public Class Kls_Yll
                     LLcPln(Cel, Lig).IdTask = Klsvac.Id_TouVa
                 Next
 
-                ' DerColOtt itself is cleared here but rewritten by the zone loop below.
-                For Cel As Integer = DerColOtt To ColMaxYll
+                ' Columns after DerColOtt are cleared here. The zone itself is handled below.
+                For Cel As Integer = DerColOtt + 1 To ColMaxYll
                     LLcPln(Cel, Lig).IdTask = Klsvac.Id_TouVa
                 Next
                 If DgtLib(Lig) Then
@@ -634,7 +635,7 @@ Partial Public Class Kls_Yll
 
         MAJALL_Compt()
 
-        For Lin = 0 To LiDYllMax
+        For Lin = 0 To LiDYllMax - 1
             For Col As Integer = C1 To C2
                 Cell_Contrôl(Col, Lin)
             Next
@@ -669,7 +670,7 @@ Partial Public Class Kls_Yll
         InitAllDéf()
         MAJALL_Compt()
 
-        For Lin = 0 To LiDYllMax
+        For Lin = 0 To LiDYllMax - 1
             For Col As Integer = ColDeb To ColFin
 
                 Cell_Contrôl(Col, Lin)
