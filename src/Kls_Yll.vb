@@ -115,6 +115,7 @@ Partial Module BBase
                     Else
                         C1 = PremKoyll : C2 = DernKoyll
                     End If
+                    Dim AppExcel As Excel.Application = Nothing
                     Try
                         Ouvrir_ProgressBar_PourExcel()
                         ' This must equal the number of PerformStep calls in the cell loop, which
@@ -122,7 +123,7 @@ Partial Module BBase
                         BarreProYll.ProBar.Maximum = (C2 - C1 + 1) * LiDYllMax
                         BarreProYll.ProBar.Step = 1
 
-                        Dim AppExcel As New Excel.Application
+                        AppExcel = New Excel.Application
                         AppExcel.Workbooks.Add()
                         ' Stops SaveAs and Close from showing confirmation prompts. It is switched
                         ' back on before Quit.
@@ -215,6 +216,17 @@ Partial Module BBase
                     Catch ex As Exception
                         MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt & ".", LBase.Form_AIN_ConversERROR, "", Ico_ExclamaRouge) 'Erreur de Conversion
                         Fermer_ProgressBar_PourExcel()
+                        If AppExcel IsNot Nothing Then
+                            Try
+                                AppExcel.Workbooks.Close()
+                            Catch
+                            End Try
+                            Try
+                                AppExcel.Quit()
+                            Catch
+                            End Try
+                            AppExcel = Nothing
+                        End If
                     End Try
                     '.(-.).Maj  Sauvegarde Courant Plannings
                     PremKoyll = Per1 : DernKoyll = Per2
