@@ -309,6 +309,8 @@ Partial Public Class Morf_PAR
 
 #Region "Comboline jour de congé Soignant"
 
+    Private EnRetraitCorr As Boolean = False
+
     ''' <summary>
     ''' The handlers are shared by every generated row, so the row is found by matching the sender's
     ''' Name against the names stored at creation. The search covers the first LiDAllMax rows and
@@ -353,6 +355,7 @@ Partial Public Class Morf_PAR
         ' Setting ComboDYll(J).Text below can raise SelectedIndexChanged again. While SaisieActive
         ' is False, that handler skips the link change and does not call back into this loop.
         SaisieActive = False
+        EnRetraitCorr = True
         For J = 0 To OBase.LiDAllMax - 1 Step 1
             If IdD <> J Then
                 With Klsdgt.lstDgt(KlsAll.IdDgt_Lin(IdD))
@@ -366,6 +369,7 @@ Partial Public Class Morf_PAR
                 End With
             End If
         Next
+        EnRetraitCorr = False
         SaisieActive = True
     End Sub
 
@@ -401,9 +405,9 @@ Partial Public Class Morf_PAR
 
             End If
         End If
-        ' This block sits outside the SaisieActive test, so it also runs for changes raised while
-        ' Retirer_Corr clears the other lists.
-        If OBase.MaxDesCorr Then
+        ' This block sits outside the SaisieActive test, but it is skipped for changes raised while
+        ' Retirer_Corr clears the other lists; the outer call handles them once.
+        If OBase.MaxDesCorr And Not EnRetraitCorr Then
             ' A LiDYllMax of 0 means KlsYll holds no lines yet, so MisEnYll is called and ReMiser
             ' set before the links are read.
             If OBase.LiDYllMax = 0 Then
@@ -574,6 +578,8 @@ Partial Public Class Morf_PAR
         'Gestion du bouton  Surbrillance Ok
 
         With BttnAll_planif(Lin)
+            RemoveHandler .Paint, AddressOf Bttn_Paint3D
+            RemoveHandler .Paint, AddressOf Bttn_PaintD3
 
             ' A set flag gives the Inclure text in bold with Bttn_Paint3D. A cleared flag gives
             ' the Retirer text in italic with Bttn_PaintD3.
