@@ -384,8 +384,8 @@ Partial Public Class Morf_ALL
 
         If OBase.LiDAllMax > 0 Then
             Dessiner()
-            BBase.MorfAnt.Dessiner()
-            BBase.MorfAtt.dessiner()
+            If BBase.MorfAnt IsNot Nothing Then BBase.MorfAnt.Dessiner()
+            If BBase.MorfAtt IsNot Nothing Then BBase.MorfAtt.dessiner()
             OBase.RecalFormLLa = True
             ' The copy panel is placed 10 pixels under this form's new bottom edge.
             If BBase.MorfCop IsNot Nothing Then BBase.MorfCop.Location = New Point(0, BBase.MorfAll.Location.Y + BBase.MorfAll.Size.Height + 10)
@@ -1292,6 +1292,7 @@ Partial Public Class Morf_ALL
                         .CoBloq = .LLibre
                         Rafraichir_LLcEnCours()
                     Else
+                        .LLibre = Not .LLibre
                         .CRespect = SauvCRespect
                     End If
                 End With
@@ -1829,12 +1830,12 @@ Partial Public Class Morf_ALL
         Next
     End Sub
     ''' <summary>
-    ''' Only the group containing premCol is refreshed; dernCol is not read. PrsPln is rebuilt
+    ''' The range is widened from the group containing premCol to the group containing dernCol. PrsPln is rebuilt
     ''' before the counters and colours because Colorer_LblJrs reads it.
     ''' </summary>
     Public Sub Refresh_ZoneContrôl(premCol As Integer, dernCol As Integer)
         Dim IdxCren1 As Integer = premCol - premCol Mod BBase.EcarKren
-        Dim IdxCren2 As Integer = IdxCren1 + BBase.EcarKren - 1
+        Dim IdxCren2 As Integer = dernCol - dernCol Mod BBase.EcarKren + BBase.EcarKren - 1
         OBase.CadreColForAll(IdxCren1, IdxCren2)
         BBase.KlsAll.ACTUALL_PrsPln(IdxCren1, IdxCren2)
         Rafraichir_Compteurs()
