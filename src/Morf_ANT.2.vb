@@ -11,6 +11,7 @@ Partial Public Class Morf_ANT
 #End Region
 
 #Region "  --►  💟 Déclaration des variables globales"
+    Private CptIndispOtes As Boolean
 
 #End Region
 
@@ -420,6 +421,7 @@ Partial Public Class Morf_ANT
                     Cpt_VIndiOtt(Jr) = .Compt_VacIndisp(Jr) : Next
             End If
 
+            CptIndispOtes = .AfficheCP
             If .AfficheCP Then
                 For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) -= Cpt_VIndiOtt(Jr) : Next
             End If
@@ -465,7 +467,8 @@ Partial Public Class Morf_ANT
                 If MorfCop IsNot Nothing Then MorfCop.RestitMorfDéfaut()
             Else
                 .RESTIT_LLcNoDisp()
-                If .AfficheCP Then
+                If CptIndispOtes Then
+                    CptIndispOtes = False
                     For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) += Cpt_VIndiOtt(Jr) : Next
                 End If
                 RESTIT_LstSolFromBack()
