@@ -127,6 +127,8 @@ Partial Public Class Morf_ANT
                     OBase.MonThème.BCoulFormAllBttnExterne.Init(OBase.ChoiCoul)
                 Case "BttnInd"
                     OBase.MonThème.BCoulFormAllBttnIndispo.Init(OBase.ChoiCoul)
+                Case "Bttn_CptJ"
+                    If BBase.MorfAll.VoJ Then OBase.MonThème.BCoulFormANTBttnOn.Init(OBase.ChoiCoul) Else OBase.MonThème.BCoulFormANTBttnOf.Init(OBase.ChoiCoul)
                 Case "Bttn_CptN"
                     If BBase.MorfAll.VoN Then OBase.MonThème.BCoulFormANTBttnOn.Init(OBase.ChoiCoul) Else OBase.MonThème.BCoulFormANTBttnOf.Init(OBase.ChoiCoul)
                 Case "EcarDeVis"
