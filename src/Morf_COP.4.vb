@@ -414,12 +414,12 @@ Partial Public Class Morf_COP
 
     Public Sub RestitMorfDéfaut()
         If ModAll = True Then
-            Me.BackColor = QlsClr.ThèmEnCours.BCoulFormCopModY
-            Me.ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModY
-            Me.Text = "  " & FormCOP_MainTit_Txt
-        Else
             Me.BackColor = QlsClr.ThèmEnCours.BCoulFormCopModA
             Me.ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModA
+            Me.Text = "  " & FormCOP_MainTit_Txt
+        Else
+            Me.BackColor = QlsClr.ThèmEnCours.BCoulFormCopModY
+            Me.ForeColor = QlsClr.ThèmEnCours.FCoulFormCopModY
             Me.Text = "  " & FormCOP_MainTit_Txt
         End If
     End Sub
