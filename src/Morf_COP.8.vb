@@ -409,9 +409,9 @@ Partial Public Class Morf_COP
 
     Private Sub UpDoBifur_ValueChanged(sender As Object, e As System.EventArgs) Handles UpDoBifur.ValueChanged
 
-        ' This snapping runs even while SaisieActive is false. 10 to 0 becomes 9, and 100 to 0
+        ' This snapping runs only while SaisieActive is true. 10 to 0 becomes 9, and 100 to 0
         ' becomes 90.
-        If Old_UpDoBifur > UpDoBifur.Value Then
+        If SaisieActive And Old_UpDoBifur > UpDoBifur.Value Then
 
             If UpDoBifur.Value = 0 Then
                 SaisieActive = False
