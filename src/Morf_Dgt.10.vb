@@ -15,6 +15,7 @@ Partial Public Class Morf_Dgt
                 With KlsBlq
                     If Not My.Computer.FileSystem.FileExists(.Nom_FiBlc) Then Form_AIN.PROGRAMMEXIT()
                     iDgt = .TabBlc(InD).Contient(DgtId)
+                    If iDgt = -1 Then Exit Sub
                     MaxDefault = .TabBlc(InD).MaxMnsJournalier(iDgt)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StkBlc)
                     Dim NbSupl As Integer
@@ -53,6 +54,7 @@ Partial Public Class Morf_Dgt
                 With KlsByk
                     If Not My.Computer.FileSystem.FileExists(.Nom_FiBlc) Then Form_AIN.PROGRAMMEXIT()
                     iDgt = .TabBlc(InD).Contient(DgtId)
+                    If iDgt = -1 Then Exit Sub
                     MaxDefault = .TabBlc(InD).MaxMnsJournalier(iDgt)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StkBlc)
                     For InBlc As Integer = 1 To .BlcParSes
