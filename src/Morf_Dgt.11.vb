@@ -43,8 +43,8 @@ Partial Public Class Morf_Dgt
         End With
     End Sub
     ''' <summary>
-    ''' Only the ModAll mode has theme entries here. In the other mode the panel keeps its current
-    ''' colours, and LblDepend still copies whatever they are.
+    ''' Each mode has its own theme entries here, and LblDepend copies the panel colours once they
+    ''' are set.
     ''' </summary>
     Public Sub Colorer_PanelDepend()
 
@@ -53,6 +53,9 @@ Partial Public Class Morf_Dgt
                 Then
                 .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModAPanelDep
                 .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModAPanelDep
+            Else
+                .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModYPanelDep
+                .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModYPanelDep
             End If
         End With
 
