@@ -82,9 +82,13 @@ Partial Public Class Morf_Dgt
         DgtId = Klsdgt.lstDgt(Klsdgt.Id_Dgt)
         If My.Settings.FDgtPrime Then
             For i As Integer = 0 To Klsvac.RangDerAct
-                CheckV(i).Checked = DgtId.VakApt(i).AcqPourPln
+                If ModAll Then
+                    CheckV(i).Checked = DgtId.VakApt(i).AcqPourPln
+                Else
+                    CheckV(i).Checked = DgtId.VakApt(i).AcqPourCyc
+                End If
             Next
-            If My_Settings_OptaVAD Then
+            If ModAll And My_Settings_OptaVAD Or Not ModAll And My_Settings_OptyVAD Then
                 Montrer_VAptitudes()
             Else
                 Rafraichir_ChartHrs()
