@@ -220,7 +220,7 @@ Partial Public Class Morf_Dgt
 #End Region
 #Region "BttnAjoutDepend_Click"
     Private Sub BttnAjoutDepend_Click(sender As Object, e As EventArgs) Handles BttnAjoutDepend.Click
-        Dim DgtFCh As New OpenFileDialog
+        Using DgtFCh As New OpenFileDialog
         If Not(KlsAll.TachEnCours Or KlsYll.TachEnCours) Then
             If ComboDep.Items.Count <= 4 Then
                 With DgtFCh
@@ -259,6 +259,7 @@ Partial Public Class Morf_Dgt
         Else
             BttnAjoutDepend.Enabled = False
         End If
+        End Using
     End Sub
 #End Region
 #End Region
