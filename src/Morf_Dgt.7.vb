@@ -280,7 +280,7 @@ Partial Public Class Morf_Dgt
         End If
 
         ' Rows 0 to NbrVak - 1 follow the acquired shifts, and row NbrVak shows only its combo
-        ' with its counters hidden. Row NbrVak is indexed directly, so NbrVak must not exceed 19.
+        ' with its counters hidden. Row NbrVak only exists when NbrVak is at most 19.
         For i = 0 To NbrVak - 1
             ' Combos only show in planning and when at least one shift is active (RangDerAct >
             ' -1).
@@ -291,11 +291,13 @@ Partial Public Class Morf_Dgt
             LblVAPourv(i).Visible = Visib And Not Jonct
         Next
 
-        ComboAcq(NbrVak).Visible = EstPlanif And BBase.Klsvac.RangDerAct > -1
-        UpDo_MAD(NbrVak).Visible = False
-        Cpt_MAD(NbrVak).Visible = False
-        Cpt_VADZon(NbrVak).Visible = False
-        LblVAPourv(NbrVak).Visible = False
+        If NbrVak <= 19 Then
+            ComboAcq(NbrVak).Visible = EstPlanif And BBase.Klsvac.RangDerAct > -1
+            UpDo_MAD(NbrVak).Visible = False
+            Cpt_MAD(NbrVak).Visible = False
+            Cpt_VADZon(NbrVak).Visible = False
+            LblVAPourv(NbrVak).Visible = False
+        End If
         For i = NbrVak + 1 To 19
             ComboAcq(i).Visible = False
             UpDo_MAD(i).Visible = False
