@@ -299,10 +299,10 @@ Partial Public Class Morf_Dgt
             IndexCombAcq(Kt) = -1
         Next
 
-        ' The spare "..." row is built only when AcqApt + 1 < 19, that is with at most 17 rows in
+        ' The spare "..." row is built only when AcqApt < 20, that is with at most 19 rows in
         ' use; it lists only the items not yet acquired, so a new choice cannot duplicate an
         ' existing row.
-        If AcqApt + 1 < 19 Then
+        If AcqApt < 20 Then
             IndexVakApt(AcqApt) = -1
             ComboAcq(AcqApt).Items.Clear()
             ComboAcq(AcqApt).Items.Add("...")
