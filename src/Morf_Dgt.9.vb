@@ -333,6 +333,7 @@ Partial Public Class Morf_Dgt
                             If MorfPar.ParEnCours = 11 Then MorfPar.Rafraichir(11)
                             If MorfPar.ParEnCours = 14 Then MorfPar.Rafraichir(14)
                             If MorfPar.ParEnCours = 15 Then MorfPar.Rafraichir(15)
+                            If MorfPar.ParEnCours = 25 Then MorfPar.Rafraichir(25)
                         End If
 
                         If MorfSta IsNot Nothing Then MorfSta.Close()
