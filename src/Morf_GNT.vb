@@ -13,6 +13,7 @@ Public Class Morf_GNT
     Private Const MaxCll = 23
     Private GntId As BBase.Stk_Gnt
     Private TestDeFond As ComponentModel.BackgroundWorker
+    <ThreadStatic> Private Shared TestDeFondCourant As ComponentModel.BackgroundWorker
     Public TestEnCours As Boolean
     Public StopCombi As Boolean
     Private SubIndex As Integer
@@ -531,8 +532,9 @@ Public Class Morf_GNT
         Dim KolegR As List(Of Integer)
 
         ' Checked on every call, so clearing TestEnCours unwinds the whole recursion.
-        ' CancellationPending of the worker is never read here.
-        If Not TestEnCours Then
+        ' The CancellationPending of the worker running this call is read too, so an abandoned
+        ' search stops even when a newer one has set TestEnCours again.
+        If Not TestEnCours OrElse (TestDeFondCourant IsNot Nothing AndAlso TestDeFondCourant.CancellationPending) Then
             Exit Sub
         End If
 
@@ -607,7 +609,7 @@ Public Class Morf_GNT
         Dim KolegA As List(Of Integer)
         Dim KolegR As List(Of Integer)
 
-        If Not TestEnCours Then
+        If Not TestEnCours OrElse (TestDeFondCourant IsNot Nothing AndAlso TestDeFondCourant.CancellationPending) Then
             Exit Sub
         End If
         If SubIndex = 1 Then
@@ -662,6 +664,7 @@ Public Class Morf_GNT
         Dim PrsMisé As New List(Of Integer)
         Dim Resu As New List(Of Integer)
 
+        TestDeFondCourant = DirectCast(sender, ComponentModel.BackgroundWorker)
         PrsMisé.Clear()
 
         ' Turns each required task name into its index in the task list. A task required twice
@@ -706,6 +709,9 @@ Public Class Morf_GNT
     ''' title are set directly.
     ''' </summary>
     Private Sub TestDeFond_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
+        If sender IsNot TestDeFond Then
+            Exit Sub
+        End If
         Colorer_BttnMissOk()
         Me.Text = " " & FormGNT_MainTit_Txt
         TestEnCours = False
@@ -2097,7 +2103,6 @@ Public Class Morf_GNT
                 If Lbl_Req.Location.X + Lbl_Req.Size.Width > L_Form Then
                     L_Form = Lbl_Req.Location.X + Lbl_Req.Size.Width
                 End If
-                L_Form = PanelJour.Location.X + PanelJour.Size.Width
             End If
             H_Form = LblReq(KlsVac.RangDerAct).Location.Y + FramMargeV + 34
         Else
@@ -3029,7 +3034,10 @@ Public Class Morf_GNT
 
     Public Sub Rafraichir_OptionVow()
 
+        Dim SaisiePrec As Boolean = SaisieActive
+        SaisieActive = False
         Rafraichir_GroupVoW()
+        SaisieActive = SaisiePrec
 
         Colorer_GroupeVow()
         Rafraichir_LblReq()
