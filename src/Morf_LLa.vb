@@ -193,11 +193,11 @@ Public Class Morf_LLa
         If My.Settings.InfoBulles Then
             With BullAide
                 If KlsAll.LLcPln(ColCellEC, LinCellEC).Forced And Not KlsAll.LLcPln(ColCellEC, LinCellEC).Externe Then
-                    For Bttns As Integer = 0 To 18
+                    For Bttns As Integer = 0 To 19
                         .SetToolTip(BttnApt(Bttns), LBase.BullAid_BttnApt_v2_Txt)
                     Next
                 Else
-                    For Bttns As Integer = 0 To 18
+                    For Bttns As Integer = 0 To 19
                         .SetToolTip(BttnApt(Bttns), LBase.BullAid_BttnApt_v1_Txt)
                     Next
                 End If
@@ -229,7 +229,7 @@ Public Class Morf_LLa
                 .InitialDelay = 2000 ' Durée avant apparition du ToolTip.
                 .ReshowDelay = 500 ' Durée avant réapparition.
 
-                For Cases As Integer = 0 To 18
+                For Cases As Integer = 0 To 19
                     .SetToolTip(CheckApt(Cases), LBase.BullAid_CheckApt_Txt)
                     .SetToolTip(Lblqrs(Cases), LBase.BullAid_LBlqrs_Txt)
                 Next
@@ -798,7 +798,7 @@ Public Class Morf_LLa
                     ' run shows a checkbox (see Rafraichir_LblQrs), so the later rows must not add
                     ' the bit again.
                     If Not IdTask = PreIdTask Then
-                        If CheckApt(NoAptReq).Checked And Klsvac.RangAptDeTask(IdTask) > -1 Then
+                        If CheckApt(NoAptReq).Visible And CheckApt(NoAptReq).Checked And Klsvac.RangAptDeTask(IdTask) > -1 Then
                             UnFak += 2 ^ Klsvac.RangAptDeTask(IdTask)
                         End If
                     End If
@@ -2285,16 +2285,17 @@ Public Class Morf_LLa
                         End If
                     End With
 
-                    Dim Index_Vac As Integer
+                    Dim Index_Vac As Integer, Pre_Vac As Integer = -1
                     With Klsgnt.lstGnt(KlsAll.IdGnt_Col(ColCellEC))
 
                         For NoPrs As Integer = 0 To .NbrDeReq - 1
                             Index_Vac = Klsvac.Index_LstVak(.PrsReq(NoPrs).NomReq)
-                            If KlsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(Index_Vac) Then
+                            If KlsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(Index_Vac) And Not Index_Vac = Pre_Vac Then
                                 If Klsdgt.lstDgt(KlsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(Index_Vac) Then
                                     Kern += 2 ^ Klsvac.RangAptDeTask(Index_Vac)
                                 End If
                             End If
+                            Pre_Vac = Index_Vac
                         Next
                         KlsAll.LLcPln(ColCellEC, LinCellEC).FiltraV = Kern
                     End With
