@@ -361,11 +361,13 @@ Partial Public Class Morf_PAR
         ' Blank or whitespace-only names are ignored. A known name is removed, a new one is added
         ' with an empty second value, and the list is saved and reloaded.
         If Not String.IsNullOrWhiteSpace(Me.ComboUser.Text) Then
+            Dim NomUtil As String = Me.ComboUser.Text.Trim(" "c)
+            If NomUtil.Length > 20 Then NomUtil = NomUtil.Substring(0, 20)
 
-            If Klsvac.LstVak(0).NomUtilExist(Me.ComboUser.Text) Then
-                Klsvac.LstVak(0).SupprimNomUtil(Me.ComboUser.Text)
+            If Klsvac.LstVak(0).NomUtilExist(NomUtil) Then
+                Klsvac.LstVak(0).SupprimNomUtil(NomUtil)
             Else
-                Klsvac.LstVak(0).AjouterNomUtil(Me.ComboUser.Text, "")
+                Klsvac.LstVak(0).AjouterNomUtil(NomUtil, "")
             End If
             Klsvac.Enreg_TouVa()
             Rafraichir_ComboUser()
