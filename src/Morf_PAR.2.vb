@@ -189,7 +189,7 @@ Partial Public Class Morf_PAR
             .AutoSize = False
             ' Buttons are stacked downward by i. With a 20-pixel BttnRad_1, each step is 50
             ' pixels.
-            .Location = New Point(Lbl_Const01_12pt.Location.Y + Lbl_Const01_12pt.Size.Width + BttnRad_1.Size.Width + 60, (Lbl_Const01_12pt.Location.Y - 8) + i * (BttnRad_1.Size.Height + 30))
+            .Location = New Point(Lbl_Const01_12pt.Location.X + Lbl_Const01_12pt.Size.Width + BttnRad_1.Size.Width + 60, (Lbl_Const01_12pt.Location.Y - 8) + i * (BttnRad_1.Size.Height + 30))
             .Size = New System.Drawing.Size(50, 40)
             ' This name must match a Case in ModBttnLLc_Paint3D, or the button gets no custom
             ' border.
