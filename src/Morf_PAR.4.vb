@@ -406,9 +406,8 @@ Partial Public Class Morf_PAR
 
             End If
 
-            ' The grand total is written only when positive; at zero the cell keeps whatever text
-            ' it already had.
-            If TotTot > 0 Then LblVacTot(BBase.Klsvac.RangDerAct + 1).Text = TotTot.ToString
+            ' The grand total is written only when positive; at zero the cell is emptied.
+            If TotTot > 0 Then LblVacTot(BBase.Klsvac.RangDerAct + 1).Text = TotTot.ToString Else LblVacTot(BBase.Klsvac.RangDerAct + 1).Text = ""
         End If
     End Sub
 
@@ -596,7 +595,7 @@ Partial Public Class Morf_PAR
                 ' inside that header's width.
                 .Location = New Point(TitrCptTot.Location.X + 1, LblTotal.Location.Y)
                 .Size = New Size(Lar_CptTot - 2, LblLLC_Hau)
-                .Name = "LblTot" & BBase.Klsvac.RangDerAct + 1
+                .Name = "LblTot" & BBase.Klsvac.RangDerAct + 2
                 .TextAlign = ContentAlignment.MiddleCenter
                 .Font = New System.Drawing.Font("Courier New", 10, FontStyle.Bold)
                 .Visible = True
