@@ -10,7 +10,7 @@ Partial Public Class Morf_PAR
         SaisieActive = False
 
         ' Only panel 15 scrolls. It lists up to 99 staff rows, so its height has no fixed bound.
-        AutoScroll = choix = 15
+        AutoScroll = choix = 15 OrElse (choix = -1 AndAlso ParEnCours = 15)
 
         ' Late-bound access to Visible, since the loop variable is Object. Labels and trackbars
         ' that cases 11, 15 and 28 add at run time stay in Controls, so this loop hides them on
@@ -440,8 +440,8 @@ Partial Public Class Morf_PAR
                 PanelEnreg.BackColor = Color.Gainsboro
                 PanelEnreg.ForeColor = Color.Black
                 Lbl_Enr1.Location = New Point(10, 15)
-                Lbl_Enr2.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr1.Location.X + Lbl_Enr1.Size.Height + 25)
-                Lbl_Enr3.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr2.Location.X + Lbl_Enr2.Size.Height + 55)
+                Lbl_Enr2.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr1.Location.Y + Lbl_Enr1.Size.Height + 25)
+                Lbl_Enr3.Location = New Point(Lbl_Enr1.Location.X, Lbl_Enr2.Location.Y + Lbl_Enr2.Size.Height + 55)
                 Bttn_Contact.Location = New Point(Lbl_Enr1.Location.X + Lbl_Enr1.Size.Width + 20, Lbl_Enr1.Location.Y - 2)
                 Lbl_TitrNoLic.Location = New Point(Lbl_TitrNoUt.Location.X, PanelEnreg.Location.Y + PanelEnreg.Size.Height + 25)
                 Lar = PanelEnreg.Location.X + PanelEnreg.Size.Width + 25
@@ -469,7 +469,7 @@ Partial Public Class Morf_PAR
                 Lar_ComboDYll = LblCycle.Size.Width + BttnCorrespondOk.Size.Width + 10
 
                 ' A hidden AutoSize label is used as a ruler. Its Size follows its text in the
-                ' given font, so it measures each name. A new one is added on every call.
+                ' given font, so it measures each name. It is disposed once the names are measured.
                 Dim LblDgtTst As New Label()
                 With LblDgtTst
                     .AutoSize = True
@@ -496,6 +496,7 @@ Partial Public Class Morf_PAR
                     If LblDgtTst.Size.Width + 4 > Lar_ComboDYll Then Lar_ComboDYll = LblDgtTst.Size.Width + 4
                 Next
                 Lar_ComboDYll += 4
+                LblDgtTst.Dispose()
 
                 LblCycle.Location = New Point(marge + LarMax_LblDgtAll + 20, EcarBord)
                 ' BttnCorrespondOk is right-aligned to the end of the combo column.
@@ -702,6 +703,7 @@ Partial Public Class Morf_PAR
                     LblDgtTst.Text = KlsDgt.lstDgt(I).PrenomDgt & "  " & KlsDgt.lstDgt(I).NomDgt
                     If LblDgtTst.Size.Width > LarMax_LblDgtAll Then LarMax_LblDgtAll = LblDgtTst.Size.Width
                 Next
+                LblDgtTst.Dispose()
 
                 BttnProlongOk.Location = New Point(marge + LarMax_LblDgtAll + 20, EcarBord)
                 ' Cancel is right-aligned to the end of a Lar_BttnAll-wide column that starts at
@@ -725,7 +727,7 @@ Partial Public Class Morf_PAR
                 If KlsDgt.lstDgt.Count > 0 Then
                     ' The height follows the last staff row's button. With no staff, it follows
                     ' the title.
-                    Hau = BttnAll_planif(KlsDgt.lstDgt.Count - 1).Location.Y + BttnAll_planif(KlsDgt.lstDgt.Count - 1).Size.Height + 42
+                    Hau = BttnAll_planif(Math.Min(KlsDgt.lstDgt.Count, 99) - 1).Location.Y + BttnAll_planif(Math.Min(KlsDgt.lstDgt.Count, 99) - 1).Size.Height + 42
                 Else
                     Hau = LblPlanning.Location.Y + LblPlanning.Size.Height + 50
                 End If
@@ -1023,9 +1025,10 @@ Partial Public Class Morf_PAR
             Case 28 ' ZOOM_MODAGENDA
                 Dim largelmr As Integer = 0
 
-                ' The labels and trackbars are created again on every call. Row MaxModZoom is
+                ' The labels and trackbars are disposed and created again on every call. Row MaxModZoom is
                 ' bold. The texts below cover indexes 0..7.
                 For I As Integer = 0 To MaxModZoom
+                    If LblZoomMod(I) IsNot Nothing Then LblZoomMod(I).Dispose()
                     LblZoomMod(I) = New Label()
                     With LblZoomMod(I)
                         .AutoSize = True
@@ -1057,6 +1060,7 @@ Partial Public Class Morf_PAR
                 Next
 
                 For I As Integer = 0 To MaxModZoom
+                    If TrackBarZoomMod(I) IsNot Nothing Then TrackBarZoomMod(I).Dispose()
                     TrackBarZoomMod(I) = New TrackBar()
                     With TrackBarZoomMod(I)
                         .Location = New Point(2 * marge + largelmr, EcarBord + I * 40)
@@ -1089,6 +1093,7 @@ Partial Public Class Morf_PAR
                 TrackBarZoomMod(6).Value = OBase.CoeffDistAff * 100
 
                 For I As Integer = 0 To MaxModZoom
+                    If LblValZoomMod(I) IsNot Nothing Then LblValZoomMod(I).Dispose()
                     LblValZoomMod(I) = New Label()
                     With LblValZoomMod(I)
                         .Location = New Point(TrackBarZoomMod(I).Location.X + TrackBarZoomMod(I).Size.Width + 20, EcarBord + I * 40)
