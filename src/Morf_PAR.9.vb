@@ -605,7 +605,7 @@ Partial Public Class Morf_PAR
                 ' Names are limited to 20 characters. SaisieActive is off so that writing the text
                 ' back does not re-enter this handler; Select then puts the caret at position 20.
                 If OBase.MonThème.NomClr.Length > 20 Then
-                    OBase.MonThème.NomClr = OBase.MonThème.NomClr.Substring(1, 20)
+                    OBase.MonThème.NomClr = OBase.MonThème.NomClr.Substring(0, 20)
                     SaisieActive = False
                     Me.ComboThème.Text = OBase.MonThème.NomClr
                     SaisieActive = True
