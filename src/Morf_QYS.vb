@@ -444,6 +444,7 @@ Public Class Morf_QYS
             Else
                 My.Settings.OptyQuotaMax = CheckQuotaMax.Checked
                 Rafraichir_CheckQuotaMax()
+                If MorfYnt IsNot Nothing Then MorfYnt.Colorer_Bttn_Che()
                 If MorfCop IsNot Nothing Then MorfCop.Rafraichir_CheckQuotas()
             End If
         End If
@@ -463,6 +464,7 @@ Public Class Morf_QYS
                 End With
             End If
         Next
+        If MorfYnt IsNot Nothing Then MorfYnt.Colorer_Bttn_Che()
         KlsQty.Enreg_FiQuo()
         ' Rafraichir re-applies the theoretical limits, so a copied value outside them is clamped
         ' again and saved.
