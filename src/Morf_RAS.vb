@@ -495,7 +495,7 @@ Public Class Morf_RAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For Lin As Integer = 0 To OBase.LiDAllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = BBase.KlsAll.DgtLib(Lin) And Not Verrou
                 For No As Integer = 0 To BBase.Klsvac.RangDerAct
                     BttnMAD(No, Lin).Enabled = Not Verrou
                 Next
