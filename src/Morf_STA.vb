@@ -248,7 +248,7 @@ Public Class Morf_STA
     ''' </summary>
     Public Sub New()
         Dim Lin_Dém As Integer
-        Const FuMb As Integer = FirstDayOfWeek.Monday
+        Const FuMb As Integer = DayOfWeek.Monday
 
         Lin_Dém = Today.DayOfWeek
 
@@ -713,6 +713,7 @@ Public Class Morf_STA
             NoL += 1
             YL = LblVac(i).Location.Y
             LblVac(i).Text = DgtId.VakApt(i).NomApt
+            LblVac(i).Visible = True
             LblCptApt(i).Visible = False
             LblVacAttrib(i).Visible = False
             LblVacAttribInd(i).Visible = False
@@ -798,7 +799,7 @@ Public Class Morf_STA
 #Region "Date"
     Private Sub Bttn_EnCours_Click(sender As Object, e As EventArgs) Handles Bttn_EnCours.Click
         Dim Lin_Dém As Integer
-        Const FuMb As Integer = FirstDayOfWeek.Monday
+        Const FuMb As Integer = DayOfWeek.Monday
 
         Lin_Dém = Today.DayOfWeek
 
@@ -821,6 +822,7 @@ Public Class Morf_STA
             Valider_La_Période()
         Else
             DébutDeSem = DébutDeSem.AddDays(7)
+            SaisieActive = True
         End If
     End Sub
     Private Sub BttnSuiv_Click(sender As Object, e As EventArgs) Handles BttnSuiv.Click
@@ -834,6 +836,7 @@ Public Class Morf_STA
             Valider_La_Période()
         Else
             DébutDeSem = DébutDeSem.AddDays(-7)
+            SaisieActive = True
         End If
     End Sub
 
