@@ -33,6 +33,7 @@ Public Class Morf_VAC
     ''' "LblHplus" or empty. The palette menu items recolour that area.
     ''' </summary>
     Private ControlNameSelected As String
+    Private PaletteOk As Boolean
     Private MargeHPanel, MargeVPanel As Integer
     ''' <summary>
     ''' Runs once every control exists, including those created at run time, so all are scaled
@@ -603,7 +604,7 @@ Public Class Morf_VAC
         Next i
 
         For i = 0 To 1
-            LblH(i).Text = FormVac_HReg_Txt & "-" & (i - 2).ToString
+            LblH(i).Text = FormVac_HReg_Txt & (i - 2).ToString
         Next
         If My_Settings_CrenEnCom Then
             LblH(2).Text = FormVac_HReg_Txt & "0"
@@ -1692,18 +1693,22 @@ Public Class Morf_VAC
         ' choice.
         Dim PAL1_TSMI As New Form_PA1()
         Dim drs_0_19 As DialogResult = PAL1_TSMI.ShowDialog()
+        PaletteOk = (drs_0_19 = DialogResult.OK)
         If drs_0_19 = DialogResult.OK Then
             CoulForB = PAL1_TSMI.CoulForBack
             ChoiCoul = PAL1_TSMI.CoulEnCours
         End If
+        PAL1_TSMI.Dispose()
     End Sub
     Private Sub OpenDialogPAL2()
         Dim PAL2_TSMI As New Form_PA2()
         Dim drs_0_19 As DialogResult = PAL2_TSMI.ShowDialog()
+        PaletteOk = (drs_0_19 = DialogResult.OK)
         If drs_0_19 = DialogResult.OK Then
             CoulForB = PAL2_TSMI.CoulForBack
             ChoiCoul = PAL2_TSMI.CoulEnCours
         End If
+        PAL2_TSMI.Dispose()
     End Sub
     ''' <summary>
     ''' Saves the theme before recolouring. The chosen area is recoloured, then all day labels are
@@ -1929,6 +1934,7 @@ Public Class Morf_VAC
     ''' </summary>
     Private Sub PAL1_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL1_TSMI.Click
         OpenDialogPAL1()
+        If Not PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 With OBase.MonThème
@@ -1999,6 +2005,7 @@ Public Class Morf_VAC
     End Sub
     Private Sub PAL2_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
         OpenDialogPAL2()
+        If Not PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 With OBase.MonThème
@@ -2202,7 +2209,7 @@ Public Class Morf_VAC
                             End If
                             ' Deactivating the only active task hides the chart, and activating
                             ' the first one shows it.
-                            If Klsvac.RangDerAct = 0 Then
+                            If lb_2_12 And Klsvac.RangDerAct = 0 Then
                                 lb_2_11 = True
                                 ExtensHOk = False
                             End If
