@@ -398,7 +398,7 @@ Public Class Morf_YLL
             ' first column.
             If KlsYll.Hrs_Pln(a).Hour = DernKren - 1 Or a = FinColYll Then
                 NoLbl = CInt(Math.Ceiling((a + 1) / MaxTabByk) - 1)
-                LblOTT(NoLbl).Text = KlsYll.Hrs_Pln(pre).ToString("dddd d MMMM yyyy")
+                If LblOTT(NoLbl) IsNot Nothing Then LblOTT(NoLbl).Text = KlsYll.Hrs_Pln(pre).ToString("dddd d MMMM yyyy")
                 lar = 1
                 pre = a + 1
             Else
@@ -543,7 +543,7 @@ Public Class Morf_YLL
             End If
         End With
         Me.Controls.Add(BttnPrs(col))
-        AddHandler BttnPrs(col).Click, AddressOf BttnPrs_Click
+        AddHandler BttnPrs(col).Click, Sub(s As Object, ev As EventArgs) BttnPrs_Click(s, TryCast(ev, MouseEventArgs))
         AddHandler BttnPrs(col).KeyDown, AddressOf Touche_KeyDowned
     End Sub
 
@@ -1170,6 +1170,7 @@ Public Class Morf_YLL
                     Rafraichir_LLcEnCours()
                 Else
                     .CRespect = OldRespect
+                    .LLibre = Not .LLibre
                 End If
             End With
         End If
@@ -1723,7 +1724,7 @@ Public Class Morf_YLL
             .Location = New System.Drawing.Point((Col - DebColYll) * (BttnYllLLc_Lar + 3) + Décal_J, HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll))
             .Name = "Lbx" & CStr(Col) & "Lby" & CStr(Lin)
             .Size = New System.Drawing.Size(BttnYllLLc_Lar, LblLLC_Hau - 3)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
             .ContextMenuStrip = ContextMS_YLL
         End With
@@ -1777,7 +1778,7 @@ Public Class Morf_YLL
             .Name = "Tot" & CStr(col)
             LblTot_Name(col) = .Name
             .Size = New System.Drawing.Size(BttnYllLLc_Lar, LblJrs_Hau)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.MiddleCenter
         End With
         Me.Controls.Add(LblTot(col))
@@ -2313,11 +2314,13 @@ Public Class Morf_YLL
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
                     ' Texts longer than 6 characters switch to a narrower font to fit the cell
                     ' width.
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", CSng(TailleFontYllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", CSng(TailleFontYllBttnPrs), FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", CSng(TailleFontYllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 Else
                     LblTot(col).Text = ""
                 End If
@@ -2390,11 +2393,13 @@ Public Class Morf_YLL
                     LblTot(col).Text = ""
                 Else
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", CSng(TailleFontYllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", CSng(TailleFontYllBttnPrs), FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", CSng(TailleFontYllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next col
         Else
