@@ -375,15 +375,17 @@ Partial Public Class Morf_YNT
             .ReturnToBack = False
             .ReadyForReset = False
             Montrer_BttnReset()
-            MorfCop.Rafraichir()
+            If MorfCop IsNot Nothing Then
+                MorfCop.Rafraichir()
 
-            MorfCop.BackColor = BCoulOptInfo_Rech
-            MorfCop.ForeColor = FCoulOptInfo_Rech
-            MorfCop.Refresh()
-            ' The copilot position is saved before the search so RestitutionDeSol can put the
-            ' window back at the same place.
-            MemLocX = MorfCop.Location.X
-            MemLocY = MorfCop.Location.Y
+                MorfCop.BackColor = BCoulOptInfo_Rech
+                MorfCop.ForeColor = FCoulOptInfo_Rech
+                MorfCop.Refresh()
+                ' The copilot position is saved before the search so RestitutionDeSol can put the
+                ' window back at the same place.
+                MemLocX = MorfCop.Location.X
+                MemLocY = MorfCop.Location.Y
+            End If
             Bttn_Sol_AuMax(0)
             With Bttn_Sol
                 .BackColor = BCoulOptInfo_Rech
