@@ -620,7 +620,7 @@ Partial Public Class Morf_YNT
         ' DOUBLES LABELS DES TOTAUX DES ECARTS.
 
         Lbl_TitrEcarTot.Location = New Point(1, HMrg_Bord_Pln + LiDYllMax * (BttnYllLLc_Hau + SautLblYll))
-        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 2)
+        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 3)
 
         Lbl_TitrEcarZon.Location = New Point(1 + EcartDe_Lar + 4 + 1, Lbl_TitrEcarTot.Location.Y)
         Lbl_TotEcarZon.Location = New Point(Lbl_TitrEcarZon.Location.X, Lbl_EcarTot.Location.Y)
