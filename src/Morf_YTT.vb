@@ -901,7 +901,7 @@ Public Class Morf_YTT
     Public Sub Rafraichir_Thème()
         Colorer_Me()
         ColorAll_CptVis() : ColorAll_CptAtt()
-        Rafraichir_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
+        Afficher_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
         Me.Refresh()
     End Sub
 
@@ -922,7 +922,7 @@ Public Class Morf_YTT
                 If MorfDgt IsNot Nothing Then MorfDgt.Colorer_PanelVisOtt()
             ' The gap buttons on MorfYnt follow the reached-counter colour only while zeroing is
             ' off.
-            Case "LblCptAtt" : ColorAll_CptAtt() : If Not KlsYll.Zérotage Then If MorfYnt IsNot Nothing Then MorfYnt.ColorAll_Bttn_EcarDeVis()
+            Case "LblCptAtt" : ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage() : If Not KlsYll.Zérotage Then If MorfYnt IsNot Nothing Then MorfYnt.ColorAll_Bttn_EcarDeVis()
             Case "BttnModShared" : Afficher_BttnModShared() : If KlsYll.ModShared Then ColorAll_CptVis()
         End Select
         ControlNameSelected = "" : Me.Refresh()
