@@ -84,10 +84,10 @@ Partial Module OBase
             Dim Nom_OldVac As String = Rep_RePlan & Path.GetFileNameWithoutExtension(Nom_FiVac) & Extens_FiVac
 
             If My.Computer.FileSystem.FileExists(Nom_OldVac) Then
+                Dim No_OldVac As Integer
 
                 Try
 
-                    Dim No_OldVac As Integer
                     Dim I As Integer
                     Dim TailloldVac As Integer
                     Dim MhrDeb As Stc_Mhr = Nothing : MhrDeb.init(0, 0)
@@ -131,6 +131,8 @@ Partial Module OBase
 
                     My.Computer.FileSystem.DeleteFile(Nom_OldVac)
                 Catch ex As Exception
+                    FileClose(No_FiVac)
+                    If No_OldVac <> 0 Then FileClose(No_OldVac)
                     MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiVac, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
@@ -612,11 +614,11 @@ Partial Module OBase
         End Sub
 
         ''' <summary>
-        ''' The stored name is compared untrimmed against the trimmed argument.
+        ''' The stored name, without its trailing padding, is compared against the trimmed argument.
         ''' </summary>
         Public Function AptExiste(VNom As String) As Boolean
             For Each Appt As Stc_Apt In VacApt
-                If Appt.NomApt = VNom.Trim(" "c) Then Return True
+                If RTrim(Appt.NomApt) = VNom.Trim(" "c) Then Return True
             Next
             Return False
         End Function
