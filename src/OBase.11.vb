@@ -223,6 +223,7 @@ Partial Module OBase
         For Each foo As String In Allfiles
           Fichier = FreeFile()
           FileOpen(Fichier, foo, OpenMode.Binary, , , Taille_StcDgt)
+          Try
           ' Calcul du nombre de structures enregistrés dans le fichier 
           Dim Nbr_Stc As Integer = CInt(FileLen(foo) / Taille_StcDgt)
 
@@ -236,7 +237,9 @@ Partial Module OBase
             ' Enregistrement du membre
             FilePut(Fichier, EltDgt, CLng(1 + Taille_StcDgt * (i - 1)))
           Next
-          FileClose(Fichier)
+          Finally
+            FileClose(Fichier)
+          End Try
         Next
 
       Catch ex As Exception
