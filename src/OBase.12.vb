@@ -39,6 +39,7 @@ Partial Module OBase
                     FileClose(NoF)
                 Next
             Catch ex As Exception
+                If NoF > 0 Then FileClose(NoF)
                 MsgBox(ex.ToString)
             End Try
             ' The reload runs even after an error, so lstGnt matches whatever was renamed.
@@ -317,6 +318,7 @@ Partial Module OBase
                 For Each I In lstFic
                     AncFic = I
                     NomFic = I
+                    If Not EstAncFormat(I) Then Continue For
                     ' The file is renamed with "_old" and rewritten under its original name in the
                     ' new format. The old copy is deleted only after all its records are
                     ' converted.
@@ -338,11 +340,31 @@ Partial Module OBase
                     My.Computer.FileSystem.DeleteFile(AncFic)
                 Next
             Catch ex As Exception
+                FileClose(No_FiGnt)
+                If NoNF > 0 Then FileClose(NoNF)
+                If AncFic IsNot Nothing AndAlso AncFic <> NomFic AndAlso My.Computer.FileSystem.FileExists(AncFic) Then
+                    If My.Computer.FileSystem.FileExists(NomFic) Then My.Computer.FileSystem.DeleteFile(NomFic)
+                    My.Computer.FileSystem.RenameFile(AncFic, Path.GetFileName(NomFic))
+                End If
                 ' On failure the remaining files are skipped and SinceLastSess is cleared.
                 System.Windows.Forms.MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & NomFic, "Planificotron  ⭍ ⭍ ", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                 My.Settings.SinceLastSess = False
             End Try
         End Sub
+        Private Function EstAncFormat(ByVal Fic As String) As Boolean
+            Dim G As New Stc_Gnt
+            If FileLen(Fic) = 0 Then Return False
+            Dim NoFT As Int32 = FreeFile()
+            FileOpen(NoFT, Fic, OpenMode.Binary, , , Taille_StcGnt)
+            Try
+                FileGet(NoFT, G, 1 + 1 * Taille_StcGnt)
+                Return Not G.ValidStruc
+            Catch ex As Exception
+                Return True
+            Finally
+                FileClose(NoFT)
+            End Try
+        End Function
         Public Sub Reborn()
             If My.Computer.FileSystem.FileExists(Nom_FiGnt) Then
                 My.Computer.FileSystem.DeleteFile(Nom_FiGnt)
