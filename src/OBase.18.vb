@@ -227,7 +227,7 @@ Partial Module OBase
                                     Dim maxi = MaxLongBttnTextSurSel()
                                     For i = pre_Col To der_Col
 
-                                        .Columns(PreColExc_PourALL + i).ColumnWidth = Math.Round((maxi * My.Settings.LarCellExcel) / 12)
+                                        .Columns(PreColExc_PourALL + i).ColumnWidth = maxi
                                     Next
 
                                     Creer_CelTitrEtTribs(RefAppExcel)
