@@ -40,6 +40,7 @@ Partial Module OBase
                 ' An existing file is never overwritten; the user gets a cancelled-copy message
                 ' instead.
                 If Not My.Computer.FileSystem.FileExists(fic.Trim(" "c)) Then
+                    Dim fs As System.IO.FileStream = Nothing
                     Try
                         If String.IsNullOrEmpty(fic) Then
                             rawdata = Now
@@ -58,7 +59,7 @@ Partial Module OBase
                             End If
                         End If
 
-                        Dim fs As New System.IO.FileStream(fic & ".pdf", System.IO.FileMode.Create)
+                        fs = New System.IO.FileStream(fic & ".pdf", System.IO.FileMode.Create)
                         Dim writer As PdfWriter = PdfWriter.GetInstance(doc, fs)   '  Création d'un écrivain 
 
                         doc.Open()
@@ -95,14 +96,14 @@ Partial Module OBase
                             colWidths(I) = FSC
                         Next
 
-                        Dim WD_Doc As Single = PageSize.A4.Width
+                        Dim WD_Doc As Single = doc.PageSize.Width
                         Dim nbr As Single = colWidths(0) + (NbrCol - 2) * colWidths(1) + colWidths(NbrCol - 1)
                         ' Converts the relative widths into points so that AjustTextToCell can fit
                         ' text to the real cell width.
                         Dim WDC1 As Single = (colWidths(0) / nbr) * WD_Doc * table.WidthPercentage / 100
                         ' From here on FSC holds a day-column width in points, no longer a
                         ' relative width. With 31 days, nbr ≈ 7 + 31 × 2.87 + 4 ≈ 100, so FSC ≈
-                        ' 2.87 / 100 × A4.Width × 0.95.
+                        ' 2.87 / 100 × page width × 0.95.
                         FSC = (colWidths(1) / nbr) * WD_Doc * table.WidthPercentage / 100
                         Dim WDC2 As Single = (colWidths(NbrCol - 1) / nbr) * WD_Doc * table.WidthPercentage / 100
 
@@ -279,6 +280,9 @@ Partial Module OBase
                         doc.Close()
 
                     Catch ex As Exception
+                        If fs IsNot Nothing Then
+                            fs.Close()
+                        End If
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt & ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                     End Try
                 Else
