@@ -48,7 +48,7 @@ Partial Module OBase
         Try
             Return Réponse_Bool_Sign(Titr , Mess01 , Mess02 , Sign , Box_Ok , TypIcon , intX , intY)
         Catch ex As System.Exception
-            Return MsgBox(Mess01 & vbNewLine & vbNewLine & Mess02 , MsgBoxStyle.OkOnly , Titr) = MsgBoxResult.Yes
+            Return MsgBox(Mess01 & vbNewLine & vbNewLine & Mess02 , MsgBoxStyle.OkOnly , Titr) = MsgBoxResult.Ok
         End Try
     End Function
 
@@ -129,7 +129,7 @@ Partial Module OBase
         Try
             Return Réponse_BoolBig_Sign(Titr , Mess01 , Mess02 , Sign , Box_Ok , TypIcon , intX , intY)
         Catch ex As System.Exception
-            Return MsgBox(Mess01 & vbNewLine & vbNewLine & Mess02 , MsgBoxStyle.OkOnly , Titr) = MsgBoxResult.Yes
+            Return MsgBox(Mess01 & vbNewLine & vbNewLine & Mess02 , MsgBoxStyle.OkOnly , Titr) = MsgBoxResult.Ok
         End Try
     End Function
 
@@ -564,7 +564,7 @@ Partial Module OBase
     Public Function MhrEnStringNorm(Mhr As Stc_Mhr) As String
 
         Dim Rest As String = ""
-        ' Minutes below 10 get a leading zero, and hours below 10 are padded to two digits. The "-
+        ' Minutes below 10 get a leading zero, and hours 1 to 9 are padded to two digits. The "-
         ' " prefix is written only when hr is 0; otherwise the sign comes from hr itself.
         If Math.Abs(Mhr.mn) < 10 Then
             If Mhr.hr = 0 Then
@@ -574,7 +574,7 @@ Partial Module OBase
                     Rest = "00 " & Lbl_h_Txt & " " & "0" & Math.Abs(Mhr.mn).ToString
                 End If
             Else
-                If Mhr.hr > 9 Then
+                If Mhr.hr > 9 Or Mhr.hr < 0 Then
                     Rest = Mhr.hr.ToString & " " & Lbl_h_Txt & " " & "0" & Math.Abs(Mhr.mn).ToString
                 Else
                     Rest = "0" & Mhr.hr.ToString & " " & Lbl_h_Txt & " " & "0" & Math.Abs(Mhr.mn).ToString
@@ -588,7 +588,7 @@ Partial Module OBase
                     Rest = "00 " & Lbl_h_Txt & " " & "" & Math.Abs(Mhr.mn).ToString
                 End If
             Else
-                If Mhr.hr > 9 Then
+                If Mhr.hr > 9 Or Mhr.hr < 0 Then
                     Rest = Mhr.hr.ToString & " " & Lbl_h_Txt & " " & Math.Abs(Mhr.mn).ToString
                 Else
                     Rest = "0" & Mhr.hr.ToString & " " & Lbl_h_Txt & " " & Math.Abs(Mhr.mn).ToString
