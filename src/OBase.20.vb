@@ -147,9 +147,9 @@ Partial Module OBase
                 ' before ColDeb.
                 Return LLcPln(ColFin, Lin).ComptT - LLcPln(ColDeb - 1, Lin).ComptT
             Else
-                ' With ColDeb 0 there is no earlier column, so the total at column 0 itself is
-                ' subtracted and columns 1..ColFin are counted.
-                Return LLcPln(ColFin, Lin).ComptT - LLcPln(0, Lin).ComptT
+                ' With ColDeb 0 there is no earlier column, so the whole total at ColFin is
+                ' returned and columns 0..ColFin are counted.
+                Return LLcPln(ColFin, Lin).ComptT
             End If
         End Function
         Public Function CptConsec_r(ByVal ColDeb As Integer, ByVal ColFin As Integer, ByVal Lin As Integer) As Integer
