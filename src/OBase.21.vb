@@ -337,7 +337,7 @@ Partial Module OBase
                                         End If
                                     End If
                                 Else
-                                    .IdTask = ClsVac.Id_TouVa
+                                    If Col >= PremKoall And Col <= DernKoall Then .IdTask = ClsVac.Id_TouVa
                                 End If
                             End With
                             Index += 1
@@ -445,7 +445,7 @@ Partial Module OBase
             ' An existing file is never overwritten. The user gets a message instead.
             If Not My.Computer.FileSystem.FileExists(NomProd.Trim(" ")) Then
                 Try : FileOpen(NumFic, NomProd.Trim(" "), OpenMode.Binary, , , LngElt)
-                Catch Ex As Exception : Enr_Etat_Ok = False
+                Catch Ex As Exception : Enr_Etat_Ok = False : Call MonDial_Ok(Copie_Cancelled_Txt, Ex.Message, "", Ico_Finger)
                 End Try
                 ' If FileOpen throws, nothing is written and no view is refreshed.
                 If Enr_Etat_Ok Then
