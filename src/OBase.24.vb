@@ -232,6 +232,9 @@ Partial Module OBase
             End If
 
             LLcPln(Col, Lin).IdTask = TaVacOld
+            LLcPln(Col, Lin).ComptT = LLcPln(Col - 1, Lin).ComptT + ClsVac.lstVac(TaVacOld).HTGlobal + LLcPln(Col, Lin).ComptAnn
+            For BoucC = Col + 1 To Lundi : CalculCompt_r(BoucC, Lin, LLcPln(BoucC, Lin).IdTask) : Next
+            For BoucC = Lundi + 1 To Col + ConsecAval : LLcPln(BoucC, Lin).ComptT = LLcPln(BoucC - 1, Lin).ComptT + ClsVac.lstVac(LLcPln(BoucC, Lin).IdTask).HTGlobal + LLcPln(BoucC, Lin).ComptAnn : Next
         End Function
 
         ''' <summary>
@@ -374,6 +377,7 @@ Partial Module OBase
                 If Not SolutEnCours And Not PlanTempo Then
                     With LLcPln(col, Lin0).RefCll
                         ClsBlp.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid1).NomVac
+                        ClsBlp.Enreg_Bloc(.IdBlc)
                     End With
 
                     With LLcPln(col, Lin1).RefCll
@@ -593,8 +597,10 @@ Partial Module OBase
                 End If
             Next
             ' Mise à jours du COMPTEUR
-            colorig = ColZon(colDeb)
-            ' Counters are rebuilt once after the loop, starting from colDeb's zone column.
+            colorig = -1
+            For BoucCol = colDeb To colFin : If colorig < 0 Then colorig = ColZon(BoucCol)
+            Next
+            ' Counters are rebuilt once after the loop, starting from the first zone column in the range.
             If colorig > -1 Then
                 For BoucZ = colorig To ColMaxZon
                     CalculCompt_z(BoucZ, figZon, LLcZon(BoucZ, figZon).IdTask)
