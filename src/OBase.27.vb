@@ -87,13 +87,13 @@ Partial Module OBase
           If EstOffBanSol_Right(idcol, Lin, EltKol) Then Return False
 
           ' Only at DernKoall is the following Saturday–Sunday pair checked ahead. LLcPln must
-          ' hold a column at DernKoall + 1. In this variant only a TouVa already on the following
-          ' day blocks; an EltKol of TouVa does not.
+          ' hold a column at DernKoall + 1. A TouVa on the following day or an EltKol of TouVa
+          ' blocks.
           If idcol = DernKoall Then
             If Opt_UNIWE Then
               If LLcPln(idcol + 1, Lin).IdTask <> EltKol Then
                 If Not (LLcPln(idcol, Lin).Forced Or LLcPln(idcol + 1, Lin).Forced) Then
-                  If (LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                  If (LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa) Or (EltKol = ClsVac.Id_TouVa) Then
                     BlocOfSol(idcol, Lin, 9) += 1
                     Return False
 
