@@ -34,6 +34,7 @@ Partial Module OBase
             If If(LstSol.Count > 0, SomEcarDeVisOtt < LstSol(LstSol.Count - 1).TotEcarot, True) Or LstSol.Count < My_Settings_MaxSolRet Then
 
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For Ix = 0 To LstSol.Count - 1
                         ' The new solution goes before the first entry it strictly beats. On an
                         ' equal TotEcarot it goes before that entry only if its AgrégaMixtion
@@ -76,13 +77,14 @@ Partial Module OBase
 
         Public Sub CréerDeepSolComb(ByRef SolComb As List(Of BigInteger))
             Dim ColDeCombiAnalse As BigInteger
+            Dim Base As New BigInteger(ClsVac.lstVac.Count + 1)
 
             For i = PremKoall To DernKoall
                 ColDeCombiAnalse = 0
                 For j = 0 To LiDAllMax - 1
-                    ' Each row adds IdTask times a power of ten. For rows 0, 1 and 2 holding tasks
-                    ' 3, 1 and 2, the column code is 3 + 10 + 200 = 213.
-                    ColDeCombiAnalse = ColDeCombiAnalse + (LLcPln(i, j).IdTask * 10 ^ j)
+                    ' Each row adds IdTask times a power of Base. With a Base of 10, rows 0, 1 and 2
+                    ' holding tasks 3, 1 and 2 give the column code 3 + 10 + 200 = 213.
+                    ColDeCombiAnalse = ColDeCombiAnalse + (LLcPln(i, j).IdTask * BigInteger.Pow(Base, j))
                 Next
                 SolComb.Add(ColDeCombiAnalse)
             Next
@@ -137,6 +139,7 @@ Partial Module OBase
             If If(LstSol.Count > 0, SomEcarDeVisOtt < LstSol(LstSol.Count - 1).TotEcarot, True) Or LstSol.Count < My_Settings_MaxSolRet Then
 
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For Ix = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(Ix).TotEcarot Then
                             IxSol = Ix
