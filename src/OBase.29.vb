@@ -197,11 +197,11 @@ Partial Module OBase
                             End If
                         End If
                     Next h
-                ' Type 4 tests only DDispo and Forced, so external cells can match here.
+                ' Type 4 tests DDispo, Externe and Forced, so external cells do not match here.
                 Case = 4
                     For h As Integer = ColDeb To ColFin
                         If LLcPln(h, Lin).IdTask = UnVid Then
-                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Forced) Then
+                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Externe) And Not (LLcPln(h, Lin).Forced) Then
                                 Return True
                             End If
                         End If
@@ -302,16 +302,16 @@ Partial Module OBase
                             If LLcPln(h, Lin).IdTask = UnVid Then Return True
                         End If
                     Next h
-                ' As in VacExist, type 4 does not test Externe.
+                ' As in VacExist, type 4 excludes external cells.
                 Case = 4
                     For h As Integer = PreColRet To PremKoall - 1
                         If LLcPln(h, Lin).IdTask = UnVid Then
-                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Forced) Then Return True
+                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Externe) And Not (LLcPln(h, Lin).Forced) Then Return True
                         End If
                     Next h
                     For h As Integer = DernKoall + 1 To DerColRet
                         If LLcPln(h, Lin).IdTask = UnVid Then
-                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Forced) Then Return True
+                            If LLcPln(h, Lin).DDispo And Not (LLcPln(h, Lin).Externe) And Not (LLcPln(h, Lin).Forced) Then Return True
                         End If
                     Next h
                 Case = 5
