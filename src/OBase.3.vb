@@ -167,9 +167,9 @@ Partial Module OBase
             If BarreProAll Is Nothing = False And BarreProAllVis = True Then
                 If BarreProYll Is Nothing = False And BarreProYllVis = True Then
                     If FormCop Is Nothing = False Then
-                        ' Example: FormAll at Y 0 and 300 high with a 40 high bar puts FormCop at
-                        ' Y 350 and the bar at 310, leaving a 10 px gap under FormAll.
-                        FormCop.Location = New Point(FormCop.Location.X, FormAll.Location.Y + FormAll.Size.Height + BarreProAll.Size.Height + 10)
+                        ' Example: FormAll at Y 0 and 300 high with two 40 high bars puts FormCop at
+                        ' Y 390 and the bars at 350 and 310, leaving a 10 px gap under FormAll.
+                        FormCop.Location = New Point(FormCop.Location.X, FormAll.Location.Y + FormAll.Size.Height + BarreProAll.Size.Height + BarreProYll.Size.Height + 10)
                         BarreProAll.Location = New Point(FormCop.Location.X, FormCop.Location.Y - BarreProAll.Size.Height)
 
                         BarreProYll.Location = New Point(FormCop.Location.X, BarreProAll.Location.Y - BarreProYll.Size.Height)
@@ -246,7 +246,11 @@ Partial Module OBase
                         ProgressYll.Location = New Point(ProgressAll.Location.X + ProgressAll.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressYll.Size.Height)
                     End If
                 Else
-                    ProgressAll.Location = New Point(FormCop.Location.X + FormCop.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressAll.Size.Height)
+                    If FormCop Is Nothing = True Then
+                        ProgressAll.Location = New Point(0, FormAll.Location.Y + FormAll.Size.Height + 10)
+                    Else
+                        ProgressAll.Location = New Point(FormCop.Location.X + FormCop.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressAll.Size.Height)
+                    End If
                 End If
             Else
                 If ProgressYll Is Nothing = False And BarreProYllVis = False Then
@@ -269,7 +273,11 @@ Partial Module OBase
                         ProgressYll.Location = New Point(ProgressAll.Location.X + ProgressAll.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressYll.Size.Height)
                     End If
                 Else
-                    ProgressAll.Location = New Point(FormCop.Location.X + FormCop.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressAll.Size.Height)
+                    If FormCop Is Nothing = True Then
+                        ProgressAll.Location = New Point(0, FormYll.Location.Y + FormYll.Size.Height + 10)
+                    Else
+                        ProgressAll.Location = New Point(FormCop.Location.X + FormCop.Size.Width, FormCop.Location.Y + FormCop.Size.Height - ProgressAll.Size.Height)
+                    End If
                 End If
             Else
                 If ProgressYll Is Nothing = False And BarreProYllVis = False Then
