@@ -544,6 +544,7 @@ Partial Module OBase
                     ' LstBackSol. Afterwards the index is pulled back to the last entry, or to -1
                     ' when none is left.
                     LstBackSol.RemoveAt(IdBackEnCours)
+                    BackLib.RemoveAt(IdBackEnCours)
                     '--------------------
                     NumDeBackSol.RemoveAt(IdBackEnCours)
                     NivDeProfBack.RemoveAt(IdBackEnCours)
