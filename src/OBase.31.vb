@@ -345,7 +345,6 @@ Partial Module OBase
                                     TypOfBloc.Insert(NbrOfBloc.Count, Typ)
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(Col, Lin, Typ))
                                 End If
-                                NumDeSolRet += 1
                             Else
                                 ' On remplace s'il y a un bloct. sup. trouvé ds la Sol. qui n'a pas encore été retenu : J > -1 
                                 ' On supprime le dernier au rang "NbrOfBloc.Count - 1" , on réinsère le nouveau "bloct. sup." à la place de "J" ! 
