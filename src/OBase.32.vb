@@ -62,9 +62,9 @@ Partial Module OBase
 
             End With
 
-            ' A name shorter than two characters makes Substring throw
-            ' ArgumentOutOfRangeException.
-            RefAppExcel.Cells(1, PreColExc_PourYLL + col) = ClsGnt.lstGnt(IdGnt_Col(col)).NomGnt.Substring(0, 2)
+            ' A name shorter than two characters is written whole.
+            Dim NomGnt As String = ClsGnt.lstGnt(IdGnt_Col(col)).NomGnt
+            RefAppExcel.Cells(1, PreColExc_PourYLL + col) = NomGnt.Substring(0, Math.Min(2, NomGnt.Length))
 
         End Sub
 
