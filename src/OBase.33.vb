@@ -92,7 +92,7 @@ Partial Module OBase
                     .borders.linestyle = 1
                     .HorizontalAlignment = 3 'TEXTE CENTRÉ
                     .VerticalAlignment = 2 'TEXTE CENTRÉ
-                    .Borders.Weight = 2 ' MES BORdures extérieures sont un peu plus épaisses , pour rendre plus lisible les limites de mes cases doubles
+                    .Borders.Weight = Excel.XlBorderWeight.xlMedium ' MES BORdures extérieures sont un peu plus épaisses , pour rendre plus lisible les limites de mes cases doubles
                     Colorer_CelCpt_Visés(Lin, RefAppExcel)
                 End With
                 RefAppExcel.Cells(PreLinExc_PourYLL + 2 * Lin, DerColExc_PourYLL + 2) = MnsEnString(CptVisOtt(Lin))
@@ -103,8 +103,8 @@ Partial Module OBase
         ''' </summary>
         Private Sub Créer_CelNom_Stat(Lin As Integer, ByRef RefAppExcel As Excel.Application)
             Dim prenom As String, nom As String
-            ' An empty first name makes Substring throw here.
-            prenom = ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' Only the first letter of the first name is kept; an empty first name stays empty.
+            prenom = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             nom = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
             ' Names longer than 15 characters keep their first 14. A name of exactly 15 is kept
             ' whole.
