@@ -4,7 +4,7 @@ Partial Module OBase
         ''' <summary>
         ''' For each working cell, extends the run back and forward and takes the counter
         ''' difference. Two cells back and three forward from column 10 give ComptT(13) - ComptT(7).
-        ''' The run must not reach column 0.
+        ''' A run reaching column 0 is measured from column 0.
         ''' </summary>
         Public Function MaxMnsConsec_SurZon(Lin As Integer) As Integer
             Dim VConsec As Integer, VMaxConsec As Integer, CConsecEnAval As Integer, CConsecEnAmont As Integer
@@ -15,7 +15,7 @@ Partial Module OBase
                 If LLcPln(col, Lin).IdTask <> ClsVac.Id_TouVa Then
                     CConsecEnAval = ConsecEnAval(col, Lin)
                     CConsecEnAmont = ConsecEnAmont(col, Lin)
-                    VConsec = CptConsec_r(col - CConsecEnAmont, col + CConsecEnAval, Lin)
+                    VConsec = CptConsec_m(col - CConsecEnAmont, col + CConsecEnAval, Lin)
                     If VConsec > VMaxConsec Then VMaxConsec = VConsec
                 End If
             Next
@@ -32,7 +32,7 @@ Partial Module OBase
                 If LLcPln(col, Lin).IdTask <> ClsVac.Id_TouVa Then
                     CConsecEnAval = ConsecEnAval(col, Lin)
                     CConsecEnAmont = ConsecEnAmont(col, Lin)
-                    VConsec = CptConsec_r(col - CConsecEnAmont, col + CConsecEnAval, Lin)
+                    VConsec = CptConsec_m(col - CConsecEnAmont, col + CConsecEnAval, Lin)
                     If VConsec > VMaxConsec Then VMaxConsec = VConsec
                 End If
             Next
