@@ -236,7 +236,7 @@ Partial Module OBase
 
                 ' Starts from the week's Monday, not from Col, so every column recomputed above is
                 ' brought back in line, including the extension past Sunday.
-                For L = VrSavNuCAS To ClsByc.DerColOtt
+                For L = VrSavNuCAS To Math.Max(ClsByc.DerColOtt, Math.Max(ColPrmLC, Col + AvaEBan))
                     CalculCompt_m(L, Lin, LLcPln(L, Lin).IdTask)
                 Next
             End If
@@ -283,6 +283,9 @@ Partial Module OBase
                 ComptColOk_r_MinHebPlus = nC >= ClsByc.TabBlc(.RefCll.IdBlc).MinMnsHebdom(.RefCll.IdLin)
             End With
             LLcPln(Col, Lin).IdTask = VidSauv
+            For L = Col To ColPrmLC
+                CalculCompt_r(L, Lin, LLcPln(L, Lin).IdTask)
+            Next
         End Function
 
         ''' <summary>
@@ -374,6 +377,9 @@ Partial Module OBase
                 RefOfBloc = 0
             End If
             LLcPln(Col, Lin).IdTask = VidSauv         'RESTITUÉ
+            For L = Col To Math.Max(ColPrmLC, Col + ConsecEnAval(Col, Lin))
+                CalculCompt_r(L, Lin, LLcPln(L, Lin).IdTask)
+            Next
 
         End Function
 
@@ -520,6 +526,7 @@ Partial Module OBase
                 If Not SolutEnCours And Not Plantempo Then
                     With LLcPln(col, Lin0).RefCll
                         ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid1).NomVac
+                        ClsByc.Enreg_Bloc(.IdBlc)
                     End With
                     With LLcPln(col, Lin1).RefCll
                         ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid0).NomVac
@@ -536,6 +543,7 @@ Partial Module OBase
                         If Not SolutEnCours And Not Plantempo Then
                             With LLcPln(col + JrsParCyc, Lin0).RefCll
                                 ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid1).NomVac
+                                ClsByc.Enreg_Bloc(.IdBlc)
                             End With
                             With LLcPln(col + JrsParCyc, Lin1).RefCll
                                 ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid0).NomVac
@@ -549,6 +557,7 @@ Partial Module OBase
                         If Not SolutEnCours And Not Plantempo Then
                             With LLcPln(col - JrsParCyc, Lin0).RefCll
                                 ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid1).NomVac
+                                ClsByc.Enreg_Bloc(.IdBlc)
                             End With
                             With LLcPln(col - JrsParCyc, Lin1).RefCll
                                 ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = ClsVac.lstVac(Vid0).NomVac
