@@ -643,8 +643,8 @@ Partial Module OBase
                     If NewMaxTime > 0 Then ' Lim Inf temporary
                         If NewMaxTime > 36000 Then NewMaxTime = 36000 ' Lim Sup temporary
                         MaxTimeForNewSol = NewMaxTime * 1000
-                        TimeSinceLastSol = CInt(ChronoYllQuest.ElapsedMilliseconds)
                         ChronoYllQuest.Restart()
+                        TimeSinceLastSol = CInt(ChronoYllQuest.ElapsedMilliseconds)
                     Else 'Si NewMaxTime = 0 stop
                         BarreProYll_Closing = True
                         StopReChe = True
@@ -749,7 +749,7 @@ Partial Module OBase
             For IdxCol = PremKoyll To DernKoyll Step +1
                 StrDeCol = 0
                 For IdxLin = 0 To LiDYllMax - 1
-                    StrDeCol += CType(LLcPln(IdxCol, IdxLin).IdTask * 10 ^ IdxLin, BigInteger)
+                    StrDeCol += New BigInteger(CLng(LLcPln(IdxCol, IdxLin).IdTask)) << (32 * IdxLin)
                 Next
                 SolComb.Add(StrDeCol)
             Next
