@@ -121,4 +121,65 @@ Public Class MonthlySessionTests
         Assert.False(ForcéVidé)
         Assert.Equal(Après, Ui.Vus.Count)
     End Sub
+
+    ' Writes the file anew with records of an earlier version's layout, as that version left it.
+    Private Shared Sub ÉcrireAncien(Chemin As String, Records As IEnumerable(Of ValueType))
+        File.Delete(Chemin)
+        Dim N = FreeFile()
+        FileOpen(N, Chemin, OpenMode.Binary)
+        For Each R In Records : FilePut(N, R) : Next
+        FileClose(N)
+    End Sub
+
+    ''' <summary>
+    ''' Opening a session whose staff file is still in the old layout converts it, and leaves the
+    ''' staff files of the other sessions, already in the current layout, as they are.
+    ''' </summary>
+    <Fact>
+    Public Sub OpeningASessionWithAnOldStaffFile_KeepsTheOtherSessionsStaff()
+        Ui.Run(Sub()
+                   Menu("Créer_Session_Click", "i24DgtAncien")
+                   Dim Ancienne = WindowsApplication.My.Settings.FicDeLastSess
+                   Dim FiDgt = OBase.ClsDgt.Nom_FiDgt
+                   Menu("Créer_Session_Click", "i24DgtGarde")
+                   OBase.ClsDgt.AjoutDgt(Agent("MARTIN", "Paul"), True)
+                   Dim Gardée = WindowsApplication.My.Settings.FicDeLastSess
+                   Dim Old As New Stc_OldDgt
+                   Old.Init()
+                   Old.NomDgt = "ANCIEN" : Old.PrenomDgt = "Jean"
+                   ÉcrireAncien(FiDgt, {Old})
+                   Menu("Ouvrir_SessionPlanning_Click", Ancienne)
+                   Menu("Ouvrir_SessionPlanning_Click", Gardée)
+                   Assert.Equal("i24DgtGarde", OBase.NomSessEnCours)
+                   Assert.True(OBase.ClsDgt.Index_LstDgt("MARTIN", "Paul") >= 0)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Opening a session whose service file is still in the old layout converts it, and leaves the
+    ''' service files of the other sessions, already in the current layout, as they are.
+    ''' </summary>
+    <Fact>
+    Public Sub OpeningASessionWithAnOldServiceFile_KeepsTheOtherSessionsServices()
+        Dim Avant As String() = Nothing, Après As String() = Nothing
+        Ui.Run(Sub()
+                   Menu("Créer_Session_Click", "i24GntAncien")
+                   Dim Ancienne = WindowsApplication.My.Settings.FicDeLastSess
+                   Menu("Créer_Session_Click", "i24GntGarde")
+                   Dim Gardée = WindowsApplication.My.Settings.FicDeLastSess
+                   Avant = OBase.ClsGnt.lstGnt.Select(Function(G) G.NomGnt.Trim()).ToArray()
+                   Dim Olds As New List(Of ValueType)
+                   For I = 0 To 9
+                       Dim Old As New Stc_OldGnt
+                       Old.Init("Ancien" & I)
+                       Olds.Add(Old)
+                   Next
+                   ÉcrireAncien(Ancienne, Olds)
+                   Menu("Ouvrir_SessionPlanning_Click", Ancienne)
+                   Menu("Ouvrir_SessionPlanning_Click", Gardée)
+                   Assert.Equal("i24GntGarde", OBase.NomSessEnCours)
+                   Après = OBase.ClsGnt.lstGnt.Select(Function(G) G.NomGnt.Trim()).ToArray()
+               End Sub)
+        Assert.Equal(Avant, Après)
+    End Sub
 End Class
