@@ -86,7 +86,8 @@ Partial Module OBase
                     My.Computer.FileSystem.DeleteFile(Nom_FiVac)
                     My.Computer.FileSystem.RenameFile(FicTmpVac, IO.Path.GetFileName(Nom_FiVac))
                 Catch FicEx As Exception
-
+                    If NoFicTmpVac <> 0 Then FileClose(NoFicTmpVac)
+                    MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiVac, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End Sub
@@ -245,6 +246,7 @@ Partial Module OBase
         Public Sub Copie_FiVac()
             Dim NoFicCopy As Integer, NoEnCopy As Integer
             NoFicCopy = FreeFile()
+            If My.Computer.FileSystem.FileExists(Rep_RePlan & NomTListe & Extens_FiVac) Then My.Computer.FileSystem.DeleteFile(Rep_RePlan & NomTListe & Extens_FiVac)
             FileOpen(NoFicCopy, Rep_RePlan & NomTListe & Extens_FiVac, OpenMode.Binary, , , Taille_StcVac)
             NoEnCopy = 1
             For I = 0 To lstVac.Count - 1
@@ -337,6 +339,7 @@ Partial Module OBase
             Dim NbreElt As Integer = lstVac.Count
             No_Vac = FreeFile()
             FileOpen(No_Vac, FiVacExt, OpenMode.Binary, , , Taille_StcVac)
+            Try
             Dim NbreEltLu As Integer = FileLen(FiVacExt) / Taille_StcVac
             For I = 1 To NbreEltLu
                 FileGet(No_Vac, StcLu, 1 + (I - 1) * Taille_StcVac)
@@ -349,7 +352,9 @@ Partial Module OBase
                     End If
                 End If
             Next
+            Finally
             FileClose(No_Vac)
+            End Try
             ' The file is saved and the indexes rebuilt only if at least one entry was added.
             If lstVac.Count > NbreElt Then
                 Enreg_FiVac()
