@@ -237,8 +237,10 @@ Partial Module OBase
                         FilePut(Fich, BlocCour, 1 + ((IdxBlc - 1) * Taille_StcBlc))
                     Next
                     FileClose(Fich)
+                    Fich = 0
                 Next
             Catch ex As Exception
+                If Fich > 0 Then FileClose(Fich)
                 MsgBox(ex.ToString)
             End Try
             InitTabBlc(IdOttEnCours)
