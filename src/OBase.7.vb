@@ -139,7 +139,7 @@ Partial Module OBase
                 Vi = AncLstQuo.FindIndex(Function(q) String.Equals(q.NomQuo, NomV))
                 If Vi > -1 Then
                     StcQ = AncLstQuo(Vi)  'StcQuo a même nom dans lstQuo et dans lstVac
-                    StcQ.IdLst = Vj - 1
+                    StcQ.IdLst = Vj
                 Else
                     StcQ.Init_ParVac(ClsVac.lstVac(Vj))   'StcQuo du nom de la nouvelle Vacation
                 End If
@@ -243,8 +243,8 @@ Partial Module OBase
             ' as the current file.
             If Moddal <> 0 Then Nfaqo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQta Else Nfaqo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQty
             If My.Computer.FileSystem.FileExists(Nfaqo) Then
+                Dim n_OFiQuo As Integer
                 Try
-                    Dim n_OFiQuo As Integer
                     Dim OldStcQ As New Stc_OldQuo
                     ' Init sizes both arrays to 100 elements before the structure is measured and
                     ' read.
@@ -258,8 +258,7 @@ Partial Module OBase
                     Dim VStcQuo As New Stc_Quo
                     VStcQuo.Init_ParOld(OldStcQ)
                     ' The old file is renamed before conversion so it is not found again under its
-                    ' own name. If conversion throws, the _old file stays and the conversion is
-                    ' not retried.
+                    ' own name. If conversion throws, the _old file gets its name back.
                     My.Computer.FileSystem.RenameFile(Nfaqo, System.IO.Path.GetFileName(Nfaqo) & "_old")
                     Nfaqo = Nfaqo & "_old"
                     FileOpen(Me.No_FiQuo, Me.Nom_FiQuo, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Me.Taille_StcQuo)
@@ -279,6 +278,11 @@ Partial Module OBase
                     ' stride.
                     My.Computer.FileSystem.DeleteFile(Nfaqo)
                 Catch ex As Exception
+                    FileClose(Me.No_FiQuo)
+                    If n_OFiQuo <> 0 Then FileClose(n_OFiQuo)
+                    If Nfaqo.EndsWith("_old") AndAlso My.Computer.FileSystem.FileExists(Nfaqo) Then
+                        My.Computer.FileSystem.RenameFile(Nfaqo, System.IO.Path.GetFileName(Nfaqo.Substring(0, Nfaqo.Length - 4)))
+                    End If
                     MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbNewLine & vbNewLine & Nom_FiQuo, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
