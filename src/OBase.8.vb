@@ -409,7 +409,7 @@ Partial Module OBase
 
         ''' <summary>
         ''' Moves bands Lin+1 to 9 up one place and refills band 9 with an empty band. NivBanOp
-        ''' drops by one to match.
+        ''' drops by one to match when band Lin is at or below it, and never below 0.
         ''' </summary>
         Private Sub SupprimPapos(ByVal Lin As Integer)
             For rgl As Integer = Lin To 8
@@ -418,7 +418,7 @@ Partial Module OBase
                 Next
             Next
             Papos(9).Init(NomVac)
-            NivBanOp -= 1
+            If Lin <= NivBanOp AndAlso NivBanOp > 0 Then NivBanOp -= 1
         End Sub
 
         ''' <summary>
