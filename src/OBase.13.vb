@@ -734,6 +734,7 @@ Partial Module OBase
                 ReDim Me.KolPln(ColMaxAll, LiDAllMax - 1)
                 Me.TotEcarot = Lst.TotEcarot
                 Me.TotEcarQuot = Lst.TotEcarQuot
+                Me.NivAgregaMix = Lst.NivAgregaMix
                 For j As Integer = 0 To LiDAllMax - 1
                     For i As Integer = 0 To ColMaxAll
                         Me.KolPln(i, j) = Lst.KolPln(i, j)
@@ -743,7 +744,6 @@ Partial Module OBase
                 ReDim Me.KolPln(ColMaxYll, LiDYllMax - 1)
                 Me.TotEcarot = Lst.TotEcarot
                 Me.TotEcarQuot = Lst.TotEcarQuot
-                ' NivAgregaMix is copied only in this branch.
                 Me.NivAgregaMix = Lst.NivAgregaMix
                 For j As Integer = 0 To LiDYllMax - 1
                     For i As Integer = 0 To ColMaxYll

@@ -90,10 +90,6 @@ Partial Module OBase
                                     TypOfBloc.Insert(NbrOfBloc.Count, scToT)
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(colo, scol, scToT))
                                 End If
-                                ' NumDeSolRet goes up only for entries added while the list is
-                                ' below MaxBlocAnalys. Message_Attente and Message_EndQuest read
-                                ' it to choose the date they show.
-                                NumDeSolRet += 1
 
                             Else
                                 If ColErr > -1 Then
