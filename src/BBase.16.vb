@@ -88,10 +88,10 @@ Partial Module BBase
             ' PrenomDgt must not be empty, because Substring(0, 1) throws on an empty string.
             Dim StrPrenomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1) ' réduire prénom à une lettre
             Dim StrNomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' Names longer than 20 characters keep only their first 19. A name of exactly 20
+            ' Names longer than 20 characters keep only their first 20. A name of exactly 20
             ' characters is kept whole.
             If StrNomDgt.Length > 20 Then ' laisser de la place pour futur nom & éviter bug formattage si nom trop long
-                StrNomDgt = StrNomDgt.Substring(0, 19)
+                StrNomDgt = StrNomDgt.Substring(0, 20)
             End If
 
             ' The name cell sits two columns to the right of the counter, at DerColExc_PourALL +

@@ -546,9 +546,9 @@ Partial Module OBase
             ' throw.
             Pre = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
             Nom = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).NomDgt
-            ' Names longer than 20 characters are cut to 19.
+            ' Names longer than 20 characters are cut to 20.
             If Nom.Length > 20 Then
-                Nom = Nom.Substring(0, 19)
+                Nom = Nom.Substring(0, 20)
             End If
             RefAppExcel.Cells(PreLinExc_PourAll + 2 * Lin, 1) = Pre & ". " & Nom
 

@@ -88,9 +88,9 @@ Partial Module OBase
             ' Substring(0, 1) throws if the first name is empty.
             Dim Pré As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
             Dim Nom As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' Names of up to 20 characters stay whole. A 25-character name keeps its first 19,
-            ' giving at most 22 characters once the initial and ". " are added.
-            If Nom.Length > 20 Then Nom = Nom.Substring(0, 19) 'pour raccourcir le nom de la cel
+            ' Names of up to 20 characters stay whole. A 25-character name keeps its first 20,
+            ' giving at most 23 characters once the initial and ". " are added.
+            If Nom.Length > 20 Then Nom = Nom.Substring(0, 20) 'pour raccourcir le nom de la cel
             RefAppExcel.Cells(PreLinExc_PourAll + 2 * Lin, DerColExc_PourALL + 4) = Pré + ". " + Nom
 
         End Sub
