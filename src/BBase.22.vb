@@ -525,6 +525,7 @@ Partial Module BBase
                 Dim IdexPos As Integer = -1
                 Dim NivDeAgrega As Integer = 0
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For Tru As Integer = 0 To LstSol.Count - 1
                         ' Without the aggregation or mix options, an equal score goes after all
                         ' existing equal scores.
@@ -653,6 +654,7 @@ Partial Module BBase
                 Dim IdexPos As Integer = -1
                 Dim NivDeAgrega As Integer = 0
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
+                    NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                     For Tru = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
                             IdexPos = Tru
