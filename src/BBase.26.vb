@@ -314,10 +314,10 @@ Partial Module BBase
             LettrePren = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
             NomCourt = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
 
-            ' Only names longer than 15 characters are shortened, and then to their first 14
+            ' Only names longer than 15 characters are shortened, and then to their first 15
             ' characters; a name of exactly 15 stays whole. A 20-character surname therefore shows
-            ' as its first 14, after the initial and ". ".
-            If NomCourt.Length > 15 Then NomCourt = NomCourt.Substring(0, 14)
+            ' as its first 15, after the initial and ". ".
+            If NomCourt.Length > 15 Then NomCourt = NomCourt.Substring(0, 15)
 
             '   Création dans les cellules relatives à la ligne
             RefAppExcel.Cells(PreLinExc_PourYLL + 2 * Lin, 1) =

@@ -59,8 +59,8 @@ Partial Module BBase
             ' The first name must be non-empty, or Substring throws.
             Dim Lettre As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
             Dim Deb_NomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' A name of 15 characters stays whole, but one of 16 or more is cut to 14.
-            If Deb_NomDgt.Length > 15 Then Deb_NomDgt = Deb_NomDgt.Substring(0, 14)
+            ' A name of 15 characters stays whole, and one of 16 or more is cut to 15.
+            If Deb_NomDgt.Length > 15 Then Deb_NomDgt = Deb_NomDgt.Substring(0, 15)
             With RefAppExcel.Cells(PreLinExc_PourYLL + 2 * Lin, DerColExc_PourYLL + 4)
                 If DgtRen(Lin) Then
                     .interior.color = QlsClr.ThèmEnCours.BCoulFormYNTRenfort
