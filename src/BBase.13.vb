@@ -283,9 +283,8 @@ Partial Module BBase
                 .VerticalAlignment = 2      'Centré
             End With
 
-            ' PrenomDgt must hold at least one character, since Substring(0, 1) throws on an empty
-            ' string.
-            PreNom = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' An empty first name gives an empty initial.
+            PreNom = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
 
             NomNom = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
             ' A name of 21 or more characters is cut to its first 20; a name of exactly 20 is kept

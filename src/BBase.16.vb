@@ -85,8 +85,8 @@ Partial Module BBase
 
         Private Sub Créer_CelNom_Stat(ByVal Lin As Integer, ByRef RefAppExcel As Microsoft.Office.Interop.Excel.Application) 'Ces étapes doivent être exécutées à chaque Exportation Excel
 
-            ' PrenomDgt must not be empty, because Substring(0, 1) throws on an empty string.
-            Dim StrPrenomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1) ' réduire prénom à une lettre
+            ' An empty first name gives an empty initial.
+            Dim StrPrenomDgt As String = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1) ' réduire prénom à une lettre
             Dim StrNomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
             ' Names longer than 20 characters keep only their first 20. A name of exactly 20
             ' characters is kept whole.

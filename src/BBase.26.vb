@@ -311,7 +311,7 @@ Partial Module BBase
             End With
 
             '       Troncagle éventuel
-            LettrePren = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            LettrePren = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             NomCourt = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
 
             ' Only names longer than 15 characters are shortened, and then to their first 15

@@ -56,8 +56,8 @@ Partial Module BBase
 
         Private Sub Créer_CelNom_Stat(ByVal Lin As Integer, ByRef RefAppExcel As Microsoft.Office.Interop.Excel.Application)
 
-            ' The first name must be non-empty, or Substring throws.
-            Dim Lettre As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' An empty first name gives an empty initial.
+            Dim Lettre As String = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             Dim Deb_NomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
             ' A name of 15 characters stays whole, and one of 16 or more is cut to 15.
             If Deb_NomDgt.Length > 15 Then Deb_NomDgt = Deb_NomDgt.Substring(0, 15)

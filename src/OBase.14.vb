@@ -542,9 +542,8 @@ Partial Module OBase
 
             MonAffExc = Nothing
 
-            ' Only the first letter of the first name is used. An empty first name makes Substring
-            ' throw.
-            Pre = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' Only the first letter of the first name is used; an empty first name gives none.
+            Pre = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).PrenomDgt, 1)
             Nom = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).NomDgt
             ' Names longer than 20 characters are cut to 20.
             If Nom.Length > 20 Then

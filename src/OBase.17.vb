@@ -85,8 +85,8 @@ Partial Module OBase
                 .VerticalAlignment = 2
                 .font.size = 7 + AjustFontExcel
             End With
-            ' Substring(0, 1) throws if the first name is empty.
-            Dim Pré As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' An empty first name gives an empty initial.
+            Dim Pré As String = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             Dim Nom As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
             ' Names of up to 20 characters stay whole. A 25-character name keeps its first 20,
             ' giving at most 23 characters once the initial and ". " are added.
