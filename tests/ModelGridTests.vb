@@ -294,4 +294,53 @@ Public Class ModelGridTests
         Assert.Equal(Premier, Retour)
         Assert.Equal(M, Revu)
     End Sub
+
+    ''' <summary>
+    ''' Weekly-cycle planning, Planning > partial import of a saved planning that holds fewer
+    ''' records than the grid (here its first line only), with the selected zone on the first
+    ''' column: a cell of a later line inside the zone is emptied, and a cell outside the zone keeps
+    ''' its task (the import emptied it too).
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyPartialImport_OfAShortFile_LeavesCellsOutsideTheZone()
+        Dim M, Vacant, Dedans, Dehors As Integer
+        Ui.Run(Sub()
+                   Dim Main = Session("17eSousImport", True)
+                   Dim K = BBase.KlsAll
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   Vacant = BBase.Klsvac.Id_TouVa
+                   Dim Col = K.PreColOtt
+                   Dim Lin = Enumerable.Range(1, OBase.LiDAllMax - 1).First(Function(L) K.DgtLib(L))
+                   ' Copie du planning (Planning > Faire une copie), dans le dossier des copies.
+                   Directory.CreateDirectory(OBase.RepDeProduction)
+                   Dim Fic = OBase.RepDeProduction & "\17eSousImport" & Now.Ticks & OBase.Extens_FiProdM
+                   K.Enregistrer_Prod(Fic)
+                   ' Le fichier ne garde que sa première ligne de cellules.
+                   Using F As New FileStream(Fic, FileMode.Open)
+                       F.SetLength(F.Length \ Math.Max(OBase.LiDAllMax, 21))
+                   End Using
+                   ' M demandé par le service de la colonne hors zone et tenu par l'agent de la ligne, comme le test ci-dessus.
+                   Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M), IdG = K.IdGnt_Col(Col + 1), IdD = K.IdDgt_Lin(Lin)
+                   Dim G = BBase.Klsgnt.lstGnt(IdG)
+                   G.VacPrs(RangM).Requis = 1
+                   G.MisEnReq()
+                   BBase.Klsgnt.lstGnt(IdG) = G
+                   BBase.Klsgnt.Enreg_EltGnt(IdG)
+                   Dim D = BBase.Klsdgt.lstDgt(IdD)
+                   D.VakApt(RangM).AcqPourPln = True
+                   BBase.Klsdgt.lstDgt(IdD) = D
+                   BBase.Klsdgt.Enreg_EltDgt(IdD)
+                   K.ACTU_PrsPln(Col + 1)
+                   K.LLcPln(Col, Lin).IdTask = M
+                   K.LLcPln(Col + 1, Lin).IdTask = M
+                   OBase.PremKoall = Col : OBase.DernKoall = Col
+                   Main.IMPORT_PARTIEL_MORF(Fic)
+                   Dedans = K.LLcPln(Col, Lin).IdTask
+                   Dehors = K.LLcPln(Col + 1, Lin).IdTask
+                   ' La copie a ouvert la fenêtre d'import : elle est refermée pour les tests suivants.
+                   OBase.FormIMP?.Close()
+               End Sub)
+        Assert.Equal(Vacant, Dedans)
+        Assert.Equal(M, Dehors)
+    End Sub
 End Class
