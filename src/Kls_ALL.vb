@@ -329,10 +329,10 @@ Partial Module BBase
 
                         'Calculs de largeurs
 
-                        Dim ajustilium As Single = iTextSharp.text.PageSize.A4.Width
+                        Dim ajustilium As Single = adoc.PageSize.Width
                         ' Turns each relative width into points on the page: share of the total ×
-                        ' A4 width × 95 %. Example: 7 + 28 × 3.18 + 4 ≈ 100 units, so DifEnter ≈
-                        ' 0.07 × 595 × 0.95 ≈ 39.6 points; AjustTextToCell gets these to fit the
+                        ' landscape A4 width × 95 %. Example: 7 + 28 × 3.18 + 4 ≈ 100 units, so DifEnter ≈
+                        ' 0.07 × 842 × 0.95 ≈ 56.0 points; AjustTextToCell gets these to fit the
                         ' text.
                         Dim largeurdeptt As Single = tableWidths(0) + ((nbrcol - 2) * tableWidths(1)) + tableWidths(nbrcol - 1)
                         Dim DifEnter As Single = (tableWidths(0) / largeurdeptt) * ajustilium * ptit.WidthPercentage / 100
