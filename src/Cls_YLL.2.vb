@@ -186,8 +186,8 @@ Partial Module OBase
                             For I = 0 To LiDYllMAx - 1
                                 Dim Pnom, Jnom As String
 
-                                ' Uses only the first initial, so an empty first name throws.
-                                Pnom = ClsDgt.lstDgt(IdDgt_Lin(I)).PrenomDgt.Substring(0, 1)
+                                ' Uses only the first initial; an empty first name gives an empty initial.
+                                Pnom = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(I)).PrenomDgt, 1)
                                 Jnom = ClsDgt.lstDgt(IdDgt_Lin(I)).NomDgt
                                 Dim Car_Lim As Integer = 20
 
