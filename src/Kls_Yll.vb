@@ -251,6 +251,7 @@ Partial Module BBase
                 If iCol Mod EcarKren = EcarKren - 1 Then
                     coul_Bttn = iTextSharp.text.BaseColor.RED
                 Else
+                    coul_Bttn = iTextSharp.text.BaseColor.BLACK
                 End If
             Else
                 ' Any other TypeCompt gives black for every column.
