@@ -206,7 +206,7 @@ Partial Module BBase
 
             Dim NbrKolEnNomb As BigInteger = 0
             For J = 0 To MaKolLst.Count - 1
-                NbrKolEnNomb += CType(MaKolLst(J) * 10 ^ J, BigInteger)
+                NbrKolEnNomb += MaKolLst(J) * BigInteger.Pow(10, J)
             Next
             Return NbrKolEnNomb
         End Function
