@@ -258,7 +258,7 @@ Partial Module OBase
             'Le premier élément de la liste (indice 0) est le chiffre des unités
             Dim MonKolNum As BigInteger = 0
             For ndx As Integer = 0 To MaKolLst.Count - 1
-                MonKolNum += MaKolLst(ndx) * 10 ^ ndx
+                MonKolNum += MaKolLst(ndx) * BigInteger.Pow(10, ndx)
             Next
             Return MonKolNum
         End Function

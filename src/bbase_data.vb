@@ -38,7 +38,7 @@ Partial Module BBase
         Private Function KolEnNomb(ByRef MaKolLst As List(Of Integer)) As BigInteger
             Dim KolEnNb As BigInteger = 0
             For i As Integer = 0 To MaKolLst.Count - 1
-                KolEnNb += CType(MaKolLst(i) * Pow(10, i), BigInteger)
+                KolEnNb += MaKolLst(i) * BigInteger.Pow(10, i)
             Next
             Return KolEnNb
         End Function
