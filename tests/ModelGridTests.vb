@@ -191,6 +191,38 @@ Public Class ModelGridTests
     End Sub
 
     ''' <summary>
+    ''' Weekly model copy imported back while a line is locked: the locked line keeps its cells,
+    ''' its task on the cycle's last slot too.
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyModelCopy_ImportedBack_LeavesALockedLineWhole()
+        Dim Gardé, M As Integer
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("24CopieHebdo", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   Main.Ouvrir_Modèle_Morf(False)
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   Dim Col = BBase.KlsYll.DerColOtt, Lin = 0
+                   ' The slot's service asks for M, as the services window records it.
+                   Dim G = BBase.Klsgnt.lstGnt(BBase.KlsYll.IdGnt_Col(Col))
+                   G.VacPrs(Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)).Requis = 1
+                   G.MisEnReq()
+                   BBase.Klsgnt.lstGnt(BBase.KlsYll.IdGnt_Col(Col)) = G
+                   BBase.Klsgnt.Enreg_EltGnt(BBase.KlsYll.IdGnt_Col(Col))
+                   Ui.ATaper = "24CopieH"
+                   Ui.Menu("TSMI_FaireUneCopieCycle_Click")
+                   BBase.KlsYll.LLcPln(Col, Lin).IdTask = M
+                   Ui.Menu("TSMI_EnregistrerLeCycle_Click")
+                   ' The line is locked, as the distribution window's lock button leaves it.
+                   BBase.KlsYll.DgtLib(Lin) = False
+                   Ui.Menu("TSMI_ImporterUnModèle_Click")
+                   Gardé = BBase.KlsYll.LLcPln(Col, Lin).IdTask
+               End Sub)
+        Assert.Equal(M, Gardé)
+    End Sub
+
+    ''' <summary>
     ''' Staff window: a competence ticked, in the planning view then in the model view, for a staff
     ''' member added by the window, with no line on the planning nor on the model, is stored.
     ''' </summary>
