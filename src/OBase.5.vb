@@ -665,6 +665,7 @@ Partial Module OBase
 
                 FileOpen(No_FiBlc, Nom_FiBlc, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Taille_StcBlc)
                 FreeInt = FreeFile()
+                If My.Computer.FileSystem.FileExists(NewNom) Then My.Computer.FileSystem.DeleteFile(NewNom)
                 FileOpen(FreeInt, NewNom, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Taille_StcBlc)
 
 
