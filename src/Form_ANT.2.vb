@@ -335,6 +335,7 @@ Partial Public Class Form_ANT
         ' ---------------------------------------------------------------------------------------
 
     End Sub
+    Private CptIndispOtes As Boolean
     Private Sub Bttn_Che_Clicked(sender As Object, e As EventArgs)
         'Captures de l'action des touches CTRL et ALT par un utilisateur
         Dim VariablePourModifTouche As Boolean = False
@@ -382,12 +383,13 @@ Partial Public Class Form_ANT
             End With
 
             ' Capture du nmbre de Vacations Indisponibles (y compris Vacation allouées long. initialisées)
+            CptIndispOtes = .AfficheCP
             If .AfficheCP Then
                 For L As Integer = 0 To LiDAllMax - 1
                     Cpt_VIndiOtt(L) = .Compt_VacIndisp(L)
                     ' Visible counts are lowered by the unavailable shifts for the search.
                     ' RestitutionDeSol adds the same Cpt_VIndiOtt back, but only on its
-                    ' non-blocked branch and only while AfficheCP is set.
+                    ' non-blocked branch and only if they were taken off here.
                     .CptVisOtt(L) -= Cpt_VIndiOtt(L)
                 Next
             End If
@@ -425,7 +427,8 @@ Partial Public Class Form_ANT
                 If FormCop Is Nothing = False Then FormCop.RestitFormDéfaut()
             Else
                 .RESTIT_LLcNoDisp()
-                If .AfficheCP Then
+                If CptIndispOtes Then
+                    CptIndispOtes = False
                     For L As Integer = 0 To LiDAllMax - 1
                         .CptVisOtt(L) += Cpt_VIndiOtt(L)
                     Next
