@@ -402,9 +402,11 @@ Partial Public Class Morf_ANT
                 If Not MonDial_OuiNon("", FormANT_PrisEnComptExt_Txt, VoulezVous_Continuer_Txt, Ico_ExclamOrange) Then Exit Sub
             End If
 
-            MorfCop.Rafraichir()
-            MorfCop.BackColor = BCoulOptInfo_Rech : MorfCop.ForeColor = FCoulOptInfo_Rech : MorfCop.Refresh()
-            MemLocX = MorfCop.Location.X : MemLocY = MorfCop.Location.Y
+            If MorfCop IsNot Nothing Then
+                MorfCop.Rafraichir()
+                MorfCop.BackColor = BCoulOptInfo_Rech : MorfCop.ForeColor = FCoulOptInfo_Rech : MorfCop.Refresh()
+                MemLocX = MorfCop.Location.X : MemLocY = MorfCop.Location.Y
+            End If
 
             Bttn_Sol_AuMax(0)
 
