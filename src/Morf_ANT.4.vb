@@ -491,17 +491,7 @@ Partial Public Class Morf_ANT
 
             '________________________________ BloqAll Ligne
             '------------------------------------
-            If MorfDAS IsNot Nothing Then
-                ' With the lock now on, MorfDAS is not called; Form_AIN.Ouvrir_MEMDistrib runs
-                ' instead.
-                If Bttn_BloqAll_Lock Then
-                    Form_AIN.Ouvrir_MEMDistrib()
-                Else
-
-                    MorfDAS.BloqAll_FromEx()
-
-                End If
-            End If
+            If MorfDAS IsNot Nothing Then MorfDAS.BloqAll_FromEx()
             If MorfRAS IsNot Nothing Then MorfRAS.BloqAll_FromEx()
             Colorer_Bttn_Che()
         End With
