@@ -440,9 +440,7 @@ Partial Public Class Form_YNT
                     FormDgt.Actua_BloqLin()
                 End If
                 If FormDYS IsNot Nothing Then
-                    ' Locking all opens Form_AIN.Ouvrir_MEMDistrib instead of calling
-                    ' FormDYS.BloqAll_FromEx.
-                    If Bttn_BloqAll_Lock Then Form_AIN.Ouvrir_MEMDistrib() Else FormDYS.BloqAll_FromEx()
+                    FormDYS.BloqAll_FromEx()
                 End If
                 If FormRYS IsNot Nothing Then
                     FormRYS.BloqAll_FromEx()

@@ -299,14 +299,8 @@ Partial Public Class Morf_YNT
 
                 If MorfDgt IsNot Nothing Then MorfDgt.Actua_BloqLin()
 
-                ' Locking all reopens the distribution through Form_AIN instead of updating
-                ' MorfDYS in place.
                 If MorfDYS IsNot Nothing Then
-                    If Bttn_BloqAll_Lock Then
-                        Form_AIN.Ouvrir_MEMDistrib()
-                    Else
-                        MorfDYS.BloqAll_FromEx()
-                    End If
+                    MorfDYS.BloqAll_FromEx()
                 End If
 
                 If MorfRYS IsNot Nothing Then
