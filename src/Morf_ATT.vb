@@ -951,10 +951,9 @@ Public Class Morf_ATT
     'Primitives Query CptVisOtt
     Public Sub Rafraichir_CptVisOtt_Lin(ByVal Lin As Integer)
         SaisieActive = False
-        ' This is the inverse split: 450 \ 60 = 7 h and 450 Mod 60 = 30 min. There is no clamp
-        ' here, so CptVisOtt(Lin) must be between 0 and 999 * 60 + 59, because NumericUpDown.Value
-        ' refuses values outside Minimum..Maximum.
-        UpDoHr_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) \ 60
+        ' This is the inverse split: 450 \ 60 = 7 h and 450 Mod 60 = 30 min. Hours are capped at
+        ' Maximum, because NumericUpDown.Value refuses values outside Minimum..Maximum.
+        If KlsAll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub

@@ -726,9 +726,9 @@ Public Class Morf_YTT
 
     Public Sub Rafraichir_CptVisOtt_Lin(ByVal Lin As Integer)
         SaisieActive = False
-        ' Unlike Rafraichir_CptVisOtt, this does not cap hours, so the target must not exceed 999
-        ' h 59 min. For example, 450 shows as 7 and 30.
-        UpDoHr_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) \ 60
+        ' As in Rafraichir_CptVisOtt, hours are capped at Maximum. For example, 450 shows as 7
+        ' and 30.
+        If KlsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
