@@ -1268,7 +1268,7 @@ Partial Public Class Form_ATT
                 If FormANT IsNot Nothing Then FormANT.ColorAll_Bttn_EcarDeVis()
                 If FormDgt IsNot Nothing Then FormDgt.Colorer_PanelVisOtt()
             Case "LblCptAtt"
-                ColorAll_CptAtt()
+                ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage()
                 ' Reached-label colours also feed FormANT's buttons, but not while zeroing is on.
                 If Not ClsAll.Zérotage Then
                     If FormANT IsNot Nothing Then FormANT.ColorAll_Bttn_EcarDeVis()

@@ -825,7 +825,7 @@ Partial Public Class Form_YTT
             Case "LblCptVis" : ColorAll_CptVis()
                 If FormYNT IsNot Nothing Then FormYNT.ColorAll_Bttn_EcarDeVis()
                 If FormDgt IsNot Nothing Then FormDgt.Colorer_PanelVisOtt()
-            Case "LblCptAtt" : ColorAll_CptAtt()
+            Case "LblCptAtt" : ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage()
                 If Not ClsYll.Zérotage Then
                     If FormYNT IsNot Nothing Then FormYNT.ColorAll_Bttn_EcarDeVis()
                 End If

@@ -1204,7 +1204,7 @@ Public Class Morf_ATT
                     MorfDgt.Colorer_PanelVisOtt()
                 End If
             Case "LblCptAtt"
-                ColorAll_CptAtt()
+                ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage()
                 If KlsAll.Zérotage = False Then
                     If MorfAnt IsNot Nothing Then
                         MorfAnt.ColorAll_Bttn_EcarDeVis()
