@@ -974,7 +974,7 @@ Public Class Form_DYS
             BttnCalerVAD.Enabled = Not Verrou
             For Lin As Integer = 0 To LiDYllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = Not Verrou And ClsYll.DgtLib(Lin)
                 For No As Integer = 0 To ClsVac.RangDerAct
                     UpDoMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -1329,8 +1329,6 @@ Public Class Form_DYS
     Public Sub Colorer_BttnPre(ByVal Lin As Integer)
         With Me.Bttn_Pre(Lin)
             ' The first-name button is usable only on a free line while the form is not locked.
-            ' This is why Verrouillage's enabling of Bttn_Pre can be overridden on the next
-            ' recolour.
             .Enabled = ClsYll.DgtLib(Lin) And Not Verrouilled
             If ClsYll.VADonc(Lin) Then
                 .BackColor = QlsClr.ThèmEnCours.BCoulFormYNTBttnPre
@@ -1568,6 +1566,7 @@ Public Class Form_DYS
 
     Private Sub Form_DYS_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         FormDYS = Nothing 'Noter que cet appel est superflux
+        If BullAide IsNot Nothing Then BullAide.Dispose()
     End Sub
 
     Private Sub MAJ_Thème()

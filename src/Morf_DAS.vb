@@ -908,7 +908,7 @@ Public Class Morf_DAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For Lin = 0 To OBase.LiDAllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = Not Verrou And BBase.KlsAll.DgtLib(Lin)
                 For No = 0 To BBase.Klsvac.RangDerAct
                     UpDoMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -1472,6 +1472,7 @@ Public Class Morf_DAS
         ' Clearing the shared reference makes the other windows' IsNot Nothing checks skip this
         ' closed window.
         BBase.MorfDAS = Nothing
+        If BullAide IsNot Nothing Then BullAide.Dispose()
     End Sub
 
 #End Region

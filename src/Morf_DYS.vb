@@ -950,7 +950,7 @@ Public Class Morf_DYS
             BttnCalerVAD.Enabled = Not Verrou
             For Lin As Integer = 0 To LiDYllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = Not Verrou And KlsYll.DgtLib(Lin)
                 For No As Integer = 0 To Klsvac.RangDerAct
                     UpDoMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -1305,8 +1305,6 @@ Public Class Morf_DYS
     Public Sub Colorer_BttnPre(ByVal Lin As Integer)
         With Me.Bttn_Pre(Lin)
             ' The first-name button is usable only on a free line while the form is not locked.
-            ' This is why Verrouillage's enabling of Bttn_Pre can be overridden on the next
-            ' recolour.
             .Enabled = KlsYll.DgtLib(Lin) And Not Verrouilled
             If KlsYll.VADonc(Lin) Then
                 .BackColor = QlsClr.ThèmEnCours.BCoulFormYNTBttnPre
@@ -1544,6 +1542,7 @@ Public Class Morf_DYS
 
     Private Sub Morf_DYS_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         MorfDYS = Nothing 'Noter que cet appel est superflux
+        If BullAide IsNot Nothing Then BullAide.Dispose()
     End Sub
 
     Private Sub MAJ_Thème()
