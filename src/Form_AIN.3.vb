@@ -115,10 +115,10 @@ Partial Public Class Form_AIN
         ' for a theme.
         TailleBase = BGList.Count + 1
         For i = 9 To 1 Step -1
-            ' Each step takes the quotient by Puiss(TailleBase, i) and subtracts that multiple,
-            ' working from slot 9 down. Whatever remains after slot 1 becomes ListOfCod(0).
-            ListOfCod(i) = CInt(ThemeSelect \ Puiss(TailleBase, i))
-            ThemeSelect = ThemeSelect - ListOfCod(i) * Puiss(TailleBase, i)
+            ' Each step takes the quotient by Puiss(TailleBase, i), kept below TailleBase, and
+            ' the remainder, working from slot 9 down. What remains after slot 1 becomes ListOfCod(0).
+            ListOfCod(i) = CInt((ThemeSelect \ Puiss(TailleBase, i)) Mod TailleBase)
+            ThemeSelect = ThemeSelect Mod Puiss(TailleBase, i)
         Next i
         ListOfCod(0) = CInt(ThemeSelect)
 
