@@ -116,8 +116,8 @@ Partial Public Class Morf_ANT
 
                 Colorer_Bttn_Nom(Lin)
 
-                MorfAll.Afficher_Compteurs()
-                MorfAll.ColorLin_LblLLc(Lin)
+                If MorfAll IsNot Nothing Then MorfAll.Afficher_Compteurs()
+                If MorfAll IsNot Nothing Then MorfAll.ColorLin_LblLLc(Lin)
                 Colorer_Bttn_Nom(Lin)
                 Rafraichir_EcarDeVisOtt()
                 Colorer_Bttn_EcarDeVis(Lin)
