@@ -176,6 +176,27 @@ Public Class PlanningGridTests
     End Sub
 
     ''' <summary>
+    ''' Import opened on a planning with no staff line yet (nothing to load): its filter boxes
+    ''' still set the import filter.
+    ''' </summary>
+    <Fact>
+    Public Sub Import_OnAPlanningWithNoStaffYet_TheFilterBoxesStillSetTheFilter()
+        Dim Avant, Après As Boolean, Lignes As Integer
+        Ui.Run(Sub()
+                   Ouvrir("H17bFil", 0)
+                   Lignes = OBase.LiDAllMax
+                   Clic(OBase.FormParent, "TSMI_ImporterUnPlanning_Click")
+                   Avant = OBase.ClsAll.SaufBloqued
+                   Dim Filtre = Ui.Champ(Of CheckBox)(OBase.FormIMP, "CheckSaufBloqued")
+                   Filtre.Checked = Not Filtre.Checked
+                   Après = OBase.ClsAll.SaufBloqued
+                   OBase.FormIMP.Close()
+               End Sub)
+        Assert.Equal(0, Lignes)
+        Assert.NotEqual(Avant, Après)
+    End Sub
+
+    ''' <summary>
     ''' Menu Modifier on a selected zone: copy then paste elsewhere brings both cells; a cut with
     ''' "except external" leaves the external cell; line permutation swaps two lines; erase
     ''' empties the zone.
