@@ -141,6 +141,7 @@ Partial Public Class Morf_COP
             End With
 
             Me.Visible = True
+            BttnQuotas.Visible = (CheckQuotas.Visible And CheckQuotas.Checked)
             Colorer_UpDoBifur()
             Colorer_UpDoRelance()
         End If
