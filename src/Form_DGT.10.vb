@@ -19,7 +19,7 @@ Partial Public Class Form_Dgt
 
             If ModAll Then
                 IdD = ClsBlp.TabBlc(BlcP1).Contient(DgtId)
-                If BlcP1 > -1 And IdD > -1 Then
+                If BlcP1 > 0 And IdD > -1 Then
                     ' Each combo index is one whole hour, stored as minutes. For example, index 35
                     ' gives 2100.
                     ClsBlp.TabBlc(BlcP1).MinMnsHebdom(IdD) = ComboHebMin.SelectedIndex * 60
@@ -39,7 +39,7 @@ Partial Public Class Form_Dgt
                 End If
             Else
                 IdD = ClsByc.TabBlc(BlcP1).Contient(DgtId)
-                If BlcP1 > -1 And IdD > -1 Then
+                If BlcP1 > 0 And IdD > -1 Then
                     ClsByc.TabBlc(BlcP1).MinMnsHebdom(IdD) = ComboHebMin.SelectedIndex * 60
                     If ClsByc.TabBlc(BlcP1).MinMnsHebdom(IdD) > ClsByc.TabBlc(BlcP1).MaxMnsHebdom(IdD) Then
                         ClsByc.TabBlc(BlcP1).MaxMnsHebdom(IdD) = ClsByc.TabBlc(BlcP1).MinMnsHebdom(IdD)
