@@ -375,16 +375,17 @@ Partial Public Class Morf_Dgt
 
                 ' Steps backward with wrap around. With 5 people, going back from index 0 gives 4.
                 ' The loop keeps going until it reaches a person planned in the current mode.
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt -= 1
                 If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
 
                 If ModAll = True Then
-                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt > -1
+                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     End While
                 Else
-                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt > -1
+                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     End While
@@ -401,16 +402,17 @@ Partial Public Class Morf_Dgt
 
                 ' Steps forward with wrap around, from the last index back to 0, until it reaches
                 ' a person planned in the current mode.
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt += 1
                 If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
 
                 If ModAll = True Then
-                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt < .lstDgt.Count
+                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     End While
                 Else
-                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt < .lstDgt.Count
+                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     End While
