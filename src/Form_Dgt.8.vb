@@ -622,6 +622,7 @@ Partial Public Class Form_Dgt
                             If FormPar.ParEnCours = 11 Then FormPar.Rafraichir(11)
                             If FormPar.ParEnCours = 14 Then FormPar.Rafraichir(14)
                             If FormPar.ParEnCours = 15 Then FormPar.Rafraichir(15)
+                            If FormPar.ParEnCours = 25 Then FormPar.Rafraichir(25)
                         End If
                         If FormSta IsNot Nothing Then FormSta.Close()
                         Rafraichir_ComboNomDgt()
