@@ -138,9 +138,9 @@ Partial Public Class Form_Dgt
         For V As Integer = ClsVac.RangDerAct + 1 To 19
             IndexCombAcq(V) = -1
         Next
-        ' A spare row for adding a skill is filled only while iCompt is 17 or less; with 18 or 19
+        ' A spare row for adding a skill is filled only while iCompt is 19 or less; with 20
         ' skills held, no spare row is set up.
-        If iCompt + 1 < 19 Then
+        If iCompt < 20 Then
             IndexVacApt(iCompt) = -1
             ComboAcq(iCompt).Items.Clear()
             ComboAcq(iCompt).Items.Add("...")
