@@ -54,8 +54,8 @@ Partial Public Class Form_Dgt
 
         ' Slots 0 to nbr_acq - 1 get the full set of controls, slot nbr_acq shows only its combo,
         ' and the rest up to 19 are hidden. Example: nbr_acq = 3 shows slots 0–2, the combo of
-        ' slot 3, and hides 4–19. nbr_acq must not exceed 19, or slot nbr_acq falls outside the 20
-        ' controls. With nbr_acq = 0, only slot 0's combo can show.
+        ' slot 3, and hides 4–19. Slot nbr_acq only exists when nbr_acq is at most 19. With
+        ' nbr_acq = 0, only slot 0's combo can show.
         For i As Integer = 0 To nbr_acq - 1
             ComboAcq(i).Visible = (EstPlanif And ClsVac.RangDerAct > -1)
             UpDo_MAD(i).Visible = B_Pos
@@ -64,11 +64,13 @@ Partial Public Class Form_Dgt
             ' LblVAPourv is hidden when FlexInOne holds, even if the other slot controls show.
             LblVAPourv(i).Visible = (B_Pos And Not B_PosFlex)
         Next
-        ComboAcq(nbr_acq).Visible = EstPlanif And ClsVac.RangDerAct > -1
-        UpDo_MAD(nbr_acq).Visible = False
-        Cpt_MAD(nbr_acq).Visible = False
-        Cpt_VADZon(nbr_acq).Visible = False
-        LblVAPourv(nbr_acq).Visible = False
+        If nbr_acq <= 19 Then
+            ComboAcq(nbr_acq).Visible = EstPlanif And ClsVac.RangDerAct > -1
+            UpDo_MAD(nbr_acq).Visible = False
+            Cpt_MAD(nbr_acq).Visible = False
+            Cpt_VADZon(nbr_acq).Visible = False
+            LblVAPourv(nbr_acq).Visible = False
+        End If
         For i As Integer = nbr_acq + 1 To 19
             ComboAcq(i).Visible = False
             UpDo_MAD(i).Visible = False

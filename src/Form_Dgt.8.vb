@@ -366,9 +366,9 @@ Partial Public Class Form_Dgt
         Else
             NbrAcq = DgtId.Nbr_AcqCyc
         End If
-        ' The headers move to the top of row NbrAcq plus 1. NbrAcq is used as an index into
-        ' ComboAcq, whose rows run from 0 to 19.
-        Y_Bas = ComboAcq(NbrAcq).Location.Y + 1
+        ' The headers move to the top of row NbrAcq plus 1, one row step below row 19 when all
+        ' 20 rows are in use.
+        Y_Bas = ComboAcq(0).Location.Y + NbrAcq * (VEcart + HauCheckV) + 1
         LblCptAttribués.Location = New Point(LblCptAttribués.Location.X, Y_Bas)
         LblCptAnnexes.Location = New Point(LblCptAnnexes.Location.X, Y_Bas)
         Bttn_ImporDuModèle.Location = New Point(Bttn_ImporDuModèle.Location.X, Y_Bas)

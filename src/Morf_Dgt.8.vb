@@ -526,8 +526,8 @@ Partial Public Class Morf_Dgt
         Dim Y, N As Integer
         If ModAll Then N = DgtId.Nbr_AcqPln Else N = DgtId.Nbr_AcqCyc
         ' N is the number of acquired items, so the total row moves to the first unused combo row,
-        ' one pixel lower. N must stay at 19 or below, or ComboAcq(N) is out of range.
-        Y = ComboAcq(N).Location.Y + 1
+        ' one pixel lower, or one row step below row 19 when all 20 rows are in use.
+        Y = ComboAcq(0).Location.Y + N * (VEcart + HauCheckV) + 1
         LblCptAttribués.Location = New Point(LblCptAttribués.Location.X, Y)
         Bttn_ImporDuModèle.Location = New Point(Bttn_ImporDuModèle.Location.X, Y)
         Lbl_MADCycle.Location = New Point(Lbl_MADCycle.Location.X, Y)
