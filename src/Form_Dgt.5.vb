@@ -36,7 +36,7 @@ Partial Public Class Form_Dgt
 
     Private Sub BttnAjoutDepend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnAjoutDepend.Click
 
-        Dim OpenDialog_Depend As New System.Windows.Forms.OpenFileDialog
+        Using OpenDialog_Depend As New System.Windows.Forms.OpenFileDialog
 
         If Not (ClsAll.TachEnCours Or ClsYll.TachEnCours) Then
             ' The dialog opens only while ComboDep holds four items or fewer. From five items on,
@@ -89,6 +89,7 @@ Partial Public Class Form_Dgt
         Else
             BttnAjoutDepend.Enabled = False
         End If
+        End Using
 
     End Sub
 
