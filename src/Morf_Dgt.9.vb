@@ -649,6 +649,7 @@ Partial Public Class Morf_Dgt
                         Form_AIN.PROGRAMMEXIT()
                     End If
                     Dgt = .TabBlc(Julio).Contient(DgtId)
+                    If Dgt = -1 Then Exit Sub
                     ' The minimum for the chosen week becomes the daily minimum for every week
                     ' that contains the person.
                     MinDefaut = .TabBlc(Julio).MinMnsJournalier(Dgt)
@@ -689,6 +690,7 @@ Partial Public Class Morf_Dgt
                         Form_AIN.PROGRAMMEXIT()
                     End If
                     Dgt = .TabBlc(Julio).Contient(DgtId)
+                    If Dgt = -1 Then Exit Sub
                     MinDefaut = .TabBlc(Julio).MinMnsJournalier(Dgt)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StkBlc)
                     For L = 1 To .BlcParSes
