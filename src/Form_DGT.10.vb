@@ -559,8 +559,13 @@ Partial Public Class Form_Dgt
 
     Sub Colorer_PanelDepend()
         With PanelDepend
-            .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModAPanelDep
-            .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModAPanelDep
+            If ModAll Then
+                .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModAPanelDep
+                .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModAPanelDep
+            Else
+                .BackColor = QlsClr.ThèmEnCours.BCoulFormDgtModYPanelDep
+                .ForeColor = QlsClr.ThèmEnCours.FCoulFormDgtModYPanelDep
+            End If
         End With
         With LblDepend
             .BackColor = PanelDepend.BackColor
