@@ -322,9 +322,13 @@ Partial Public Class Form_Dgt
         If My.Settings.FDgtPrime Then
             ' Only columns 0 to RangDerAct are set. Boxes beyond keep their current state.
             For i = 0 To ClsVac.RangDerAct
-                CheckV(i).Checked = DgtId.VacApt(i).AcqPourPln
+                If ModAll Then
+                    CheckV(i).Checked = DgtId.VacApt(i).AcqPourPln
+                Else
+                    CheckV(i).Checked = DgtId.VacApt(i).AcqPourCyc
+                End If
             Next i
-            If My_Settings_OptaVAD Then
+            If ModAll And My_Settings_OptaVAD Or Not ModAll And My_Settings_OptyVAD Then
                 Montrer_VAptitudes()
             Else
                 Rafraichir_ChartHrs()
