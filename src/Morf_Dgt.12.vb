@@ -342,6 +342,7 @@ Partial Public Class Morf_Dgt
             DgtId.IdLst = IndexDgt
             ' Same plus-one offset as in the Hebdo colour case.
             IndexBloc = ComboWeekOtt.SelectedIndex + 1
+            If IndexBloc < 1 Then Exit Sub
 
             If ModAll Then
                 BloA_Retir = KlsBlq.TabBlc(IndexBloc).Contient(DgtId) > -1
