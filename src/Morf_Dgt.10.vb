@@ -148,7 +148,7 @@ Partial Public Class Morf_Dgt
             Dim iDgt As Integer
             If ModAll Then
                 iDgt = KlsBlq.TabBlc(InD).Contient(DgtId)
-                If InD > -1 And iDgt > -1 Then
+                If InD > 0 And iDgt > -1 Then
                     ' The combo index is a number of hours, stored as minutes. For example, index
                     ' 8 gives 480.
                     KlsBlq.TabBlc(InD).MaxMnsJournalier(iDgt) = ComboDayMax.SelectedIndex * 60
@@ -168,7 +168,7 @@ Partial Public Class Morf_Dgt
             Else
                 iDgt = KlsByk.TabBlc(InD).Contient(DgtId)
 
-                If InD > -1 And iDgt > -1 Then
+                If InD > 0 And iDgt > -1 Then
                     KlsByk.TabBlc(InD).MaxMnsJournalier(iDgt) = ComboDayMax.SelectedIndex * 60
                     If KlsByk.TabBlc(InD).MinMnsJournalier(iDgt) > KlsByk.TabBlc(InD).MaxMnsJournalier(iDgt) Then
                         KlsByk.TabBlc(InD).MinMnsJournalier(iDgt) = KlsByk.TabBlc(InD).MaxMnsJournalier(iDgt)
@@ -205,7 +205,7 @@ Partial Public Class Morf_Dgt
             Dim iDgt As Integer
             If ModAll Then
                 iDgt = KlsBlq.TabBlc(InD).Contient(DgtId)
-                If InD > -1 And iDgt > -1 Then
+                If InD > 0 And iDgt > -1 Then
                     KlsBlq.TabBlc(InD).MinMnsJournalier(iDgt) = ComboDayMin.SelectedIndex * 60
                     If KlsBlq.TabBlc(InD).MinMnsJournalier(iDgt) > KlsBlq.TabBlc(InD).MaxMnsJournalier(iDgt) Then
                         KlsBlq.TabBlc(InD).MaxMnsJournalier(iDgt) = KlsBlq.TabBlc(InD).MinMnsJournalier(iDgt)
@@ -218,7 +218,7 @@ Partial Public Class Morf_Dgt
                 If MorfLLa IsNot Nothing Then MorfLLa.Rafraichir_MaxMinJour()
             Else
                 iDgt = KlsByk.TabBlc(InD).Contient(DgtId)
-                If InD > -1 And iDgt > -1 Then
+                If InD > 0 And iDgt > -1 Then
                     KlsByk.TabBlc(InD).MinMnsJournalier(iDgt) = ComboDayMin.SelectedIndex * 60
                     If KlsByk.TabBlc(InD).MinMnsJournalier(iDgt) > KlsByk.TabBlc(InD).MaxMnsJournalier(iDgt) Then
                         KlsByk.TabBlc(InD).MaxMnsJournalier(iDgt) = KlsByk.TabBlc(InD).MinMnsJournalier(iDgt)
