@@ -228,4 +228,33 @@ Public Class SearchTests
         Assert.True(Trouvées > 0)
         Assert.Empty(Écarts)
     End Sub
+
+    ''' <summary>
+    ''' The model's search zone, cyclic model, Distribution ticked: the zone button makes the zone
+    ''' partial, then whole again, and the selection comes back as it was, first to last day.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelZone_PartialThenWholeAgain_GivesTheSelectionBack()
+        Dim Avant, Après As Integer(), Cyclique As Boolean
+        Ui.Run(Sub()
+                   Cyclique = OBase.ModèleCyclique
+                   Try
+                       ExampleTests.Préparer("H16Zone", False)
+                       CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                       OuvrirModèle()
+                       OBase.ModèleCyclique = True
+                       OBase.FormCop.CheckVacADispo.Checked = True
+                       Avant = {OBase.PremKoyll, OBase.DernKoyll}
+                       For Fois = 1 To 2
+                           Ui.Appel(OBase.FormCop, "BttnDefZone_Click", Nothing, EventArgs.Empty)
+                       Next
+                       Après = {OBase.PremKoyll, OBase.DernKoyll}
+                   Finally
+                       OBase.ModèleCyclique = Cyclique
+                       OBase.FormCop.CheckVacADispo.Checked = False
+                   End Try
+               End Sub)
+        Assert.True(Avant(1) > Avant(0))
+        Assert.Equal(Avant, Après)
+    End Sub
 End Class
