@@ -132,4 +132,49 @@ Public Class TaskWindowTests
                    Assert.True(BBase.Klsdgt.lstDgt(Id).VakApt(0).AcqPourCyc)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Weekly-cycle mode, the example session's model: seventeen tasks added and activated in the
+    ''' tasks window make twenty active tasks; BERNARD ticked for all twenty in the staff window,
+    ''' then that window shown with its task lists (FDgtPrime off) lists twenty tasks, one a row.
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyStaffWindow_AllTwentyTasksHeld_IsShownWithTheTaskLists()
+        Dim Tenues As Integer, Listées As String() = Nothing
+        Ui.Run(Sub()
+                   Dim Prime = WindowsApplication.My.Settings.FDgtPrime
+                   Try
+                       Dim Fenêtre = Exemple("H24Vingt", True)
+                       For k = 1 To 17
+                           Saisir(Fenêtre, "T" & k.ToString("00"), "BttnAjoutVac")
+                           Do While BBase.MorfGnt IsNot Nothing AndAlso BBase.MorfGnt.TestEnCours
+                               Application.DoEvents()
+                           Loop
+                           Ui.Appel(Fenêtre, "BttnActiver_Click", Nothing, EventArgs.Empty)
+                       Next
+                       Assert.Equal(19, BBase.Klsvac.RangDerAct)
+                       CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Morf(False)
+                       WindowsApplication.My.Settings.FDgtPrime = True
+                       Ui.Menu("TSMI_Personnel_Click")
+                       Dim Id = BBase.Klsdgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
+                       BBase.MorfDgt.Montrer_Fiche(Id)
+                       For i = 0 To 19
+                           BBase.MorfDgt.CheckV(i).Focus()
+                           BBase.MorfDgt.CheckV(i).Checked = True
+                       Next
+                       Tenues = BBase.Klsdgt.lstDgt(Id).Nbr_AcqCyc
+                       BBase.MorfDgt.Close()
+                       WindowsApplication.My.Settings.FDgtPrime = False
+                       Ui.Menu("TSMI_Personnel_Click")
+                       BBase.MorfDgt.Montrer_Fiche(Id)
+                       Dim Listes = Ui.Champ(Of ComboBox())(BBase.MorfDgt, "ComboAcq")
+                       Listées = Listes.Select(Function(C) C.Text.Trim()).ToArray()
+                   Finally
+                       If BBase.MorfDgt IsNot Nothing Then BBase.MorfDgt.Close()
+                       WindowsApplication.My.Settings.FDgtPrime = Prime
+                   End Try
+               End Sub)
+        Assert.Equal(20, Tenues)
+        Assert.Equal(20, Listées.Count(Function(T) T <> "" And T <> "..."))
+    End Sub
 End Class
