@@ -6,6 +6,7 @@ Partial Public Class Morf_PAR
             .LarCellExcel = 15
             .HauCellExcel = 15
             .TFontExcel = 5
+            AjustFontExcel = .TFontExcel - 3
         End With
         ' Flag cleared so the track bar value changes made below are not treated as user input.
         ' The width and height labels show the offset from Minimum; the font label shows the raw
