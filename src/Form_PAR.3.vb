@@ -388,6 +388,8 @@ Partial Public Class Form_PAR
         End With
     End Sub
 
+    Private EnRetraitCorr As Boolean = False
+
     ''' <summary>
     ''' Keeps each correspondent paired to at most one row: every other row with the same NomCoD and
     ''' PrenomCoD as row IdD is unpaired.
@@ -396,6 +398,7 @@ Partial Public Class Form_PAR
         ' Blanking ComboDYll(i).Text can raise SelectedIndexChanged; with SaisieActive False the
         ' handler skips its pairing logic and does not recurse here.
         SaisieActive = False
+        EnRetraitCorr = True
 
         For i As Integer = 0 To LiDAllMax - 1
             If IdD <> i Then
@@ -415,6 +418,7 @@ Partial Public Class Form_PAR
             End If
         Next
 
+        EnRetraitCorr = False
         SaisieActive = True
     End Sub
 
@@ -448,9 +452,9 @@ Partial Public Class Form_PAR
         End If
 
         'MAXIMISER DESIDERATAS
-        If MaxDesCorr Then
-            ' This block sits outside the SaisieActive test, so it runs on every
-            ' SelectedIndexChanged, including programmatic changes.
+        If MaxDesCorr And Not EnRetraitCorr Then
+            ' This block sits outside the SaisieActive test, so it runs on programmatic changes
+            ' too, except those raised while Retirer_Corr clears the other lists.
             Dim c As Integer
             'Si planning non OTT
             If LiDYllMax = 0 Then
