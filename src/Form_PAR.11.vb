@@ -297,10 +297,11 @@ FinSel:
         If String.IsNullOrWhiteSpace(ComboUser.Text) = False Then
             ' The same button removes an existing name or adds a new one with an empty second
             ' value. The list is saved and the combo refilled in both cases.
-            If ClsVac.lstVac(0).NomUtilExist(ComboUser.Text) = True Then
-                Call ClsVac.lstVac(0).SupprimNomUtil(ComboUser.Text)
+            Dim STR_RecupUser = ComboUser.Text.Trim(" ") : If STR_RecupUser.Length > 20 Then STR_RecupUser = STR_RecupUser.Substring(0, 20)
+            If ClsVac.lstVac(0).NomUtilExist(STR_RecupUser) = True Then
+                Call ClsVac.lstVac(0).SupprimNomUtil(STR_RecupUser)
             Else
-                Call ClsVac.lstVac(0).AjouterNomUtil(ComboUser.Text, "")
+                Call ClsVac.lstVac(0).AjouterNomUtil(STR_RecupUser, "")
             End If
             Call ClsVac.Enreg_TouVa() : Call Rafraichir_ComboUser()
         End If
