@@ -229,7 +229,7 @@ Partial Public Class Morf_YNT
             ' ArgumentOutOfRangeException.
             If UpDo_VacConsec(lin).Minimum > DgtL.MyxVaConsec Then Klsdgt.Modiff_MyxVaConsec(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_VacConsec(lin).Minimum))
             If UpDo_VacConsec(lin).Maximum < DgtL.MyxVaConsec Then Klsdgt.Modiff_MyxVaConsec(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_VacConsec(lin).Maximum))
-            UpDo_VacConsec(lin).Value = DgtL.MyxVaConsec
+            UpDo_VacConsec(lin).Value = Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)).MyxVaConsec
             DgtL = Nothing
         Next
         SaisieActive = True
@@ -241,7 +241,7 @@ Partial Public Class Morf_YNT
             Dim DgtL As Stk_Dgt = Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin))
             If UpDo_MaxDeTouVa(lin).Minimum > DgtL.MyxDeTouVa Then Klsdgt.Modiff_MyxDeTouVa(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_MaxDeTouVa(lin).Minimum))
             If UpDo_MaxDeTouVa(lin).Maximum < DgtL.MyxDeTouVa Then Klsdgt.Modiff_MyxDeTouVa(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_MaxDeTouVa(lin).Maximum))
-            UpDo_MaxDeTouVa(lin).Value = DgtL.MyxDeTouVa
+            UpDo_MaxDeTouVa(lin).Value = Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)).MyxDeTouVa
             DgtL = Nothing
         Next
         SaisieActive = True
@@ -253,7 +253,7 @@ Partial Public Class Morf_YNT
             Dim DgtL As Stk_Dgt = Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin))
             If UpDo_MaxAmplit(lin).Minimum > DgtL.MyxAmplit Then Klsdgt.Modiff_MyxAmplit(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_MaxAmplit(lin).Minimum))
             If UpDo_MaxAmplit(lin).Maximum < DgtL.MyxAmplit Then Klsdgt.Modiff_MyxAmplit(Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)), CInt(UpDo_MaxAmplit(lin).Maximum))
-            UpDo_MaxAmplit(lin).Value = DgtL.MyxAmplit
+            UpDo_MaxAmplit(lin).Value = Klsdgt.lstDgt(KlsYll.IdDgt_Lin(lin)).MyxAmplit
             DgtL = Nothing
         Next
         SaisieActive = True
