@@ -468,7 +468,7 @@ Partial Public Class Form_ANT
 
 
         Lbl_TitrEcarTot.Location = New Point(1, HMrg_Bord_Pln + LiDAllMax * (BttnAllLLc_Hau + SautLblAll))
-        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 2)
+        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 3)
 
         Lbl_TitrEcarZon.Location = New Point(1 + EcartDe_Lar + 4 + 1, Lbl_TitrEcarTot.Location.Y)
         Lbl_TotEcarZon.Location = New Point(Lbl_TitrEcarZon.Location.X, Lbl_EcarTot.Location.Y)

@@ -195,7 +195,7 @@ Partial Public Class Form_YNT
 
         Next
         Lbl_TitrEcarTot.Location = New Point(1, HMrg_Bord_Pln + LiDYllMax * (BttnYllLLc_Hau + SautLblYll))
-        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 2)
+        Lbl_EcarTot.Location = New Point(Lbl_TitrEcarTot.Location.X, Lbl_TitrEcarTot.Location.Y + Lbl_TitrEcarTot.Height + 3)
         Bttn_Stats.Location = New Point(1 + BttnSubRes_Lar + BttnPre_Lar + 2, Lbl_EcarTot.Location.Y)
 
         ' The same order as in Creer_GroupBas applies here: Caler, then CopIni, then the spacing
