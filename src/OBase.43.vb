@@ -223,7 +223,7 @@ Partial Module OBase
                 ProgressYll.Show()
                 ProgressYll.Refresh()
             End If
-            FormCop.Focus()
+            If FormCop IsNot Nothing Then FormCop.Focus()
         End Sub
         ''' <summary>Actualise le récap dans la fenêtre de saisie.</summary>
         Public Sub Aperçu_Recherche()
