@@ -95,6 +95,26 @@ Public Class SearchTests
     End Sub
 
     ''' <summary>
+    ''' The same search with the copy window closed by the user first: it runs all the same and ends
+    ''' with that one solution.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithTheCopyWindowClosed_EndsWithTheSolution()
+        Dim Trouvées As Long
+        Ui.Run(Sub()
+                   Préparer("H16SansCopie", False)
+                   CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
+                   Ui.Menu("TSMI_Planif_ModGénéral_Click")
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+                   OBase.FormCop.Close()
+                   Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                   Trouvées = OBase.ClsYll.NumDeSolFound
+               End Sub)
+        Assert.Equal(1L, Trouvées)
+    End Sub
+
+    ''' <summary>
     ''' The same on the planning, once Planning > Planification générale has planned the three
     ''' staff with their planning skills.
     ''' </summary>
