@@ -197,4 +197,30 @@ Public Class WindowTests
                                     End If
                                 End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Planning > General planning with a team of a hundred, as the staff window adds them: the
+    ''' settings window opens shown on its page, one row per staff member up to its 99 rows.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneralPlanning_WithAHundredStaff_OpensItsPage()
+        DeuxModes("W12Cent", Sub(Hebdo)
+                                 For N = 1 To 100 - If(Hebdo, BBase.Klsdgt.lstDgt.Count, OBase.ClsDgt.lstDgt.Count)
+                                     If Hebdo Then
+                                         Dim D As New Stk_Dgt
+                                         D.Init() : D.NomDgt = "AGENT" & N.ToString("000")
+                                         BBase.Klsdgt.AjoutDgt(D, True)
+                                     Else
+                                         Dim D As New Stc_Dgt
+                                         D.Init() : D.NomDgt = "AGENT" & N.ToString("000")
+                                         OBase.ClsDgt.AjoutDgt(D, True)
+                                     End If
+                                 Next
+                                 Ui.Menu("TSMI_ProlongePlanif_Click")
+                                 Dim Page = Selon(Hebdo, OBase.FormPar, BBase.MorfPar)
+                                 Assert.True(Page IsNot Nothing AndAlso Page.Visible)
+                                 Assert.Equal(99, Ui.Champ(Of Button())(Page, "BttnAll_planif").Count(Function(B) B IsNot Nothing AndAlso B.Visible))
+                                 Page.Close()
+                             End Sub)
+    End Sub
 End Class
