@@ -399,23 +399,26 @@ Public Class Morf_LLa
         If Pol_Pas_Pol + Larg_GbxT > LLa_Width Then LLa_Width = Pol_Pas_Pol + Larg_GbxT ' Bord droit.
 
         ' Ajuster la largeur des Checkboxes.
+        Dim TxtForced As String = CheckForced.Text
         CheckForced.Text = LBase.FormLLa_CheckForced_v1_Txt
         Dim CheckAna_Lar As Integer = CheckForced.Size.Width
         CheckForced.Text = LBase.FormLLa_CheckForced_v2_Txt
         If CheckForced.Size.Width > CheckAna_Lar Then
             CheckAna_Lar = CheckForced.Size.Width
         End If
+        CheckForced.Text = TxtForced
         If Pol_Pas_Pol + CheckExterne.Size.Width + 4 + CheckAna_Lar > LLa_Width Then
             LLa_Width = Pol_Pas_Pol + CheckExterne.Size.Width + 4 + CheckAna_Lar
         End If
-        ' Same two-caption measure for the lock box, which also ends on its second text until
-        ' refreshed.
+        ' Same two-caption measure for the lock box, which then gets its own text back.
+        Dim TxtBloqued As String = CheckBloqued.Text
         CheckBloqued.Text = LBase.FormLLa_CheckBloqued_v1_Txt
         Dim CheckBlo_Lar As Integer = CheckBloqued.Size.Width
         CheckBloqued.Text = LBase.FormLLa_CheckBloqued_v2_Txt
         If CheckBloqued.Size.Width > CheckBlo_Lar Then
             CheckBlo_Lar = CheckBloqued.Size.Width
         End If
+        CheckBloqued.Text = TxtBloqued
         If Pol_Pas_Pol + CheckBlo_Lar > LLa_Width Then
             LLa_Width = Pol_Pas_Pol + CheckBlo_Lar
         End If
