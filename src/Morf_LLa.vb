@@ -1575,10 +1575,10 @@ Public Class Morf_LLa
                     End With
                 End If
             Else
-                ' On a linked slot the box is forced back to unchecked with input off.
+                ' On a linked slot the box is put back to the slot's availability with input off.
                 MonDial_Ok(Action_Cancelled_Txt, LaCellulEstliée_Txt, "", Ico_Interdiction)
                 SaisieActive = False
-                CheckDDispo.Checked = False
+                CheckDDispo.Checked = KlsAll.LLcPln(ColCellEC, LinCellEC).DDispo
                 SaisieActive = True
             End If
         End If
