@@ -94,7 +94,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                 ClsAll.LLcPln(ColCellEC, LinCellEC).CRespect = Not CheckPolyvac.Checked
 
                 With ClsAll.LLcPln(ColCellEC, LinCellEC) 'Recréer les prescriptions si le respect est rétabli
-                    Dim TVac As Integer
+                    Dim TVac As Integer, PreVac As Integer = -1
                     If .CRespect = True Then
 
                         'Si la Task n'est pas TOUVA et que le dgt n'y est pas apte, elle est restituée et la cell repasse en TOUVA
@@ -112,7 +112,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                                 TVac = ClsVac.Index_LstVac(.PrsReq(I).NomReq)
 
                                 'Test si la vacation est filtrée sur la cell
-                                If ClsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(TVac) Then
+                                If ClsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(TVac) And TVac <> PreVac Then
 
                                     ' Each formable vacation sets the bit at its aptitude rank.
                                     ' Ranks 0 and 3 give 1 + 8 = 9. The power is a Double that is
@@ -120,6 +120,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
                                     If ClsDgt.lstDgt(ClsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(TVac) Then VacFormable += (2 ^ ClsVac.RangAptDeTask(TVac))
 
                                 End If
+                                PreVac = TVac
                             Next
                         End With
 
