@@ -165,7 +165,7 @@ Public Class Morf_LLy
             .AutoPopDelay = 6000
             .InitialDelay = 2000
             .ReshowDelay = 500
-            For i As Integer = 0 To 18
+            For i As Integer = 0 To 19
                 .SetToolTip(BttnApt(i), BullAid_BttnApt_v1_Txt)
                 .SetToolTip(LblPrs(i), BullAid_LblPrs_Txt)
             Next
@@ -801,7 +801,7 @@ Public Class Morf_LLy
             If .RefCll.IdBlc >= 0 And .RefCll.IdCol >= 0 And .RefCll.IdLin >= 0 Then
                 Try
                     ' Rtour becomes True only when the block was written. With Plantempo set,
-                    ' nothing is saved and the caller skips RefreshAll.
+                    ' nothing is saved and False is returned.
                     If Not KlsYll.Plantempo Then
                         KlsByk.TabBlc(.RefCll.IdBlc).TabCll(.RefCll.IdCol, .RefCll.IdLin).NomVac = Klsvac.LstVak(.IdTask).NomVac
                         KlsByk.Enreg_Bloc(.RefCll.IdBlc)
@@ -809,6 +809,7 @@ Public Class Morf_LLy
                     End If
                 Catch ex As Exception
                     Rtour = False
+                    MessageBox.Show(ex.Message, "Morf_LLy.SaveBloc()", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End Try
             End If
         End With
@@ -854,7 +855,8 @@ Public Class Morf_LLy
                 If Maj Then
                     .IdTask = Nvprs
                     KlsYll.ACTU_PrsPln(ColCellEC)
-                    If SaveBloc() Then RefreshAll()
+                    SaveBloc()
+                    RefreshAll()
                 End If
             End With
         Else
