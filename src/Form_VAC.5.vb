@@ -150,11 +150,13 @@ Partial Public Class Form_VAC
     End Sub
     ''' <summary>
     ''' The chosen colours are copied into OBase only when the dialog returns OK. Cancel or closing
-    ''' leaves CoulForB and ChoiCoul unchanged.
+    ''' leaves CoulForB and ChoiCoul unchanged, and PaletteOk False so the caller recolours nothing.
     ''' </summary>
+    Private PaletteOk As Boolean
     Private Sub OpenDialogPAL1() 'Paramétrage Charte Couleur
         Using Form_DG As New Form_PA1
-            If Form_DG.ShowDialog() = DialogResult.OK Then
+            PaletteOk = (Form_DG.ShowDialog() = DialogResult.OK)
+            If PaletteOk Then
                 OBase.CoulForB = Form_DG.CoulForBack
                 OBase.ChoiCoul = Form_DG.CoulEnCours
             End If
@@ -165,7 +167,8 @@ Partial Public Class Form_VAC
     ''' </summary>
     Private Sub OpenDialogPAL2() 'Paramétrage Charte Couleur
         Using Form_DG As New Form_PA2
-            If Form_DG.ShowDialog() = DialogResult.OK Then
+            PaletteOk = (Form_DG.ShowDialog() = DialogResult.OK)
+            If PaletteOk Then
                 OBase.CoulForB = Form_DG.CoulForBack
                 OBase.ChoiCoul = Form_DG.CoulEnCours
             End If

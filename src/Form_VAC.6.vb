@@ -286,6 +286,7 @@ Partial Public Class Form_VAC
 
         ' ChoiCoul is only read after this call returns.
         Call OpenDialogPAL1()
+        If Not PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then
