@@ -532,7 +532,7 @@ Partial Public Class Form_YLL
         Me.Controls.Add(BttnPrs(col))
 
 
-        AddHandler BttnPrs(col).Click, AddressOf BttnPrs_Click
+        AddHandler BttnPrs(col).Click, Sub(s As Object, ev As EventArgs) BttnPrs_Click(s, TryCast(ev, MouseEventArgs))
         AddHandler BttnPrs(col).KeyDown, New KeyEventHandler(AddressOf Touche_KeyDowned)
 
     End Sub

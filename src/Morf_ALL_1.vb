@@ -428,7 +428,7 @@ Partial Public Class Morf_ALL
             If BBase.KlsAll.IdGnt_Col(col) = 12 Then .Enabled = BBase.Klsgnt.MnsDebAM <= BBase.Klsgnt.MnsDebPM
         End With
         Me.Controls.Add(BttnPrs(col))
-        AddHandler BttnPrs(col).Click, AddressOf BttnPrs_Click
+        AddHandler BttnPrs(col).Click, Sub(s As Object, ev As EventArgs) BttnPrs_Click(s, TryCast(ev, MouseEventArgs))
         ' KeyDown records the modifiers so the following click can read Shift or Ctrl.
         AddHandler BttnPrs(col).KeyDown, AddressOf Me.Touche_KeyDowned
     End Sub
