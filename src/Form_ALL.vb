@@ -1842,7 +1842,7 @@ Public Class Form_ALL
             ' This name is never parsed back; only cell button names are.
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(BttnAllLLc_Lar + 2, LblLLC_Hau - 3)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
         End With
         AddHandler LblLLC(Col, Lin).MouseDown, AddressOf LblLLc_MouseDown
@@ -2534,11 +2534,13 @@ Public Class Form_ALL
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
                     ' Totals longer than six characters switch to a narrow font so they fit the
                     ' cell.
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2819,11 +2821,13 @@ Public Class Form_ALL
                     LblTot(col).Text = ""
                 Else
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
@@ -3115,11 +3119,13 @@ Public Class Form_ALL
                 Else
 
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
 
                 End If
             Next
@@ -3389,11 +3395,13 @@ Public Class Form_ALL
                 Else
 
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
 
                 End If
             Next

@@ -1568,7 +1568,7 @@ Partial Public Class Form_YLL
             .Location = New Point((Col - DebColYll) * (BttnYllLLc_Lar + 3) + Décal_J, HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll))
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(BttnYllLLc_Lar, LblLLC_Hau - 3)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
             .ContextMenuStrip = ContextMS_YLL
         End With
@@ -1597,7 +1597,7 @@ Partial Public Class Form_YLL
             .Name = "Tot" & col
             LblTot_Name(col) = .Name
             .Size = New Size(BttnYllLLc_Lar, LblJrs_Hau)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.MiddleCenter
         End With
 
@@ -2407,11 +2407,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
                     ' Totals longer than six characters switch to a narrower font so they fit the
                     ' label width.
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2644,11 +2646,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2823,11 +2827,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -3105,11 +3111,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If

@@ -1711,7 +1711,7 @@ Partial Public Class Morf_ALL
             .Location = New Point((Col - OBase.DebColAll) * (OBase.BttnAllLLc_Lar + 3) - 1 + Décal_J, OBase.HMrg_Bord_Pln + OBase.BttnAllLLc_Hau + Lin * (OBase.BttnAllLLc_Hau + OBase.SautLblAll))
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(OBase.BttnAllLLc_Lar + 2, OBase.LblLLC_Hau - 3)
-            .Font = New System.Drawing.Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New System.Drawing.Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
 
         End With
@@ -2154,11 +2154,13 @@ Partial Public Class Morf_ALL
                     LblTot(iCol).Text = ""
                 Else
                     LblTot(iCol).Text = OBase.MnsEnStringLit(CptTot(iCol))
+                    Dim OldFont As Font = LblTot(iCol).Font
                     If LblTot(iCol).Text.Length > 6 Then
                         LblTot(iCol).Font = New Font("Arial Narrow", CSng(OBase.TailleFontAllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(iCol).Font = New Font("Lucinda Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
+                        LblTot(iCol).Font = New Font("Lucida Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
@@ -2219,11 +2221,13 @@ Partial Public Class Morf_ALL
                     LblTot(iCol).Text = ""
                 Else
                     LblTot(iCol).Text = OBase.MnsEnStringLit(CptTot(iCol))
+                    Dim OldFont As Font = LblTot(iCol).Font
                     If LblTot(iCol).Text.Length > 6 Then
                         LblTot(iCol).Font = New Font("Arial Narrow", CSng(OBase.TailleFontAllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(iCol).Font = New Font("Lucinda Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
+                        LblTot(iCol).Font = New Font("Lucida Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
