@@ -341,8 +341,8 @@ Public Class Form_ALL
         ' With no lines there is nothing to lay out; only the arrow image is updated.
         If LiDAllMax > 0 Then
             Dessiner()
-            FormANT.Dessiner()
-            FormATT.dessiner()
+            If FormANT IsNot Nothing Then FormANT.Dessiner()
+            If FormATT IsNot Nothing Then FormATT.dessiner()
             ' These flags make the other windows recompute their size on the next PosiForm.
             RecalFormLLa = True
             ' FormCop goes 10 pixels below this form.
@@ -1315,6 +1315,7 @@ Public Class Form_ALL
                             .CoBloq = .LLibre
                             Rafraichir_LLcEnCours()
                         Else
+                            .LLibre = Not .LLibre
                             .CRespect = RestitEtat_CRespect
                         End If
                     End With

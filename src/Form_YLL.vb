@@ -3408,8 +3408,8 @@ Partial Public Class Form_YLL
         End If
         If LiDYllMax > 0 Then
             Dessiner()
-            FormYNT.Dessiner()
-            FormYTT.dessiner()
+            If FormYNT IsNot Nothing Then FormYNT.Dessiner()
+            If FormYTT IsNot Nothing Then FormYTT.dessiner()
             RecalFormLLy = True
             If FormCop IsNot Nothing Then FormCop.Location = New Point(0, FormYll.Location.Y + FormYll.Size.Height + 10)
             RecalFormDgt = True

@@ -1828,10 +1828,8 @@ Public Class Morf_YLL
         End If
         If LiDYllMax > 0 Then
             Dessiner()
-            ' Called without a Nothing check, so MorfYnt and MorfYtt must be open whenever
-            ' LiDYllMax > 0.
-            MorfYnt.Dessiner()
-            MorfYtt.dessiner()
+            If MorfYnt IsNot Nothing Then MorfYnt.Dessiner()
+            If MorfYtt IsNot Nothing Then MorfYtt.dessiner()
             RecalFormLLy = True
             If MorfCop IsNot Nothing Then MorfCop.Location = New Point(0, BBase.MorfYll.Location.Y + BBase.MorfYll.Size.Height + 10)
             RecalFormDgt = True
@@ -1967,9 +1965,9 @@ Public Class Morf_YLL
         Dim PreCol As Integer
         Dim DerCol As Integer
 
-        ' Only the group that holds premCol is refreshed; dernCol is not read here.
+        ' The range is widened from the group that holds premCol to the group that holds dernCol.
         PreCol = premCol - premCol Mod EcarKren
-        DerCol = PreCol + EcarKren - 1
+        DerCol = dernCol - dernCol Mod EcarKren + EcarKren - 1
         CadreColForYll(PreCol, DerCol)
         KlsYll.ACTUALL_PrsPln(PreCol, DerCol)
         Rafraichir_Compteurs()
