@@ -600,6 +600,8 @@ Public Class Form_QAS
 
             Rafraichir_CheckQuotaMax()
 
+            If OBase.FormANT IsNot Nothing Then OBase.FormANT.Colorer_Bttn_Che()
+
             If OBase.FormCop IsNot Nothing Then OBase.FormCop.Rafraichir_CheckQuotas()
 
         End If
@@ -634,6 +636,8 @@ Public Class Form_QAS
             End If
 
         Next
+
+        If OBase.FormANT IsNot Nothing Then OBase.FormANT.Colorer_Bttn_Che()
 
         ' Many rows may have changed, so the whole quota file is saved.
         OBase.ClsQta.Enreg_FiQuo()

@@ -534,6 +534,7 @@ Public Class Form_QYS
             Else
                 My.Settings.OptyQuotaMax = CheckQuotaMax.Checked
                 Rafraichir_CheckQuotaMax()
+                If OBase.FormYNT IsNot Nothing Then OBase.FormYNT.Colorer_Bttn_Che()
                 If FormCop IsNot Nothing Then FormCop.Rafraichir_CheckQuotas()
             End If
         End If
@@ -566,6 +567,7 @@ Public Class Form_QYS
         Next ind
         ' Many elements may change, so the whole file is saved. Rafraichir then reloads the boxes
         ' and re-clamps to the theoretical bounds.
+        If OBase.FormYNT IsNot Nothing Then OBase.FormYNT.Colorer_Bttn_Che()
         OBase.ClsQty.Enreg_FiQuo()
         Rafraichir()
 

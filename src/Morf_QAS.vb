@@ -435,6 +435,7 @@ Public Class Morf_QAS
             Else
                 My.Settings.OptaQuotaMax = CheckQuotaMax.Checked
                 Rafraichir_CheckQuotaMax()
+                If MorfAnt IsNot Nothing Then MorfAnt.Colorer_Bttn_Che()
                 If MorfCop IsNot Nothing Then MorfCop.Rafraichir_CheckQuotas()
             End If
         End If
@@ -456,6 +457,7 @@ Public Class Morf_QAS
                 End With
             End If
         Next
+        If MorfAnt IsNot Nothing Then MorfAnt.Colorer_Bttn_Che()
         ' The whole file is saved once after the loop, not once per task.
         KlsQta.Enreg_FiQuo()
 
