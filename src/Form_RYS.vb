@@ -361,6 +361,7 @@ Public Class Form_RYS
         If Not OBase.ClsYll.DgtLib(Lin) Then '=>false   => on ajoute du travail s'il n'y en a pas
 
             OBase.ClsYll.VADonc(Lin) = True '  on ajoute du travail
+            Colorer_BttnPre(Lin)
 
             For iCol As Integer = OBase.DebColYll To OBase.FinColYll
                 If Not (OBase.ClsYll.LLcPln(iCol, Lin).Forced) And OBase.ClsYll.LLcPln(iCol, Lin).DDispo Then
@@ -654,7 +655,7 @@ Public Class Form_RYS
         ' Tooltips are attached to row buttons, so they are skipped when there are no rows.
         If OBase.LiDYllMax > 0 Then
 
-            If My.Settings.InfoBulles Then BullAide_init()
+            BullAide_init()
 
         End If
 

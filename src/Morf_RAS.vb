@@ -333,6 +333,7 @@ Public Class Morf_RAS
         ' MorfLLa is refreshed only in that case.
         If BBase.KlsAll.DgtLib(Lin) = False Then
             BBase.KlsAll.VADonc(Lin) = True
+            Colorer_BttnPre(Lin)
             For iCol As Integer = OBase.DebColAll To OBase.FinColAll
                 If Not (BBase.KlsAll.LLcPln(iCol, Lin).Forced) And BBase.KlsAll.LLcPln(iCol, Lin).DDispo Then
                     BBase.KlsAll.LLcPln(iCol, Lin).LLibre = False
@@ -527,7 +528,7 @@ Public Class Morf_RAS
         ' BullAide_init walks the row buttons, so it is only called when there is at least one
         ' row.
         If OBase.LiDAllMax > 0 Then
-            If My.Settings.InfoBulles = True Then BullAide_init()
+            BullAide_init()
         End If
     End Sub
     Public Sub Colorer_Bttn_Nom(ByVal iLin As Integer)

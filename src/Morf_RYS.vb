@@ -280,6 +280,7 @@ Public Class Morf_RYS
         ' the free state. Unlocking frees only those that are not external.
         If Not KlsYll.DgtLib(Idl) Then
             KlsYll.VADonc(Idl) = True
+            Colorer_BttnPre(Idl)
             For C = DebColYll To FinColYll
                 If Not KlsYll.LLcPln(C, Idl).Forced And KlsYll.LLcPln(C, Idl).DDispo Then
                     KlsYll.LLcPln(C, Idl).LLibre = False
@@ -424,7 +425,7 @@ Public Class Morf_RYS
             BttnCalerVAD.Enabled = Not Verrou
             For i = 0 To LiDYllMax - 1
                 Bttn_BloqLin(i).Enabled = Not Verrou
-                Bttn_Pre(i).Enabled = Not Verrou
+                Bttn_Pre(i).Enabled = KlsYll.DgtLib(i) And Not Verrou
                 For j = 0 To Klsvac.RangDerAct
                     BttnMAD(j, i).Enabled = Not Verrou
                 Next
@@ -450,7 +451,7 @@ Public Class Morf_RYS
         End If
         Rafraichir_BttnCalerVAD()
         ' Tooltips are attached to the row buttons, so they are built only when rows exist.
-        If LiDYllMax > 0 Then If My.Settings.InfoBulles Then BullAide_init()
+        If LiDYllMax > 0 Then BullAide_init()
     End Sub
 
     Public Sub Colorer_Bttn_Nom(iLin As Integer)
