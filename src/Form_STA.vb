@@ -591,6 +591,7 @@ Public Class Form_STA
         ' with this button.
         If DateDiff(DateInterval.Day, ClsAll.JrsZon(0), DébutDeMois) < 0 Then
             DébutDeMois = DébutDeMois.AddMonths(1)
+            SaisieActive = True
         Else
             DTPPeriodDeb.Value = DébutDeMois
             DTPPeriodFin.Value = DébutDeMois.AddMonths(1).AddDays(-1)
@@ -603,6 +604,7 @@ Public Class Form_STA
         ' A month whose last day lies beyond index ColMaxZon is refused the same way.
         If DateDiff(DateInterval.Day, ClsAll.JrsZon(0), DébutDeMois.AddMonths(1).AddDays(-1)) > ColMaxZon Then
             DébutDeMois = DébutDeMois.AddMonths(-1)
+            SaisieActive = True
         Else
             DTPPeriodDeb.Value = DébutDeMois
             DTPPeriodFin.Value = DébutDeMois.AddMonths(1).AddDays(-1)
