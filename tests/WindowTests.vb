@@ -223,4 +223,25 @@ Public Class WindowTests
                                  Page.Close()
                              End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A day header of the planning grid, then of the model grid, clicked from the keyboard (the
+    ''' focused header's click with no mouse, as Space gives it) selects its column.
+    ''' </summary>
+    <Fact>
+    Public Sub GridDayHeaders_AKeyboardClick_SelectsTheColumn()
+        DeuxModes("W12Entete", Sub(Hebdo)
+                                   Dim Cliquer = Function(Grille As Form, C As Integer) As Integer
+                                                     Dim Entête = Ui.Champ(Of Button())(Grille, "BttnPrs")(C)
+                                                     Entête.Focus()
+                                                     Entête.PerformClick()
+                                                     Return C
+                                                 End Function
+                                   Dim Col = Cliquer(Selon(Hebdo, OBase.FormAll, BBase.MorfAll), Math.Max(OBase.DebColAll, If(Hebdo, BBase.KlsAll.PreColRet, OBase.ClsAll.PreColRet)) + 1)
+                                   Assert.Equal({Col, Col}, {OBase.PremKoall, OBase.DernKoall})
+                                   Ui.Menu("TSMI_CycleEnCours_Click")
+                                   Col = Cliquer(Selon(Hebdo, OBase.FormYll, BBase.MorfYll), Math.Max(OBase.DebColYll, If(Hebdo, BBase.KlsYll.PreColRet, OBase.ClsYll.PreColRet)) + 1)
+                                   Assert.Equal({Col, Col}, {OBase.PremKoyll, OBase.DernKoyll})
+                               End Sub)
+    End Sub
 End Class
