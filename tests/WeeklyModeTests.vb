@@ -26,4 +26,24 @@ Public Class WeeklyModeTests
                    Next
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The weekly statistics window, opened by the staff window's global button: "current week"
+    ''' shows this week, Monday to Sunday.
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyStatistics_CurrentWeek_RunsFromMondayToSunday()
+        Dim Du, Au As Date
+        Ui.Run(Sub()
+                   Dim Main = ModelGridTests.Session("Stats", True)
+                   Main.Ouvrir_MorfDgt(0)
+                   Ui.Appel(BBase.MorfDgt, "Bttn_Glob_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(BBase.MorfSta, "Bttn_EnCours_Click", Nothing, EventArgs.Empty)
+                   Du = Ui.Champ(Of DateTimePicker)(BBase.MorfSta, "DTPPeriodDeb").Value
+                   Au = Ui.Champ(Of DateTimePicker)(BBase.MorfSta, "DTPPeriodFin").Value
+               End Sub)
+        Assert.Equal(DayOfWeek.Monday, Du.DayOfWeek)
+        Assert.Equal(DayOfWeek.Sunday, Au.DayOfWeek)
+        Assert.InRange(Date.Today, Du.Date, Au.Date)
+    End Sub
 End Class
