@@ -244,4 +244,28 @@ Public Class WindowTests
                                    Assert.Equal({Col, Col}, {OBase.PremKoyll, OBase.DernKoyll})
                                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Planning > Quotas: the maximum set for M on a day that asks for M is brought back to 0 once
+    ''' the day no longer asks for it, and that 0 is stored in the session's quota file.
+    ''' </summary>
+    <Fact>
+    Public Sub Quotas_AMaximumBroughtBackByTheMission_IsStored()
+        Dim Avant, Stocké As Integer
+        Ui.Run(Sub()
+                   Dim Main = ModelGridTests.Session("W12QuoMax", False)
+                   Dim M = OBase.ClsVac.Index_LstVac("M"), RangM = Array.IndexOf(OBase.ClsVac.IdAptDansLstVac, M)
+                   Main.Ouvrir_FormGnt(OBase.ClsAll.IdGnt_Col(OBase.PremKoall))
+                   OBase.FormGnt.UpDoV(RangM).Value = 1
+                   Ui.Menu("TSMI_Quotas_Click")
+                   Ui.Champ(Of NumericUpDown())(OBase.FormQAS, "UpDoQuotaMax")(RangM).Value = 1
+                   Dim Lu = Function() New OBase.Cls_Quo(OBase.NomSessEnCours, True).LstQuo(M).QuotaMax(OBase.DernKoall - OBase.PremKoall)
+                   Avant = Lu()
+                   OBase.FormGnt.UpDoV(RangM).Value = 0
+                   Stocké = Lu()
+                   OBase.FormQAS.Close()
+               End Sub)
+        Assert.Equal(1, Avant)
+        Assert.Equal(0, Stocké)
+    End Sub
 End Class
