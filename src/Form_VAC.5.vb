@@ -148,11 +148,11 @@ Partial Public Class Form_VAC
             End If
         Next
     End Sub
+    Private PaletteOk As Boolean
     ''' <summary>
     ''' The chosen colours are copied into OBase only when the dialog returns OK. Cancel or closing
     ''' leaves CoulForB and ChoiCoul unchanged, and PaletteOk False so the caller recolours nothing.
     ''' </summary>
-    Private PaletteOk As Boolean
     Private Sub OpenDialogPAL1() 'Paramétrage Charte Couleur
         Using Form_DG As New Form_PA1
             PaletteOk = (Form_DG.ShowDialog() = DialogResult.OK)
