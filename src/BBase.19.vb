@@ -373,6 +373,7 @@ Partial Module BBase
                     With LLcPln(col, Lin0).RefCll
                         'Inversion en lettres dans le Tableau de LLc pour sauvegarde vers la bonne cellule
                         KlsBlq.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid1).NomVac
+                        KlsBlq.Enreg_Bloc(.IdBlc)
                     End With
 
                     With LLcPln(col, Lin1).RefCll

@@ -454,7 +454,9 @@ Partial Module BBase
                 End If
             Next
             ' Mise à jours du COMPTEUR
-            colorig = ColZon(colDeb)
+            colorig = -1
+            For BoucCol = colDeb To colFin : If colorig < 0 Then colorig = ColZon(BoucCol)
+            Next
             If colorig > -1 Then
                 For BoucZ = colorig To ColMaxZon
                     CalculCompt_z(BoucZ, figZon, LLcZon(BoucZ, figZon).IdTask)
