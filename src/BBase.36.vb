@@ -2009,6 +2009,7 @@ Partial Module BBase
                 If Not SolutEnCours And Not Plantempo Then
                     With LLcPln(col, Lin0).RefCll
                         KlsByk.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid1).NomVac
+                        KlsByk.Enreg_Bloc(.IdBlc)
                     End With
                     With LLcPln(col, Lin1).RefCll
                         KlsByk.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid0).NomVac

@@ -88,9 +88,9 @@ Partial Module OBase
 
             LLcPln(Col, Lin).IdTask = TV_less : AfficheCP = SavAfficheCP : AffichExt = SavAffichExt
 
-            ' Lin_from holds the Monday, so every counter from that week to DerColOtt is rebuilt
-            ' with the restored task.
-            For BoucC = Lin_from To ClsBlp.DerColOtt
+            ' Lin_from holds the Monday, so every counter from that week to DerColOtt, or past it
+            ' to the Sunday and the run's end, is rebuilt with the restored task.
+            For BoucC = Lin_from To Math.Max(ClsBlp.DerColOtt, Math.Max(DebColDC, Col + ConsecAval))
                 CalculCompt_m(BoucC, Lin, LLcPln(BoucC, Lin).IdTask)
             Next
         End Function
@@ -151,6 +151,8 @@ Partial Module OBase
             End With
 
             LLcPln(Col, Lin).IdTask = TaVacOld
+            LLcPln(Col, Lin).ComptT = LLcPln(Col - 1, Lin).ComptT + ClsVac.lstVac(TaVacOld).HTGlobal + LLcPln(Col, Lin).ComptAnn
+            For BoucC = Col + 1 To Lundi : CalculCompt_r(BoucC, Lin, LLcPln(BoucC, Lin).IdTask) : Next
 
             ComptColOk_r_MinHebPlus = HeuresPayeesPrec >= HeuresPayeesMini
         End Function
