@@ -771,9 +771,8 @@ Partial Module OBase
                         If Opt_UNIWE Then
                             If Not LLcPln(idcol + 1, Lin).IdTask = EltKol Then
                                 If Not LLcPln(idcol, Lin).Forced And Not LLcPln(idcol + 1, Lin).Forced Then
-                                    ' Here only an idle Sunday beyond the zone rejects; an idle
-                                    ' EltKol with a worked Sunday passes.
-                                    If LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa Then
+                                    ' An idle Sunday beyond the zone or an idle EltKol rejects.
+                                    If LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa Then
                                         Return False
                                     End If
                                 End If

@@ -355,9 +355,9 @@ Partial Module OBase
                     If IdCol = DernKoyll Then
                         If Opt_UNIWE = True Then ''J = Samedi
                             If LLcPln(IdCol + 1, Lin).IdTask <> EltKol Then
-                                ' Here only leave in the following column refuses a change of
-                                ' task; EltKol being leave does not.
-                                If LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Then
+                                ' Leave in the following column or an EltKol of leave refuses a
+                                ' change of task.
+                                If LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa Then
                                     Return False
                                 End If
                             End If
@@ -467,7 +467,7 @@ Partial Module OBase
                     If IdCol = DernKoyll Then
                         If Opt_UNIWE = True Then ''J = Samedi
                             If LLcPln(IdCol + 1, Lin).IdTask <> EltKol Then
-                                If LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Then
+                                If LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa Then
                                     BlocOfSol(IdCol, Lin, 9) += 1
                                     Return False
                                 End If

@@ -361,9 +361,9 @@ Partial Module OBase
                     If IdCol = DernKoyll Then
                         If Opt_UNIWE Then
                             If Not (LLcPln(IdCol + 1, Lin).IdTask = EltKol) Then
-                                ' Here only a TouVa on the following day blocks a differing task.
-                                ' A TouVa candidate facing another task passes this test.
-                                If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                                ' A TouVa on the following day or a TouVa candidate blocks a
+                                ' differing task.
+                                If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa) Then
                                     Return False
                                 End If
                             End If
@@ -490,7 +490,7 @@ Partial Module OBase
                         If IdCol = DernKoyll Then
                             If Opt_UNIWE Then
                                 If Not (LLcPln(IdCol + 1, Lin).IdTask = EltKol) Then
-                                    If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                                    If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa) Then
                                         BlocOfSol(IdCol, Lin, 9) += 1
                                         Return False
                                     End If
