@@ -939,8 +939,7 @@ Partial Module OBase
     Public Function NoMoreTimeToWait() As Boolean
 
       ' The threshold is the elapsed time stored at the last renewal plus the allowed wait, both
-      ' in ms. With 90 s elapsed and 60 entered, the restarted clock must pass 90 000 + 60 000 ms
-      ' before the next prompt.
+      ' in ms. With 60 entered, the restarted clock must pass 60 000 ms before the next prompt.
       If ChronoAllQuest.ElapsedMilliseconds > (TimeSinceLastSol + MaxTimeForNewSol) Then
         Dim NewVal As String
         Dim NewValLng As Integer
@@ -958,10 +957,9 @@ Partial Module OBase
             If NewValLng > 36000 Then NewValLng = 36000 '10 heures
             MaxTimeForNewSol = NewValLng * 1000
 
-            ' The elapsed time is saved before the restart, so it still counts in the next
-            ' threshold.
-            TimeSinceLastSol = CInt(ChronoAllQuest.ElapsedMilliseconds)
+            ' The mark is taken after the restart, so the next threshold is the new wait alone.
             ChronoAllQuest.Restart()
+            TimeSinceLastSol = CInt(ChronoAllQuest.ElapsedMilliseconds)
 
           Else
 
