@@ -601,7 +601,7 @@ Partial Module BBase
             ' A negative line, or a TypVAttrib outside the cases below, returns False.
             If Lin > -1 Then
                 ' Types: 0 passes CoVADis, 1 available and not external, 2 unavailable, 3
-                ' external, 4 available and not forced, 5 available, not external and forced, 6
+                ' external, 4 available, not external and not forced, 5 available, not external and forced, 6
                 ' passes CoVADis_nonFor, 7 passes CoVADis_For and forced.
                 Select Case TypVAttrib
                     Case 0
@@ -631,7 +631,7 @@ Partial Module BBase
                     Case 4
                         For CL = ColDeb To ColFin
                             If LLcPln(CL, Lin).IdTask = UnVid Then
-                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Forced Then Return True
+                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Externe And Not LLcPln(CL, Lin).Forced Then Return True
                             End If
                         Next
                     Case 5
@@ -714,12 +714,12 @@ Partial Module BBase
                     Case 4
                         For CL = PreColRet To PremKoall - 1
                             If LLcPln(CL, Lin).IdTask = UnVid Then
-                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Forced Then Return True
+                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Externe And Not LLcPln(CL, Lin).Forced Then Return True
                             End If
                         Next
                         For CL = DernKoall + 1 To DerColRet
                             If LLcPln(CL, Lin).IdTask = UnVid Then
-                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Forced Then Return True
+                                If LLcPln(CL, Lin).DDispo And Not LLcPln(CL, Lin).Externe And Not LLcPln(CL, Lin).Forced Then Return True
                             End If
                         Next
                     Case 5
