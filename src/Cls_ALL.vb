@@ -36,8 +36,8 @@ Partial Module OBase
                 .HorizontalAlignment = 3
                 .VerticalAlignment = 2
             End With
-            ' NomGnt must have at least two characters, or Substring throws.
-            RefAppExcel.Cells(1, PreColExc_PourALL + col) = ClsGnt.lstGnt(IdGnt_Col(col)).NomGnt.Substring(0, 2)
+            ' A name shorter than two characters is written whole.
+            RefAppExcel.Cells(1, PreColExc_PourALL + col) = Microsoft.VisualBasic.Strings.Left(ClsGnt.lstGnt(IdGnt_Col(col)).NomGnt, 2)
         End Sub
         Private Sub Colorer_CelExcelJrs(ByVal col As Int32, ByVal Lin As Int32, ByRef RefAppExcel As Excel.Application)
             With RefAppExcel.Cells(Lin, PreColExc_PourALL + col)
