@@ -45,7 +45,7 @@ Partial Module BBase
                     .NumberFormat = "@"
                     .font.size = 9 + OBase.AjustFontExcel
                     .borders.linestyle = 1 : .HorizontalAlignment = 3 : .VerticalAlignment = 2
-                    .Borders.Weight = 2
+                    .Borders.Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlMedium
                     ' Colorer_CelCpt_Visés only sets colours, so it can be called alone to
                     ' recolour the cell without rewriting it.
                     Colorer_CelCpt_Visés(Lin, RefAppExcel)

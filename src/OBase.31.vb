@@ -823,9 +823,8 @@ Partial Module OBase
 
             LeNomDgt = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
 
-            ' Only the first letter of the first name is kept, so the first name must not be
-            ' empty, or Substring throws.
-            PrenomDgt = PrenomDgt.Substring(0, 1)
+            ' Only the first letter of the first name is kept; an empty first name stays empty.
+            PrenomDgt = Microsoft.VisualBasic.Strings.Left(PrenomDgt, 1)
             ' Surnames longer than 15 characters are cut to 14. A surname of exactly 15
             ' characters is kept whole.
             If LeNomDgt.Length > 15 Then
