@@ -2758,7 +2758,10 @@ Public Class Form_GNT
     Public Sub Rafraichir_OptionVow()
         ' Rafraichir_ChartHrs shows or hides the range boxes and moves the chart, so it runs
         ' before Dimmensionner.
+        Dim SaisiePrec As Boolean = SaisieActive
+        SaisieActive = False
         Rafraichir_GroupVoW()
+        SaisieActive = SaisiePrec
         Colorer_GroupeVow()
         Rafraichir_LblReq()
         Rafraichir_ChartHrs()
