@@ -50,4 +50,28 @@ Public Class ExportTests
         Assert.StartsWith("%PDF", Document)
         Assert.Contains("/Type/Page", Document)
     End Sub
+
+    ''' <summary>
+    ''' Model > Excel on the monthly example session with its model open, for a worker entered
+    ''' without a first name: the sheet is written and holds his name.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelExcel_WorkerWithoutFirstName_IsWritten()
+        Dim Feuille As String = Nothing
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("ExportSansPrénom", False)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelFORMImport(0)
+                   Main.Ouvrir_Modèle_Form(False)
+                   Dim I = OBase.ClsDgt.lstDgt.FindIndex(Function(D) D.NomDgt.Trim() = "BERNARD")
+                   Dim Sans = OBase.ClsDgt.lstDgt(I) : Sans.PrenomDgt = "" : OBase.ClsDgt.lstDgt(I) = Sans
+                   Directory.CreateDirectory(OBase.RepDeDocExcel)
+                   Dim Avant = Directory.GetFiles(OBase.RepDeDocExcel)
+                   Ui.Fichier = ""
+                   Cliquer("TSMI_ModVersExcel_Click")
+                   Feuille = File.ReadAllText(Directory.GetFiles(OBase.RepDeDocExcel).Except(Avant).Single())
+               End Sub)
+        Assert.Contains(Feuille.Split({ControlChars.Tab, ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries),
+                        Function(C) C.Trim().EndsWith("BERNARD"))
+    End Sub
 End Class
