@@ -30,7 +30,7 @@ Partial Public Class Morf_ANT
             Dim StkDgt = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin))
             If UpDo_MaxDeTouVa(Lin).Minimum > StkDgt.MaxDeTouVa Then Klsdgt.Modiff_MaxDeTouVa(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_MaxDeTouVa(Lin).Minimum)
             If UpDo_MaxDeTouVa(Lin).Maximum < StkDgt.MaxDeTouVa Then Klsdgt.Modiff_MaxDeTouVa(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_MaxDeTouVa(Lin).Maximum)
-            UpDo_MaxDeTouVa(Lin).Value = StkDgt.MaxDeTouVa
+            UpDo_MaxDeTouVa(Lin).Value = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)).MaxDeTouVa
             StkDgt = Nothing
         Next
         ' Turned back on only after every row is set, so a user change to any spinner is again
@@ -47,7 +47,7 @@ Partial Public Class Morf_ANT
             Dim StkDgt = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin))
             If UpDo_VacConsec(Lin).Minimum > StkDgt.MaxVaConsec Then Klsdgt.Modiff_MaxVaConsec(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_VacConsec(Lin).Minimum)
             If UpDo_VacConsec(Lin).Maximum < StkDgt.MaxVaConsec Then Klsdgt.Modiff_MaxVaConsec(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_VacConsec(Lin).Maximum)
-            UpDo_VacConsec(Lin).Value = StkDgt.MaxVaConsec
+            UpDo_VacConsec(Lin).Value = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)).MaxVaConsec
             StkDgt = Nothing
         Next
         SaisieActive = True
@@ -62,7 +62,7 @@ Partial Public Class Morf_ANT
             Dim StkDgt = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin))
             If UpDo_MaxAmplit(Lin).Minimum > StkDgt.MaxAmplit Then Klsdgt.Modiff_MaxAmplit(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_MaxAmplit(Lin).Minimum)
             If UpDo_MaxAmplit(Lin).Maximum < StkDgt.MaxAmplit Then Klsdgt.Modiff_MaxAmplit(Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)), UpDo_MaxAmplit(Lin).Maximum)
-            UpDo_MaxAmplit(Lin).Value = StkDgt.MaxAmplit
+            UpDo_MaxAmplit(Lin).Value = Klsdgt.lstDgt(KlsAll.IdDgt_Lin(Lin)).MaxAmplit
             StkDgt = Nothing
         Next
         SaisieActive = True
