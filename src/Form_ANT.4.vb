@@ -238,7 +238,7 @@ Partial Public Class Form_ANT
                 ' out-of-range Value throws.
                 If UpDo_MaxDeTouVa(x1).Minimum > .MaxDeTouVa Then OBase.ClsDgt.Modiff_MaxDeTouVa(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeTouVa(x1).Minimum)
                 If UpDo_MaxDeTouVa(x1).Maximum < .MaxDeTouVa Then OBase.ClsDgt.Modiff_MaxDeTouVa(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeTouVa(x1).Maximum)
-                UpDo_MaxDeTouVa(x1).Value = .MaxDeTouVa
+                UpDo_MaxDeTouVa(x1).Value = OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)).MaxDeTouVa
                 Colorer_MaxDeTouVa(x1)
             End With
         Next x1
@@ -252,7 +252,7 @@ Partial Public Class Form_ANT
             With OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1))
                 If UpDo_MaxDeWET(x1).Minimum > .MaxDeWET Then OBase.ClsDgt.Modiff_MaxDeWET(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeWET(x1).Minimum)
                 If UpDo_MaxDeWET(x1).Maximum < .MaxDeWET Then OBase.ClsDgt.Modiff_MaxDeWET(OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)), UpDo_MaxDeWET(x1).Maximum)
-                UpDo_MaxDeWET(x1).Value = .MaxDeWET
+                UpDo_MaxDeWET(x1).Value = OBase.ClsDgt.lstDgt(OBase.ClsAll.IdDgt_Lin(x1)).MaxDeWET
             End With
         Next x1
         SaisieActive = True
