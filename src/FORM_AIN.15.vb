@@ -38,6 +38,7 @@ Partial Public Class Form_AIN
 
     Private Sub TSMI_CoulAxes_Click(sender As Object, e As EventArgs) Handles TSMI_CoulAxes.Click
         OpenDialogPAL2()
+        If Not PaletteOk Then Exit Sub
         ' CoulForB decides whether the chosen colour goes to the B or the F axis colour setting.
         If CoulForB Then My.Settings.BCoulAxes = ChoiCoul Else My.Settings.FCoulAxes = ChoiCoul
     End Sub

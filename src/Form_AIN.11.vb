@@ -48,11 +48,13 @@ Partial Public Class Form_AIN
     End Sub
     ''' <summary>
     ''' Colours change only when the dialog returns OK. Cancel leaves CoulForB and ChoiCoul as they
-    ''' were.
+    ''' were and PaletteOk False, so callers skip applying and saving the colour.
     ''' </summary>
+    Public Shared PaletteOk As Boolean
     Public Sub OpenDialogPAL1()
         Using MorfPa1 As New Form_PA1
-        If MorfPa1.ShowDialog = Windows.Forms.DialogResult.OK Then
+        PaletteOk = (MorfPa1.ShowDialog = Windows.Forms.DialogResult.OK)
+        If PaletteOk Then
             CoulForB = MorfPa1.CoulForBack
             ChoiCoul = MorfPa1.CoulEnCours
         End If
@@ -60,7 +62,8 @@ Partial Public Class Form_AIN
     End Sub
     Public Sub OpenDialogPAL2()
         Using MorfPa2 As New Form_PA2
-        If MorfPa2.ShowDialog = Windows.Forms.DialogResult.OK Then
+        PaletteOk = (MorfPa2.ShowDialog = Windows.Forms.DialogResult.OK)
+        If PaletteOk Then
             CoulForB = MorfPa2.CoulForBack
             ChoiCoul = MorfPa2.CoulEnCours
         End If

@@ -4017,6 +4017,7 @@ Public Class Form_ALL
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         '======================================================================
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' The dialog sets CoulForB and ChoiCoul. CoulForB True edits a background colour, False a
         ' text colour.
@@ -4057,6 +4058,7 @@ Public Class Form_ALL
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' Same as PAL1_TSMI_Click, after the second palette dialog.
         If CoulForB Then

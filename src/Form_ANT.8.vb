@@ -19,6 +19,7 @@ Partial Public Class Form_ANT
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' CoulForB picks between the B slots (background) and the F slots (text). Both branches
         ' list the same names and must be kept in step.
@@ -89,6 +90,7 @@ Partial Public Class Form_ANT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.CoulForB Then
             ' Same cases as in PAL1_TSMI_Click. BttnInd sits lower here, which has no effect

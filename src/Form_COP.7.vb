@@ -186,6 +186,7 @@ Partial Public Class Form_COP
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
 
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.ModAll Then
             'mode Global

@@ -14,6 +14,7 @@ Partial Public Class Form_COP
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
 

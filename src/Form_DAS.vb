@@ -1572,6 +1572,7 @@ Public Class Form_DAS
 
     Private Sub PAL1_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects the background colour; otherwise the text colour is changed.
         If CoulForB Then
             Select Case ControlNameSelected
@@ -1591,6 +1592,7 @@ Public Class Form_DAS
 
     Private Sub PAL2_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_DAS"

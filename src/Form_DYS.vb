@@ -1590,6 +1590,7 @@ Public Class Form_DYS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses between the background and text colour of the theme entry.
         If CoulForB Then
             Select Case ControlNameSelected
@@ -1610,6 +1611,7 @@ Public Class Form_DYS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_DYS"

@@ -14,6 +14,7 @@ Partial Public Class Form_Dgt
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As System.Object, e As System.EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 Select Case ControlNameSelected
@@ -75,6 +76,7 @@ Partial Public Class Form_Dgt
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As System.Object, e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 Select Case ControlNameSelected

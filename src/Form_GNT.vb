@@ -2612,6 +2612,7 @@ Public Class Form_GNT
         ' CoulForB chooses back or fore colour, and ControlNameSelected chooses which part of the
         ' theme receives ChoiCoul.
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.ModAll Then
             If OBase.CoulForB Then
                 Select Case ControlNameSelected
@@ -2664,6 +2665,7 @@ Public Class Form_GNT
     Private Sub PAL2_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
         ' Same as PAL1_TSMI_Click, using the second palette dialog.
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.ModAll Then
             If OBase.CoulForB Then
                 Select Case ControlNameSelected

@@ -8,6 +8,7 @@ Partial Public Class Form_LLa
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         ' CoulForB and ChoiCoul are read only after this call returns.
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' True writes the background slot of the theme, False the foreground slot.
         If CoulForB Then
@@ -106,6 +107,7 @@ Partial Public Class Form_LLa
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected

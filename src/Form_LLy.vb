@@ -1279,6 +1279,7 @@ Partial Public Class Form_LLy
 #Region "Trait Couleur"
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             ' ControlNameSelected is set by the MouseDown handlers before the menu opens. It picks
             ' the theme entry, and CoulForB picks back or fore colour.
@@ -1318,6 +1319,7 @@ Partial Public Class Form_LLy
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "LLibre" : MonThème.BCoulFormYllBttnLLibre.Init(ChoiCoul)

@@ -13,7 +13,9 @@ Partial Public Class Form_PAR
             Exit Sub
         End If
         '
-        Call Form_AIN.OpenDialogPAL1() : If CoulForB = True Then
+        Call Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then
             ' CoulForB chooses between the B and F colour sets, and ChoiCoul holds the colour
             ' picked in the dialog.
             Select Case ControlNameSelected
@@ -40,7 +42,9 @@ Partial Public Class Form_PAR
         ' à partir du code couleur RVB du curseur de couleur
         '
         If ParEnCours = 20 Then : Exit Sub : End If
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then
             Select Case ControlNameSelected
                 Case "Form_PAR1" : MonThème.BCoulFormPar1.Init(ChoiCoul)
                 Case "Form_PAR2" : MonThème.BCoulFormPar2.Init(ChoiCoul)
@@ -327,10 +331,12 @@ FinSel:
     End Sub
 
     Private Sub BttnControl_Compt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Compt.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Compt.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Compt.Init(ChoiCoul) : End If
         ' The edited theme is written back into the list at the current theme index before saving,
         ' so both hold the same colours. Only the B colour changes, and only when CoulForB is
-        ' True, but the save and the button refreshes run in every case.
+        ' True, but the save and the button refreshes run whenever the palette is confirmed.
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With
@@ -344,7 +350,9 @@ FinSel:
         If FormMES IsNot Nothing Then FormMES.Colorer_BttnControl()
     End Sub
     Private Sub BttnControl_Regle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Regle.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Regle.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Regle.Init(ChoiCoul) : End If
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With
@@ -357,7 +365,9 @@ FinSel:
         If FormMES IsNot Nothing Then FormMES.Colorer_BttnControl()
     End Sub
     Private Sub BttnControl_Attrib_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Attrib.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Attri.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Attri.Init(ChoiCoul) : End If
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With

@@ -402,6 +402,7 @@ Public Class Form_QAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.CoulForB = True Then
             Select Case ControlNameSelected
@@ -428,6 +429,7 @@ Public Class Form_QAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.CoulForB = True Then
             Select Case ControlNameSelected

@@ -363,6 +363,7 @@ Public Class Form_QYS
     ' ##########################################################################################################################################
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB picks background or foreground, and ChoiCoul holds the colour returned by the
         ' palette dialog.
         If CoulForB Then
@@ -382,6 +383,7 @@ Public Class Form_QYS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_QYS"

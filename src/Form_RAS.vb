@@ -877,6 +877,7 @@ Public Class Form_RAS
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
 
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects whether the chosen colour ChoiCoul goes to the background or the
         ' foreground.
         If CoulForB Then
@@ -898,6 +899,7 @@ Public Class Form_RAS
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_RAS"

@@ -977,6 +977,7 @@ Public Class Form_RYS
 
     Private Sub PAL1_TSMI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' CoulForB chooses background or foreground. Only a mouse-down on the form surface itself
         ' selects a target.
@@ -997,6 +998,7 @@ Public Class Form_RYS
 
     Private Sub PAL2_TSMI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected

@@ -3588,6 +3588,7 @@ Partial Public Class Form_YLL
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses whether the picked colour applies to the background or the text of the
         ' clicked element.
         If CoulForB Then
@@ -3625,6 +3626,7 @@ Partial Public Class Form_YLL
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YLL"

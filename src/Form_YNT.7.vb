@@ -446,6 +446,7 @@ Partial Class Form_YNT
     End Sub
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' CoulForB chooses between the background slot and the foreground slot for the same
         ' element.

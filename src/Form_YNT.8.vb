@@ -12,6 +12,7 @@ Partial Public Class Form_YNT
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' When CoulForB is true, the BCoul entries are written; otherwise the matching FCoul
         ' entries are.
         If CoulForB Then

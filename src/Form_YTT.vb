@@ -838,6 +838,7 @@ Partial Public Class Form_YTT
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses between background and text colour; ControlNameSelected, set on
         ' MouseDown, chooses the element.
         If CoulForB Then
@@ -860,6 +861,7 @@ Partial Public Class Form_YTT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YTT" : MonThème.BCoulFormYll.Init(ChoiCoul)

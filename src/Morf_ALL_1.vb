@@ -2703,6 +2703,7 @@ Partial Public Class Morf_ALL
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_ALL" : OBase.MonThème.BCoulFormAll.Init(OBase.ChoiCoul)
@@ -2724,6 +2725,7 @@ Partial Public Class Morf_ALL
     End Sub
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_ALL" : OBase.MonThème.BCoulFormAll.Init(OBase.ChoiCoul)

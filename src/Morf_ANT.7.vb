@@ -103,6 +103,7 @@ Partial Public Class Morf_ANT
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         ' Ouvre la fenêtre des propriétés de la couleur
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' On continue que s'il y a une couleur de FORE ou de BACK
         If OBase.CoulForB Then

@@ -3,6 +3,7 @@ Partial Public Class Morf_ANT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' When CoulForB is True the B-prefixed theme entries get ChoiCoul, otherwise the
         ' F-prefixed ones. Both Select blocks must list the same element names.
         If OBase.CoulForB Then

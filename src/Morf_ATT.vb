@@ -1229,6 +1229,7 @@ Public Class Morf_ATT
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         My.Forms.Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB and ChoiCoul are read after the dialog returns. CoulForB selects the background
         ' colour, otherwise the foreground colour is changed.
         If CoulForB = True Then
@@ -1262,6 +1263,7 @@ Public Class Morf_ATT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         My.Forms.Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB = True Then
             Select Case ControlNameSelected
                 Case "Form_ATT"

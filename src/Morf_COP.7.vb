@@ -67,6 +67,7 @@ Partial Public Class Morf_COP
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' ModAll picks the ModA or ModY slots. CoulForB True picks the B slots, otherwise the F
         ' slots.
         If ModAll Then

@@ -11,6 +11,7 @@ Partial Public Class Morf_COP
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As System.Object, e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then

@@ -1646,6 +1646,7 @@ Public Class Morf_DAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses whether the picked colour goes to the background or to the text of the
         ' form.
         If OBase.CoulForB Then
@@ -1664,6 +1665,7 @@ Public Class Morf_DAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Morf_DAS"

@@ -1566,6 +1566,7 @@ Public Class Morf_DYS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses between the background and text colour of the theme entry.
         If CoulForB Then
             Select Case ControlNameSelected
@@ -1586,6 +1587,7 @@ Public Class Morf_DYS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Morf_DYS"

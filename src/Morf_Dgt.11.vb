@@ -226,6 +226,7 @@ Partial Public Class Morf_Dgt
         ' The dialog leaves its result in ChoiCoul. CoulForB chooses a background (B) entry over a
         ' foreground (F) entry.
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If ModAll _
         Then
             If CoulForB _

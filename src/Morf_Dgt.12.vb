@@ -13,6 +13,7 @@ Partial Public Class Morf_Dgt
     Private Sub PAL2_TSMI_Click(sender As System.Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then

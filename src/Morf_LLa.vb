@@ -2029,6 +2029,7 @@ Public Class Morf_LLa
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
 
             ' Changer la valeur de MonThème...
@@ -2102,6 +2103,7 @@ Public Class Morf_LLa
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
 
             ' Changer la valeur de MonThème...

@@ -7,6 +7,7 @@ Partial Public Class Morf_PAR
         If ParEnCours <> 20 Then
 
             Form_AIN.OpenDialogPAL1()
+            If Not Form_AIN.PaletteOk Then Exit Sub
             ' CoulForB decides whether the colour goes to the BCoul set or the FCoul set of
             ' MonThème.
             If CoulForB Then
@@ -50,6 +51,7 @@ Partial Public Class Morf_PAR
 
         If ParEnCours <> 20 Then
             Form_AIN.OpenDialogPAL2()
+            If Not Form_AIN.PaletteOk Then Exit Sub
             If CoulForB Then
                 Select Case ControlNameSelected
                     Case "Form_PAR1"
@@ -382,8 +384,9 @@ Partial Public Class Morf_PAR
     Private Sub BttnControl_Compt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Compt.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' The control colour changes only when CoulForB is True. The theme is still stored and
-        ' saved either way.
+        ' saved either way, unless the palette was cancelled.
         If CoulForB Then MonThème.BCoulControl_Compt.Init(ChoiCoul)
         ' MonThème is put back into lstClr at Id_Thème before Enreg_EltClr saves it.
         QlsClr.lstClr(QlsClr.Id_Thème) = MonThème
@@ -402,6 +405,7 @@ Partial Public Class Morf_PAR
     Private Sub BttnControl_Regle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Regle.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then MonThème.BCoulControl_Regle.Init(ChoiCoul)
         QlsClr.lstClr(QlsClr.Id_Thème) = MonThème
         QlsClr.Enreg_EltClr(MonThème)
@@ -420,6 +424,7 @@ Partial Public Class Morf_PAR
     Private Sub BttnControl_Attrib_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Attrib.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then MonThème.BCoulControl_Attri.Init(ChoiCoul)
         QlsClr.lstClr(QlsClr.Id_Thème) = MonThème
         QlsClr.Enreg_EltClr(MonThème)

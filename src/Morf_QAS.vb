@@ -285,6 +285,7 @@ Public Class Morf_QAS
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
 
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' CoulForB selects whether the chosen colour goes to the background or to the foreground.
         If CoulForB Then
@@ -306,6 +307,7 @@ Public Class Morf_QAS
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected

@@ -812,6 +812,7 @@ Public Class Morf_RAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects whether the chosen colour replaces the back colour or the fore colour.
         If OBase.CoulForB Then
             Select Case ControlNameSelected
@@ -829,6 +830,7 @@ Public Class Morf_RAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Morf_RAS"

@@ -2630,6 +2630,7 @@ Public Class Morf_YLL
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB sends ChoiCoul to background entries, otherwise to foreground entries, for the
         ' element clicked last.
         If CoulForB Then
@@ -2664,6 +2665,7 @@ Public Class Morf_YLL
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YLL"

@@ -14,6 +14,7 @@ Partial Public Class Morf_YNT
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB and ChoiCoul are read only after the dialog call returns. True writes the
         ' background (B...) entry and False writes the text (F...) entry.
         If CoulForB = True Then
@@ -94,6 +95,7 @@ Partial Public Class Morf_YNT
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB = True Then
             Select Case ControlNameSelected
                 Case "Form_YNT"

@@ -929,6 +929,7 @@ Public Class Morf_YTT
     End Sub
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects whether the chosen colour goes to the background (True) or the
         ' foreground of the recorded element. An unrecorded element matches no case and changes
         ' nothing, but MAJ_Thème still saves the theme.
@@ -951,6 +952,7 @@ Public Class Morf_YTT
     End Sub
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YTT" : MonThème.BCoulFormYll.Init(ChoiCoul)
