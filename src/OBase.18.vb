@@ -186,6 +186,7 @@ Partial Module OBase
                         der_Col = DernKoall
                     End If
 
+                    Dim RefAppExcel As Excel.Application = Nothing
                     Try
                         Ouvrir_ProgressBar_PourExcel()
                         ' There is one step per grid cell, matching PerformStep in the inner loop;
@@ -197,7 +198,7 @@ Partial Module OBase
 
                         ' Déclarez une variable pour contenir l'application Excel.
 
-                        Dim RefAppExcel As New Excel.Application
+                        RefAppExcel = New Excel.Application
 
                         With RefAppExcel
 
@@ -310,6 +311,14 @@ Partial Module OBase
                     Catch ex As Exception
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt + ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
+                        If RefAppExcel IsNot Nothing Then
+                            Try
+                                RefAppExcel.DisplayAlerts = False
+                                RefAppExcel.Quit()
+                            Catch
+                            End Try
+                            RefAppExcel = Nothing
+                        End If
                     End Try
 
                     ' Placed after Try/Catch so the saved range is put back whether the export
