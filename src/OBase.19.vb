@@ -51,10 +51,10 @@ Partial Module OBase
                                 FN_WE = FN_WE.Substring(0, 15)
                             End If
 
-                            ' The comparison is case-sensitive. The extension is removed here and
+                            ' The comparison ignores case. The extension is removed here and
                             ' added back when the stream is created, so the file always ends in
                             ' ".pdf".
-                            If fic.Substring(fic.Length - 4, 4) = ".pdf" Then
+                            If fic.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then
                                 fic = fic.Substring(0, fic.Length - 4)
                             End If
                         End If
