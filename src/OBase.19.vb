@@ -162,7 +162,7 @@ Partial Module OBase
                         table.AddCell("")
 
                         For Lin As Int32 = 0 To (LiDAllMax - 1)
-                            Dim P As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+                            Dim P As String = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
                             Dim N As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
                             ' Names longer than 20 characters are cut to 19.
                             If N.Length > 20 Then
