@@ -164,9 +164,9 @@ Partial Module OBase
                         For Lin As Int32 = 0 To (LiDAllMax - 1)
                             Dim P As String = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
                             Dim N As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-                            ' Names longer than 20 characters are cut to 19.
+                            ' Names longer than 20 characters are cut to 20.
                             If N.Length > 20 Then
-                                N = N.Substring(0, 19)
+                                N = N.Substring(0, 20)
                             End If
                             Dim PLC As New PdfPCell(New Phrase(P & ". " & N))
                             PLC.BackgroundColor = BaseColor.WHITE
