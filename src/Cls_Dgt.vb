@@ -103,6 +103,7 @@ Partial Module OBase
 
             NewFic = NewFic.Trim(" "c) & Extens_FiDgt
             Dim No_Ficx As Integer = FreeFile()
+            If My.Computer.FileSystem.FileExists(NewFic.Trim(" "c)) Then My.Computer.FileSystem.DeleteFile(NewFic.Trim(" "c))
             FileOpen(No_Ficx, NewFic.Trim(" "c), OpenMode.Binary, , , Taille_StcDgt)
 
             LIndic = 1
@@ -124,6 +125,7 @@ Partial Module OBase
 
             NewFic = NewFic.Trim(" "c) & Extens_FiDgt
             Dim No_Ficx As Integer = FreeFile()
+            If My.Computer.FileSystem.FileExists(NewFic.Trim(" "c)) Then My.Computer.FileSystem.DeleteFile(NewFic.Trim(" "c))
             FileOpen(No_Ficx, NewFic.Trim(" "c), OpenMode.Binary, , , Taille_StcDgt)
 
             LIndic = 1
@@ -145,6 +147,7 @@ Partial Module OBase
 
             NewFic = NewFic.Trim(" "c) & Extens_FiDgt
             Dim No_Ficx As Integer = FreeFile()
+            If My.Computer.FileSystem.FileExists(NewFic.Trim(" "c)) Then My.Computer.FileSystem.DeleteFile(NewFic.Trim(" "c))
             FileOpen(No_Ficx, NewFic.Trim(" "c), OpenMode.Binary, , , Taille_StcDgt)
 
             LIndic = 1
