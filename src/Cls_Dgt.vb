@@ -13,8 +13,8 @@ Partial Module OBase
 
         ''' <summary>
         ''' Rewrites the whole file from lstDgt through a temporary file, then swaps it in. Any
-        ''' exception ends the method with no message, and the original file is kept only if the
-        ''' failure came before the delete.
+        ''' exception is reported, and the original file is kept only if the failure came before
+        ''' the delete.
         ''' </summary>
         Public Sub MajObj_FiDgt()
             Dim LIndic As Integer
@@ -52,6 +52,7 @@ Partial Module OBase
             Catch ex As Exception
 
                 If Newfic <> 0 Then FileClose(Newfic)
+                MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FiDgt, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
 
             End Try
