@@ -55,7 +55,7 @@ Partial Module OBase
                             If fichier.Length > Car_Lim Then
                                 fichier = fichier.Substring(0, Car_Lim)
                             End If
-                            If fname.Substring(fname.Length - 4, 4) = ".pdf" Then
+                            If fname.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then
                                 fname = fname.Substring(0, fname.Length - 4)
                             End If
                         End If

@@ -276,7 +276,7 @@ Partial Module BBase
                         Else
                             Dim namNoExt As String = System.IO.Path.GetFileNameWithoutExtension(fi)
                             If namNoExt.Length > 15 Then namNoExt = namNoExt.Substring(0, 15)
-                            If fi.Substring(fi.Length - 4, 4) = ".pdf" Then fi = fi.Substring(0, fi.Length - 4)
+                            If fi.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then fi = fi.Substring(0, fi.Length - 4)
                         End If
 
 
