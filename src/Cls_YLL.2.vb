@@ -191,11 +191,11 @@ Partial Module OBase
                                 Jnom = ClsDgt.lstDgt(IdDgt_Lin(I)).NomDgt
                                 Dim Car_Lim As Integer = 20
 
-                                ' Names longer than 20 characters are cut to 19. For example, a
-                                ' 25-character name becomes 19 characters, while a 20-character
+                                ' Names longer than 20 characters keep their first 20. For example, a
+                                ' 25-character name becomes 20 characters, and a 20-character
                                 ' name stays whole.
                                 If Jnom.Length > Car_Lim Then
-                                    Jnom = Jnom.Substring(0, Car_Lim - 1)
+                                    Jnom = Jnom.Substring(0, Car_Lim)
                                 End If
                                 Dim Nomt As New PdfPCell(New Phrase(Pnom + ". " + Jnom))
 

@@ -410,8 +410,8 @@ Partial Module BBase
                             pptt = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt, 1)
 
                             Dim titi_tit As String = Klsdgt.lstDgt(IdDgt_Lin(rglig)).NomDgt
-                            ' Names longer than 20 characters are cut to 19.
-                            If titi_tit.Length > 20 Then titi_tit = titi_tit.Substring(0, 19)
+                            ' Names longer than 20 characters keep their first 20.
+                            If titi_tit.Length > 20 Then titi_tit = titi_tit.Substring(0, 20)
                             Dim Pmadam As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(pptt + ". " + titi_tit))
                             Pmadam.BackgroundColor = iTextSharp.text.BaseColor.WHITE
 
