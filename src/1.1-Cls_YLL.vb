@@ -223,7 +223,7 @@ Partial Module OBase
                         '
                         'enlarge the slection
                         For j = nPremCol To nDerCol
-                            RefAppExcel.Columns(PreColExc_PourYLL + j).ColumnWidth = Math.Round((nLXlmax * My.Settings.LarCellExcel) / 12)
+                            RefAppExcel.Columns(PreColExc_PourYLL + j).ColumnWidth = nLXlmax
                         Next
                         '
                         '--------------------

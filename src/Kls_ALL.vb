@@ -111,7 +111,7 @@ Partial Module BBase
                             Dim lcbt As Integer = MaxLongBttnTextSurSel()
 
                             For i = Koall1 To KooAll2
-                                .Columns(PreColExc_PourALL + i).ColumnWidth = Math.Round((lcbt * My.Settings.LarCellExcel) / 12)
+                                .Columns(PreColExc_PourALL + i).ColumnWidth = lcbt
                             Next i
 
                             Creer_CelTitrEtTribs(app)

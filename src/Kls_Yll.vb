@@ -151,7 +151,7 @@ Partial Module BBase
                             LarCol = MaxLongBttnTextSurSel()
 
                             For Cx As Integer = C1 To C2
-                                .Columns(PreColExc_PourYLL + Cx).ColumnWidth = Round((LarCol * My.Settings.LarCellExcel) / 12) ' 8 par défaut 
+                                .Columns(PreColExc_PourYLL + Cx).ColumnWidth = LarCol ' 8 par défaut 
                             Next
 
                             '---------- Creer En tete de tableau
