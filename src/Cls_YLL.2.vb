@@ -140,9 +140,9 @@ Partial Module OBase
 
                             ' Titre des jours
                             For I2 = PremCo1 To DernCo1
-                                ' Uses only the first two characters of NomGnt, so every name in
-                                ' range must have at least two characters.
-                                Dim titre_Col As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(I2)).NomGnt.Substring(0, 2)))
+                                ' Uses only the first two characters of NomGnt; a shorter name is
+                                ' written whole.
+                                Dim titre_Col As New PdfPCell(New Phrase(Microsoft.VisualBasic.Strings.Left(ClsGnt.lstGnt(IdGnt_Col(I2)).NomGnt, 2)))
                                 If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
                                     titre_Col.BackgroundColor = BaseColor.LightGray
                                 End If

@@ -117,10 +117,10 @@ Partial Module OBase
                         For Col As Int32 = PColAVisu To DColAVisu
 
 
-                            ' Only the first two characters of the name are shown, so every NomGnt
-                            ' needs at least two. Any exception inside the Try ends in the
-                            ' conversion-error dialog.
-                            Dim PLC As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(Col)).NomGnt.Substring(0, 2)))
+                            ' Only the first two characters of the name are shown; a shorter name is
+                            ' shown whole. Any exception inside the Try ends in the conversion-error
+                            ' dialog.
+                            Dim PLC As New PdfPCell(New Phrase(Microsoft.VisualBasic.Strings.Left(ClsGnt.lstGnt(IdGnt_Col(Col)).NomGnt, 2)))
                             If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
                                 PLC.BackgroundColor = BaseColor.LightGray
                             End If
