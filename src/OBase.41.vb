@@ -691,6 +691,7 @@ Partial Module OBase
             If LstSol.Count < My_Settings_MyxSolRet Or FlagSolMoreGood Then
                 Idx_InserMl = -1 : Niv_ARM = 0
                 If My_Settings_Opt_Agrégat = True Or My_Settings_Opt_Mélange = True Then
+                    Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
 
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then
@@ -831,6 +832,7 @@ Partial Module OBase
             If LstSol.Count < My_Settings_MyxSolRet Or FlagSolMoreGood Then
                 IdxDeepSolToInsert = -1 : Niv_ARM = 0
                 If My_Settings_Opt_Agrégat = True Or My_Settings_Opt_Mélange = True Then
+                    Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
 
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then
