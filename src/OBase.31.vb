@@ -825,10 +825,10 @@ Partial Module OBase
 
             ' Only the first letter of the first name is kept; an empty first name stays empty.
             PrenomDgt = Microsoft.VisualBasic.Strings.Left(PrenomDgt, 1)
-            ' Surnames longer than 15 characters are cut to 14. A surname of exactly 15
+            ' Surnames longer than 15 characters are cut to 15. A surname of exactly 15
             ' characters is kept whole.
             If LeNomDgt.Length > 15 Then
-                LeNomDgt = LeNomDgt.Substring(0, 14)
+                LeNomDgt = LeNomDgt.Substring(0, 15)
             End If
             ' Each person takes two rows in column 1: the name on row PreLinExc_PourYLL + 2 *
             ' Lin and the gap on the next row. Example: PreLinExc_PourYLL = 5 and Lin = 3 give

@@ -106,9 +106,9 @@ Partial Module OBase
             ' Only the first letter of the first name is kept; an empty first name stays empty.
             prenom = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             nom = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' Names longer than 15 characters keep their first 14. A name of exactly 15 is kept
+            ' Names longer than 15 characters keep their first 15. A name of exactly 15 is kept
             ' whole.
-            If nom.Length > 15 Then nom = nom.Substring(0, 14)
+            If nom.Length > 15 Then nom = nom.Substring(0, 15)
             With RefAppExcel.Cells(PreLinExc_PourYLL + 2 * Lin, DerColExc_PourYLL + 4)
                 If DgtRen(Lin) Then
                     .interior.color = QlsClr.ThèmEnCours.BCoulFormYNTRenfort
