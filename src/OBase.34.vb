@@ -314,7 +314,7 @@ Partial Module OBase
         Public Function CptConsec_m(colDeb As Integer, colFin As Integer, Lin As Integer) As Integer
             ' Guards colDeb 0 so index -1 is never read; CptConsec_r has no such guard.
             If colDeb > 0 Then Return LLcPln(colFin, Lin).ComptT - LLcPln(colDeb - 1, Lin).ComptT
-            Return LLcPln(colFin, Lin).ComptT - LLcPln(0, Lin).ComptT
+            Return LLcPln(colFin, Lin).ComptT
         End Function
 
         Public Function CptConsec_r(colDeb As Integer, colFin As Integer, Lin As Integer) As Integer
