@@ -445,12 +445,13 @@ Partial Module OBase
             IFic = Len(ProdBuf)
             FnProd = FreeFile()
             ' An existing file is never overwritten; the user is told instead. If the open fails,
-            ' nothing is written and no message is shown.
+            ' nothing is written and the user is shown why.
             If Not My.Computer.FileSystem.FileExists(RepDeProduction & NomProd.Trim(" ")) Then
                 Try
                     FileOpen(FnProd, NomProd.Trim(" "), OpenMode.Binary, , , IFic)
                 Catch ex As Exception
                     Verdict = False
+                    MonDial_Ok(Copie_Cancelled_Txt, ex.Message, "", Ico_Finger)
                 End Try
                 If Verdict Then
                     Dim CptPrd As Integer = 1
