@@ -187,7 +187,7 @@ Partial Module OBase
                 ProgressAll.Show()
                 ProgressAll.Refresh()
             End If '#########################################
-            FormCop.Focus()
+            If FormCop IsNot Nothing Then FormCop.Focus()
         End Sub
         '==========================================================================
         Public Sub Aperçu_Recherche()
