@@ -144,6 +144,29 @@ Public Class SearchTests
     End Sub
 
     ''' <summary>
+    ''' The same planning search with the copy window closed by the user first: it runs all the same
+    ''' and ends with that one solution.
+    ''' </summary>
+    <Fact>
+    Public Sub PlanningSearch_WithTheCopyWindowClosed_EndsWithTheSolution()
+        Dim Trouvées As Long
+        Ui.Run(Sub()
+                   Préparer("H16PlanningSansCopie", True)
+                   Ui.Menu("TSMI_ProlongePlanif_Click")
+                   Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
+                   For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
+                       Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
+                   Next
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
+                   OBase.FormCop.Close()
+                   Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
+                   Trouvées = OBase.ClsAll.NumDeSolFound
+               End Sub)
+        Assert.Equal(1L, Trouvées)
+    End Sub
+
+    ''' <summary>
     ''' With no solution (every day requires M, which only BERNARD holds), the search says so and,
     ''' on the run that analyses, names the rule that blocks: BERNARD's weekly maximum.
     ''' </summary>
