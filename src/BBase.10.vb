@@ -71,7 +71,7 @@ Partial Module BBase
                 NomDGT.Init_ParOld(stkRimport)
                 For Each newpath In Directory.GetFiles _
                   (Rep_RePlan, "*" & Extens_FiBgt, SearchOption.AllDirectories)
-                    lstDgtFic.Add(newpath)
+                    If Not Est_NouvFormat(newpath) Then lstDgtFic.Add(newpath)
                 Next
                 For Each FichName As String In lstDgtFic
                     Nom_fic = FichName
@@ -110,6 +110,21 @@ Partial Module BBase
             End Try
         End Sub
 
+        Private Function Est_NouvFormat(Fichier As String) As Boolean
+            Dim StkDgtTest As New Stk_Dgt
+            StkDgtTest.Init()
+            Dim NumFi As Integer = FreeFile()
+            Try
+                FileOpen(NumFi, Fichier, OpenMode.Binary, , , Taille_StkDgt)
+                FileGet(NumFi, StkDgtTest, 1)
+                Return StkDgtTest.ValidStruc()
+            Catch
+                Return False
+            Finally
+                FileClose(NumFi)
+            End Try
+        End Function
+
         Public Sub TestDeMAJ()
             Dim StkDgtSav As Stk_Dgt
             StkDgtSav = New Stk_Dgt
@@ -128,7 +143,7 @@ Partial Module BBase
                     chatch = True
                     FileGet(No_FiDgt, StkDgtSav, 1)
                     ' A first record that fails validation or cannot be read means the file is in
-                    ' the old layout and every file is converted.
+                    ' the old layout and every file still in it is converted.
                     MAJNeces = Not (StkDgtSav.ValidStruc())
                     FileClose(No_FiDgt)
                     chatch = False
