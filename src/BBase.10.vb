@@ -372,7 +372,7 @@ Partial Module BBase
             Dim RequisI As Integer
             ' mise en req & Manip param de fac
             NbrDeReq = 0
-            Array.Clear(PrsReq, 0, 19)
+            Array.Clear(PrsReq, 0, 20)
             ' Each slot's service is repeated Requis times, so the sum of Requis over the 20 slots
             ' must stay at or below 20, the size of PrsReq. Example: slot 0 "A" with Requis 2 and
             ' slot 3 "B" with Requis 1 give PrsReq = A, A, B and NbrDeReq = 3.
