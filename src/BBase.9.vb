@@ -427,14 +427,16 @@ Partial Module BBase
 
             Pos = 1
 
+            Try
             For Elt = 0 To lstDgt.Count - 1
                 MisAuxNormes(lstDgt(Elt), True, Elt)
                 Apt_Synchronisation(lstDgt(Elt))
                 FilePut(TmPno_FiDgt, lstDgt(Elt), Pos)
                 Pos += Taille_StkDgt
             Next
-
-            FileClose(TmPno_FiDgt)
+            Finally
+                FileClose(TmPno_FiDgt)
+            End Try
 
             My.Computer.FileSystem.DeleteFile(Nom_FiDgt)
 
