@@ -404,8 +404,9 @@ Partial Module BBase
                 Try
                     FileOpen(NoFichier, NomProd.Trim(" "), OpenMode.Binary, , , TaillFil)
                 Catch ex As Exception
-                    ' If the file cannot be opened, nothing is written and no message is shown.
+                    ' If the file cannot be opened, nothing is written and the user is told why.
                     FlagErreurProd = False
+                    MonDial_Ok(Copie_Cancelled_Txt, ex.Message, "", Ico_Finger)
                 End Try
                 If FlagErreurProd Then
                     Dim TrprPro As Integer
