@@ -850,7 +850,7 @@ Partial Module BBase
 
             End If
 
-            MorfCop.Focus()
+            If MorfCop IsNot Nothing Then MorfCop.Focus()
 
 
         End Sub
