@@ -130,6 +130,7 @@ Partial Module BBase
                 ' Taken while No_FiBlc is already open, so the source and the copy get distinct
                 ' numbers.
                 NoFich1 = FreeFile()
+                If My.Computer.FileSystem.FileExists(NewNom) Then My.Computer.FileSystem.DeleteFile(NewNom)
                 FileOpen(NoFich1, NewNom, OpenMode.Binary, , , Me.Taille_StkBlc)
 
                 '-- ici on connait la taille de l'élément par An_Enreg
