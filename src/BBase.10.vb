@@ -71,7 +71,7 @@ Partial Module BBase
                 NomDGT.Init_ParOld(stkRimport)
                 For Each newpath In Directory.GetFiles _
                   (Rep_RePlan, "*" & Extens_FiBgt, SearchOption.AllDirectories)
-                    lstDgtFic.Add(newpath)
+                    If Not Est_NouvFormat(newpath) Then lstDgtFic.Add(newpath)
                 Next
                 For Each FichName As String In lstDgtFic
                     Nom_fic = FichName
@@ -103,10 +103,27 @@ Partial Module BBase
                     My.Computer.FileSystem.DeleteFile(Nom_fic)
                 Next
             Catch ex As Exception
+                FileClose(No_FiDgt)
+                If NdRimport > 0 Then FileClose(NdRimport)
                 MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & Nom_FicCourant,
                   "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Sub
+
+        Private Function Est_NouvFormat(Fichier As String) As Boolean
+            Dim StkDgtTest As New Stk_Dgt
+            StkDgtTest.Init()
+            Dim NumFi As Integer = FreeFile()
+            Try
+                FileOpen(NumFi, Fichier, OpenMode.Binary, , , Taille_StkDgt)
+                FileGet(NumFi, StkDgtTest, 1)
+                Return StkDgtTest.ValidStruc()
+            Catch
+                Return False
+            Finally
+                FileClose(NumFi)
+            End Try
+        End Function
 
         Public Sub TestDeMAJ()
             Dim StkDgtSav As Stk_Dgt
@@ -126,7 +143,7 @@ Partial Module BBase
                     chatch = True
                     FileGet(No_FiDgt, StkDgtSav, 1)
                     ' A first record that fails validation or cannot be read means the file is in
-                    ' the old layout and every file is converted.
+                    ' the old layout and every file still in it is converted.
                     MAJNeces = Not (StkDgtSav.ValidStruc())
                     FileClose(No_FiDgt)
                     chatch = False
@@ -355,7 +372,7 @@ Partial Module BBase
             Dim RequisI As Integer
             ' mise en req & Manip param de fac
             NbrDeReq = 0
-            Array.Clear(PrsReq, 0, 19)
+            Array.Clear(PrsReq, 0, 20)
             ' Each slot's service is repeated Requis times, so the sum of Requis over the 20 slots
             ' must stay at or below 20, the size of PrsReq. Example: slot 0 "A" with Requis 2 and
             ' slot 3 "B" with Requis 1 give PrsReq = A, A, B and NbrDeReq = 3.
@@ -551,6 +568,7 @@ Partial Module BBase
                     FileClose(No_FiGntRef)
                 Next
             Catch ex As Exception
+                If No_FiGntRef > 0 Then FileClose(No_FiGntRef)
                 ' An error stops the remaining files, but the list is still reloaded below.
                 MsgBox(ex.ToString)
             End Try

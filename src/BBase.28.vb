@@ -45,7 +45,7 @@ Partial Module BBase
                     .NumberFormat = "@"
                     .font.size = 9 + OBase.AjustFontExcel
                     .borders.linestyle = 1 : .HorizontalAlignment = 3 : .VerticalAlignment = 2
-                    .Borders.Weight = 2
+                    .Borders.Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlMedium
                     ' Colorer_CelCpt_Visés only sets colours, so it can be called alone to
                     ' recolour the cell without rewriting it.
                     Colorer_CelCpt_Visés(Lin, RefAppExcel)
@@ -56,11 +56,11 @@ Partial Module BBase
 
         Private Sub Créer_CelNom_Stat(ByVal Lin As Integer, ByRef RefAppExcel As Microsoft.Office.Interop.Excel.Application)
 
-            ' The first name must be non-empty, or Substring throws.
-            Dim Lettre As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' An empty first name gives an empty initial.
+            Dim Lettre As String = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
             Dim Deb_NomDgt As String = Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-            ' A name of 15 characters stays whole, but one of 16 or more is cut to 14.
-            If Deb_NomDgt.Length > 15 Then Deb_NomDgt = Deb_NomDgt.Substring(0, 14)
+            ' A name of 15 characters stays whole, and one of 16 or more is cut to 15.
+            If Deb_NomDgt.Length > 15 Then Deb_NomDgt = Deb_NomDgt.Substring(0, 15)
             With RefAppExcel.Cells(PreLinExc_PourYLL + 2 * Lin, DerColExc_PourYLL + 4)
                 If DgtRen(Lin) Then
                     .interior.color = QlsClr.ThèmEnCours.BCoulFormYNTRenfort

@@ -621,6 +621,7 @@ Partial Module BBase
                 ' Removing the only entry leaves IdBackEnCours at -1.
                 If IdBackEnCours >= 0 And IdBackEnCours < LstBackSol.Count Then
                     LstBackSol.RemoveAt(IdBackEnCours)
+                    BackLib.RemoveAt(IdBackEnCours)
                     NumDeBackSol.RemoveAt(IdBackEnCours)
                     NivDeProfBack.RemoveAt(IdBackEnCours)
                     PremKoyllBack.RemoveAt(IdBackEnCours)
@@ -849,7 +850,7 @@ Partial Module BBase
 
             End If
 
-            MorfCop.Focus()
+            If MorfCop IsNot Nothing Then MorfCop.Focus()
 
 
         End Sub

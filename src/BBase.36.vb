@@ -454,7 +454,9 @@ Partial Module BBase
                 End If
             Next
             ' Mise à jours du COMPTEUR
-            colorig = ColZon(colDeb)
+            colorig = -1
+            For BoucCol = colDeb To colFin : If colorig < 0 Then colorig = ColZon(BoucCol)
+            Next
             If colorig > -1 Then
                 For BoucZ = colorig To ColMaxZon
                     CalculCompt_z(BoucZ, figZon, LLcZon(BoucZ, figZon).IdTask)
@@ -2007,6 +2009,7 @@ Partial Module BBase
                 If Not SolutEnCours And Not Plantempo Then
                     With LLcPln(col, Lin0).RefCll
                         KlsByk.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid1).NomVac
+                        KlsByk.Enreg_Bloc(.IdBlc)
                     End With
                     With LLcPln(col, Lin1).RefCll
                         KlsByk.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).NomVac = Klsvac.LstVak(Vid0).NomVac

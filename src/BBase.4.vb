@@ -130,6 +130,7 @@ Partial Module BBase
                 ' Taken while No_FiBlc is already open, so the source and the copy get distinct
                 ' numbers.
                 NoFich1 = FreeFile()
+                If My.Computer.FileSystem.FileExists(NewNom) Then My.Computer.FileSystem.DeleteFile(NewNom)
                 FileOpen(NoFich1, NewNom, OpenMode.Binary, , , Me.Taille_StkBlc)
 
                 '-- ici on connait la taille de l'élément par An_Enreg
@@ -438,10 +439,12 @@ Partial Module BBase
                     Next i
 
                     FileClose(No_Fich)
+                    No_Fich = 0
                 Next
 
             Catch ex As Exception
                 ' An exception stops the remaining files; TabBlc is still reloaded below.
+                If No_Fich > 0 Then FileClose(No_Fich)
                 MsgBox(ex.ToString)
             End Try
 

@@ -42,6 +42,7 @@ Partial Module OBase
                 ' An existing file is never overwritten. The user gets a message instead.
                 If Not My.Computer.FileSystem.FileExists(fname.Trim(" ")) Then
 
+                    Dim fs As FileStream = Nothing
                     Try
                         If String.IsNullOrEmpty(fname) Then
                             Dte_DNow = Now
@@ -54,12 +55,12 @@ Partial Module OBase
                             If fichier.Length > Car_Lim Then
                                 fichier = fichier.Substring(0, Car_Lim)
                             End If
-                            If fname.Substring(fname.Length - 4, 4) = ".pdf" Then
+                            If fname.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then
                                 fname = fname.Substring(0, fname.Length - 4)
                             End If
                         End If
 
-                        Dim fs As New FileStream(fname + ".pdf", FileMode.Create)
+                        fs = New FileStream(fname + ".pdf", FileMode.Create)
 
                         Dim writer As PdfWriter = PdfWriter.GetInstance(Docum, fs)
 
@@ -109,7 +110,7 @@ Partial Module OBase
                             Next
 
                             ' Élément verticaux
-                            Dim SizeP As iTextSharp.text.Rectangle = iTextSharp.text.PageSize.A4
+                            Dim SizeP As iTextSharp.text.Rectangle = iTextSharp.text.PageSize.A4.Rotate()
                             Dim A4Width As Single = SizeP.Width
                             Dim TemW As Single
                             Dim ColuW_Gnt, ColuW_JoR, ColuW_Tot As Single
@@ -139,9 +140,9 @@ Partial Module OBase
 
                             ' Titre des jours
                             For I2 = PremCo1 To DernCo1
-                                ' Uses only the first two characters of NomGnt, so every name in
-                                ' range must have at least two characters.
-                                Dim titre_Col As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(I2)).NomGnt.Substring(0, 2)))
+                                ' Uses only the first two characters of NomGnt; a shorter name is
+                                ' written whole.
+                                Dim titre_Col As New PdfPCell(New Phrase(Microsoft.VisualBasic.Strings.Left(ClsGnt.lstGnt(IdGnt_Col(I2)).NomGnt, 2)))
                                 If (JrsPln(I2).DayOfWeek = DayOfWeek.Sunday Or JrsPln(I2).DayOfWeek = DayOfWeek.Saturday) Then
                                     titre_Col.BackgroundColor = BaseColor.LightGray
                                 End If
@@ -185,16 +186,16 @@ Partial Module OBase
                             For I = 0 To LiDYllMAx - 1
                                 Dim Pnom, Jnom As String
 
-                                ' Uses only the first initial, so an empty first name throws.
-                                Pnom = ClsDgt.lstDgt(IdDgt_Lin(I)).PrenomDgt.Substring(0, 1)
+                                ' Uses only the first initial; an empty first name gives an empty initial.
+                                Pnom = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(I)).PrenomDgt, 1)
                                 Jnom = ClsDgt.lstDgt(IdDgt_Lin(I)).NomDgt
                                 Dim Car_Lim As Integer = 20
 
-                                ' Names longer than 20 characters are cut to 19. For example, a
-                                ' 25-character name becomes 19 characters, while a 20-character
+                                ' Names longer than 20 characters keep their first 20. For example, a
+                                ' 25-character name becomes 20 characters, and a 20-character
                                 ' name stays whole.
                                 If Jnom.Length > Car_Lim Then
-                                    Jnom = Jnom.Substring(0, Car_Lim - 1)
+                                    Jnom = Jnom.Substring(0, Car_Lim)
                                 End If
                                 Dim Nomt As New PdfPCell(New Phrase(Pnom + ". " + Jnom))
 
@@ -332,6 +333,7 @@ Partial Module OBase
                     Catch err As Exception
                         ' Every failure in the export, including too-short names, ends here with
                         ' the same conversion message.
+                        If fs IsNot Nothing Then fs.Dispose()
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt + ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                     End Try
                 Else

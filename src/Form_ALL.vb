@@ -341,8 +341,8 @@ Public Class Form_ALL
         ' With no lines there is nothing to lay out; only the arrow image is updated.
         If LiDAllMax > 0 Then
             Dessiner()
-            FormANT.Dessiner()
-            FormATT.dessiner()
+            If FormANT IsNot Nothing Then FormANT.Dessiner()
+            If FormATT IsNot Nothing Then FormATT.dessiner()
             ' These flags make the other windows recompute their size on the next PosiForm.
             RecalFormLLa = True
             ' FormCop goes 10 pixels below this form.
@@ -1315,6 +1315,7 @@ Public Class Form_ALL
                             .CoBloq = .LLibre
                             Rafraichir_LLcEnCours()
                         Else
+                            .LLibre = Not .LLibre
                             .CRespect = RestitEtat_CRespect
                         End If
                     End With
@@ -1842,7 +1843,7 @@ Public Class Form_ALL
             ' This name is never parsed back; only cell button names are.
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(BttnAllLLc_Lar + 2, LblLLC_Hau - 3)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
         End With
         AddHandler LblLLC(Col, Lin).MouseDown, AddressOf LblLLc_MouseDown
@@ -2534,11 +2535,13 @@ Public Class Form_ALL
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
                     ' Totals longer than six characters switch to a narrow font so they fit the
                     ' cell.
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2819,11 +2822,13 @@ Public Class Form_ALL
                     LblTot(col).Text = ""
                 Else
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
@@ -3115,11 +3120,13 @@ Public Class Form_ALL
                 Else
 
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
 
                 End If
             Next
@@ -3389,11 +3396,13 @@ Public Class Form_ALL
                 Else
 
                     LblTot(col).Text = MnsEnStringLit(CptTot(col))
+                    Dim OldFont As Font = LblTot(col).Font
                     If LblTot(col).Text.Length > 6 Then
                         LblTot(col).Font = New Font("Arial Narrow", TailleFontAllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(col).Font = New Font("Lucinda Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
+                        LblTot(col).Font = New Font("Lucida Console", TailleFontAllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
 
                 End If
             Next
@@ -4008,6 +4017,7 @@ Public Class Form_ALL
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         '======================================================================
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' The dialog sets CoulForB and ChoiCoul. CoulForB True edits a background colour, False a
         ' text colour.
@@ -4048,6 +4058,7 @@ Public Class Form_ALL
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' Same as PAL1_TSMI_Click, after the second palette dialog.
         If CoulForB Then

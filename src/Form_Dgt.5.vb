@@ -36,7 +36,7 @@ Partial Public Class Form_Dgt
 
     Private Sub BttnAjoutDepend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnAjoutDepend.Click
 
-        Dim OpenDialog_Depend As New System.Windows.Forms.OpenFileDialog
+        Using OpenDialog_Depend As New System.Windows.Forms.OpenFileDialog
 
         If Not (ClsAll.TachEnCours Or ClsYll.TachEnCours) Then
             ' The dialog opens only while ComboDep holds four items or fewer. From five items on,
@@ -89,6 +89,7 @@ Partial Public Class Form_Dgt
         Else
             BttnAjoutDepend.Enabled = False
         End If
+        End Using
 
     End Sub
 
@@ -169,7 +170,7 @@ Partial Public Class Form_Dgt
 
     Public Sub Rafraichir_ComboWeekOtt()
         Dim Semen As Integer
-        Dim TxtBack As String = ComboWeekOtt.Text.Trim(" "c)
+        Dim TxtBack As String = ComboWeekOtt.Text
 
         SaisieActive = False
 

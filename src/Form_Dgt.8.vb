@@ -138,9 +138,9 @@ Partial Public Class Form_Dgt
         For V As Integer = ClsVac.RangDerAct + 1 To 19
             IndexCombAcq(V) = -1
         Next
-        ' A spare row for adding a skill is filled only while iCompt is 17 or less; with 18 or 19
+        ' A spare row for adding a skill is filled only while iCompt is 19 or less; with 20
         ' skills held, no spare row is set up.
-        If iCompt + 1 < 19 Then
+        If iCompt < 20 Then
             IndexVacApt(iCompt) = -1
             ComboAcq(iCompt).Items.Clear()
             ComboAcq(iCompt).Items.Add("...")
@@ -155,7 +155,7 @@ Partial Public Class Form_Dgt
         End If
         iCompt += 1
         For iReste As Integer = iCompt To 19
-            IndexVacApt(iCompt) = -1
+            IndexVacApt(iReste) = -1
         Next
 
         ' The trimmed text of all 20 rows is kept in ComboTextBack, including rows left unfilled.
@@ -366,9 +366,9 @@ Partial Public Class Form_Dgt
         Else
             NbrAcq = DgtId.Nbr_AcqCyc
         End If
-        ' The headers move to the top of row NbrAcq plus 1. NbrAcq is used as an index into
-        ' ComboAcq, whose rows run from 0 to 19.
-        Y_Bas = ComboAcq(NbrAcq).Location.Y + 1
+        ' The headers move to the top of row NbrAcq plus 1, one row step below row 19 when all
+        ' 20 rows are in use.
+        Y_Bas = ComboAcq(0).Location.Y + NbrAcq * (VEcart + HauCheckV) + 1
         LblCptAttribués.Location = New Point(LblCptAttribués.Location.X, Y_Bas)
         LblCptAnnexes.Location = New Point(LblCptAnnexes.Location.X, Y_Bas)
         Bttn_ImporDuModèle.Location = New Point(Bttn_ImporDuModèle.Location.X, Y_Bas)
@@ -622,6 +622,7 @@ Partial Public Class Form_Dgt
                             If FormPar.ParEnCours = 11 Then FormPar.Rafraichir(11)
                             If FormPar.ParEnCours = 14 Then FormPar.Rafraichir(14)
                             If FormPar.ParEnCours = 15 Then FormPar.Rafraichir(15)
+                            If FormPar.ParEnCours = 25 Then FormPar.Rafraichir(25)
                         End If
                         If FormSta IsNot Nothing Then FormSta.Close()
                         Rafraichir_ComboNomDgt()

@@ -13,7 +13,9 @@ Partial Public Class Form_PAR
             Exit Sub
         End If
         '
-        Call Form_AIN.OpenDialogPAL1() : If CoulForB = True Then
+        Call Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then
             ' CoulForB chooses between the B and F colour sets, and ChoiCoul holds the colour
             ' picked in the dialog.
             Select Case ControlNameSelected
@@ -40,7 +42,9 @@ Partial Public Class Form_PAR
         ' à partir du code couleur RVB du curseur de couleur
         '
         If ParEnCours = 20 Then : Exit Sub : End If
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then
             Select Case ControlNameSelected
                 Case "Form_PAR1" : MonThème.BCoulFormPar1.Init(ChoiCoul)
                 Case "Form_PAR2" : MonThème.BCoulFormPar2.Init(ChoiCoul)
@@ -297,10 +301,11 @@ FinSel:
         If String.IsNullOrWhiteSpace(ComboUser.Text) = False Then
             ' The same button removes an existing name or adds a new one with an empty second
             ' value. The list is saved and the combo refilled in both cases.
-            If ClsVac.lstVac(0).NomUtilExist(ComboUser.Text) = True Then
-                Call ClsVac.lstVac(0).SupprimNomUtil(ComboUser.Text)
+            Dim STR_RecupUser = ComboUser.Text.Trim(" ") : If STR_RecupUser.Length > 20 Then STR_RecupUser = STR_RecupUser.Substring(0, 20)
+            If ClsVac.lstVac(0).NomUtilExist(STR_RecupUser) = True Then
+                Call ClsVac.lstVac(0).SupprimNomUtil(STR_RecupUser)
             Else
-                Call ClsVac.lstVac(0).AjouterNomUtil(ComboUser.Text, "")
+                Call ClsVac.lstVac(0).AjouterNomUtil(STR_RecupUser, "")
             End If
             Call ClsVac.Enreg_TouVa() : Call Rafraichir_ComboUser()
         End If
@@ -318,14 +323,20 @@ FinSel:
         '
         My.Settings.CalendAjust = UpDoCalend.Value : Call Refresh_LblOTT()
         ' ModAll selects which plan form refreshes its labels.
-        If ModAll = True Then : Call FormAll.Refresh_AllLblOTT() : Else : Call FormYll.Refresh_AllLblOTT() : End If
+        If ModAll = True Then
+            If FormAll IsNot Nothing Then Call FormAll.Refresh_AllLblOTT()
+        Else
+            If FormYll IsNot Nothing Then Call FormYll.Refresh_AllLblOTT()
+        End If
     End Sub
 
     Private Sub BttnControl_Compt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Compt.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Compt.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Compt.Init(ChoiCoul) : End If
         ' The edited theme is written back into the list at the current theme index before saving,
         ' so both hold the same colours. Only the B colour changes, and only when CoulForB is
-        ' True, but the save and the button refreshes run in every case.
+        ' True, but the save and the button refreshes run whenever the palette is confirmed.
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With
@@ -339,7 +350,9 @@ FinSel:
         If FormMES IsNot Nothing Then FormMES.Colorer_BttnControl()
     End Sub
     Private Sub BttnControl_Regle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Regle.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Regle.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Regle.Init(ChoiCoul) : End If
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With
@@ -352,7 +365,9 @@ FinSel:
         If FormMES IsNot Nothing Then FormMES.Colorer_BttnControl()
     End Sub
     Private Sub BttnControl_Attrib_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnControl_Attrib.Click
-        Call Form_AIN.OpenDialogPAL2() : If CoulForB = True Then : MonThème.BCoulControl_Attri.Init(ChoiCoul) : End If
+        Call Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
+        If CoulForB = True Then : MonThème.BCoulControl_Attri.Init(ChoiCoul) : End If
         With QlsClr
             .lstClr(.Id_Thème) = MonThème
         End With
@@ -424,23 +439,23 @@ FinSel:
                     ' not touched.
                     If ModèleCyclique = True Then
                         If ColCellEC + JrsParCyc <= ColMaxAll Then
-                            ' These copies take ComboGnt.SelectedIndex, not ValeurTEMP.
-                            ClsYll.IdGnt_Col(ColCellEC + JrsParCyc) = ComboGnt.SelectedIndex : Call ClsYll.ACTU_PrsPln(ColCellEC + JrsParCyc)
+                            ' These copies take ValeurTEMP, the looked-up index.
+                            ClsYll.IdGnt_Col(ColCellEC + JrsParCyc) = ValeurTEMP : Call ClsYll.ACTU_PrsPln(ColCellEC + JrsParCyc)
                             If ClsYll.SolutEnCours = False And ClsYll.Plantempo = False Then
                                 For ii = 0 To 20
                                     With ClsYll.LLcPln(ColCellEC + JrsParCyc, ii).RefCll
-                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ComboGnt.SelectedIndex
+                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ValeurTEMP
                                     End With
                                 Next
                                 Call ClsByc.Enreg_Bloc(ClsYll.LLcPln(ColCellEC + JrsParCyc, LinCellEC).RefCll.IdBlc)
                             End If
                         End If
                         If ColCellEC - JrsParCyc >= 0 Then
-                            ClsYll.IdGnt_Col(ColCellEC - JrsParCyc) = ComboGnt.SelectedIndex : Call ClsYll.ACTU_PrsPln(ColCellEC - JrsParCyc)
+                            ClsYll.IdGnt_Col(ColCellEC - JrsParCyc) = ValeurTEMP : Call ClsYll.ACTU_PrsPln(ColCellEC - JrsParCyc)
                             If ClsYll.SolutEnCours = False And ClsYll.Plantempo = False Then
                                 For ii = 0 To 20
                                     With ClsYll.LLcPln(ColCellEC - JrsParCyc, ii).RefCll
-                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ComboGnt.SelectedIndex
+                                        If .IdLin > -1 Then ClsByc.TabBlc(.IdBlc).TabCll(.IdCol, .IdLin).RanGnt = ValeurTEMP
                                     End With
                                 Next
                                 Call ClsByc.Enreg_Bloc(ClsYll.LLcPln(ColCellEC - JrsParCyc, LinCellEC).RefCll.IdBlc)

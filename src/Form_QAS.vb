@@ -402,6 +402,7 @@ Public Class Form_QAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.CoulForB = True Then
             Select Case ControlNameSelected
@@ -428,6 +429,7 @@ Public Class Form_QAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If OBase.CoulForB = True Then
             Select Case ControlNameSelected
@@ -600,6 +602,8 @@ Public Class Form_QAS
 
             Rafraichir_CheckQuotaMax()
 
+            If OBase.FormANT IsNot Nothing Then OBase.FormANT.Colorer_Bttn_Che()
+
             If OBase.FormCop IsNot Nothing Then OBase.FormCop.Rafraichir_CheckQuotas()
 
         End If
@@ -634,6 +638,8 @@ Public Class Form_QAS
             End If
 
         Next
+
+        If OBase.FormANT IsNot Nothing Then OBase.FormANT.Colorer_Bttn_Che()
 
         ' Many rows may have changed, so the whole quota file is saved.
         OBase.ClsQta.Enreg_FiQuo()
@@ -832,7 +838,7 @@ Public Class Form_QAS
 
         ' Several clamped rows rewrite the whole quota file. A single one saves only one element,
         ' and none saves nothing.
-        If NbDiff > 1 Then OBase.ClsQta.Enreg_FiQuo() Else If NbDiff > 0 Then OBase.ClsQta.Enreg_EltQuo(OBase.ClsQta.LstQuo(No))
+        If NbDiff > 1 Then OBase.ClsQta.Enreg_FiQuo() Else If NbDiff > 0 Then OBase.ClsQta.Enreg_EltQuo(OBase.ClsQta.LstQuo(OBase.ClsVac.IdAptDansLstVac(No)))
 
     End Sub
 

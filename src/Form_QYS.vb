@@ -363,6 +363,7 @@ Public Class Form_QYS
     ' ##########################################################################################################################################
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB picks background or foreground, and ChoiCoul holds the colour returned by the
         ' palette dialog.
         If CoulForB Then
@@ -382,6 +383,7 @@ Public Class Form_QYS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_QYS"
@@ -534,6 +536,7 @@ Public Class Form_QYS
             Else
                 My.Settings.OptyQuotaMax = CheckQuotaMax.Checked
                 Rafraichir_CheckQuotaMax()
+                If OBase.FormYNT IsNot Nothing Then OBase.FormYNT.Colorer_Bttn_Che()
                 If FormCop IsNot Nothing Then FormCop.Rafraichir_CheckQuotas()
             End If
         End If
@@ -566,6 +569,7 @@ Public Class Form_QYS
         Next ind
         ' Many elements may change, so the whole file is saved. Rafraichir then reloads the boxes
         ' and re-clamps to the theoretical bounds.
+        If OBase.FormYNT IsNot Nothing Then OBase.FormYNT.Colorer_Bttn_Che()
         OBase.ClsQty.Enreg_FiQuo()
         Rafraichir()
 
@@ -1274,7 +1278,7 @@ Public Class Form_QYS
             OBase.ClsQty.Enreg_FiQuo()
         Else
 
-            If NbModif > 0 Then OBase.ClsQty.Enreg_EltQuo(OBase.ClsQty.LstQuo(NoModif))
+            If NbModif > 0 Then OBase.ClsQty.Enreg_EltQuo(OBase.ClsQty.LstQuo(OBase.ClsVac.IdAptDansLstVac(NoModif)))
         End If
     End Sub
 

@@ -361,6 +361,7 @@ Public Class Form_RYS
         If Not OBase.ClsYll.DgtLib(Lin) Then '=>false   => on ajoute du travail s'il n'y en a pas
 
             OBase.ClsYll.VADonc(Lin) = True '  on ajoute du travail
+            Colorer_BttnPre(Lin)
 
             For iCol As Integer = OBase.DebColYll To OBase.FinColYll
                 If Not (OBase.ClsYll.LLcPln(iCol, Lin).Forced) And OBase.ClsYll.LLcPln(iCol, Lin).DDispo Then
@@ -607,7 +608,7 @@ Public Class Form_RYS
 
             For Lin As Integer = 0 To OBase.LiDYllMax - 1
                 Me.Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Me.Bttn_Pre(Lin).Enabled = Not Verrou
+                Me.Bttn_Pre(Lin).Enabled = Not Verrou And OBase.ClsYll.DgtLib(Lin)
                 For No As Integer = 0 To OBase.ClsVac.RangDerAct
                     Me.BttnMAD(No, Lin).Enabled = Not Verrou
                 Next No
@@ -654,7 +655,7 @@ Public Class Form_RYS
         ' Tooltips are attached to row buttons, so they are skipped when there are no rows.
         If OBase.LiDYllMax > 0 Then
 
-            If My.Settings.InfoBulles Then BullAide_init()
+            BullAide_init()
 
         End If
 
@@ -976,6 +977,7 @@ Public Class Form_RYS
 
     Private Sub PAL1_TSMI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' CoulForB chooses background or foreground. Only a mouse-down on the form surface itself
         ' selects a target.
@@ -996,6 +998,7 @@ Public Class Form_RYS
 
     Private Sub PAL2_TSMI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected

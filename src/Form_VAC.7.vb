@@ -9,6 +9,7 @@ Partial Public Class Form_VAC
 #Region "GroupBox Couleur"
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         OpenDialogPAL2()
+        If Not PaletteOk Then Exit Sub
 
         ' ModAll selects the A or Y set of theme entries, and CoulForB selects back (B) or fore
         ' (F) colour. An area name matched by no case leaves the theme untouched.
@@ -250,7 +251,7 @@ Partial Public Class Form_VAC
                             ' RangDerAct has not yet been refreshed by Init_IdAptDansLstVac here,
                             ' so a value of 0 means this shift was the only active one. The
                             ' horizontal extension is then closed.
-                            If ClsVac.RangDerAct = 0 Then ExtensHOk = False
+                            If IsAffect AndAlso ClsVac.RangDerAct = 0 Then ExtensHOk = False
                         Else 'VacId.EstActivée
                             ' Ranks start at 0, so a last rank below 19 leaves room for one more,
                             ' with at most 20 active, as the dialog states.

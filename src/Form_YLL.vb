@@ -532,7 +532,7 @@ Partial Public Class Form_YLL
         Me.Controls.Add(BttnPrs(col))
 
 
-        AddHandler BttnPrs(col).Click, AddressOf BttnPrs_Click
+        AddHandler BttnPrs(col).Click, Sub(s As Object, ev As EventArgs) BttnPrs_Click(s, TryCast(ev, MouseEventArgs))
         AddHandler BttnPrs(col).KeyDown, New KeyEventHandler(AddressOf Touche_KeyDowned)
 
     End Sub
@@ -1148,6 +1148,7 @@ Partial Public Class Form_YLL
                     Rafraichir_LLcEnCours()
                 Else
                     .CRespect = Cr_
+                    .LLibre = Not .LLibre
                 End If
             End With
         End If
@@ -1567,7 +1568,7 @@ Partial Public Class Form_YLL
             .Location = New Point((Col - DebColYll) * (BttnYllLLc_Lar + 3) + Décal_J, HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll))
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(BttnYllLLc_Lar, LblLLC_Hau - 3)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
             .ContextMenuStrip = ContextMS_YLL
         End With
@@ -1596,7 +1597,7 @@ Partial Public Class Form_YLL
             .Name = "Tot" & col
             LblTot_Name(col) = .Name
             .Size = New Size(BttnYllLLc_Lar, LblJrs_Hau)
-            .Font = New Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.MiddleCenter
         End With
 
@@ -2089,6 +2090,7 @@ Partial Public Class Form_YLL
 
         Rafraichir_Titre()
         Refresh_AllLblOTT()
+        CadreColForYll(Deb, Fin)
         For Col As Integer = Deb To Fin
             For Lin As Integer = 0 To LiDYllMax - 1
                 BttnLLC(Col, Lin).Text = ClsVac.lstVac(ClsYll.LLcPln(Col, Lin).IdTask).NomVac
@@ -2405,11 +2407,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
                     ' Totals longer than six characters switch to a narrower font so they fit the
                     ' label width.
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2642,11 +2646,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2750,10 +2756,10 @@ Partial Public Class Form_YLL
                                 Case 4
                                     If CycleMensuel Then
                                         If Col - ClsByc.DerColOtt > 0 Then
-                                            SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.DerColOtt, Lin).ComptJ
+                                            SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.DerColOtt, Lin).ComptJ
                                         Else
                                             If Col - ClsByc.PreColOtt >= 0 Then
-                                                SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.PreColOtt, Lin).ComptJ
+                                                SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.PreColOtt - 1, Lin).ComptJ
                                             Else
                                                 SubCpt = 0
                                             End If
@@ -2788,10 +2794,10 @@ Partial Public Class Form_YLL
                                 Case 4
                                     If CycleMensuel Then
                                         If Col - ClsByc.DerColOtt > 0 Then
-                                            SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.DerColOtt, Lin).ComptN
+                                            SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.DerColOtt, Lin).ComptN
                                         Else
                                             If Col - ClsByc.PreColOtt >= 0 Then
-                                                SubCpt = SubCpt - ClsYll.LLcPln(Col - ClsByc.PreColOtt, Lin).ComptN
+                                                SubCpt = SubCpt - ClsYll.LLcPln(ClsByc.PreColOtt - 1, Lin).ComptN
                                             Else
                                                 SubCpt = 0
                                             End If
@@ -2821,11 +2827,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -2870,6 +2878,10 @@ Partial Public Class Form_YLL
                 With ClsYll
                     ' Cellule is the folded copy of Col and Ccll the folded copy of the period
                     ' base. Both are used only to read tasks from SolTry.
+                    If TypeCompt = 2 Then
+                        Col00 = .JrsPln(Col).DayOfWeek
+                        If Col00 = 0 Then Col00 = 7
+                    End If
                     Cellule = Col
                     Ccll = Col - Col00
                     If ModèleCyclique Then
@@ -3050,11 +3062,13 @@ Partial Public Class Form_YLL
                         If .SolTry.KolPln(Cellule, Lin) <> ClsVac.Id_TouVa Then
                             If Col < FinColYll Then
                                 Ccll = Col + 1
-                                If Ccll < ClsByc.PreColOtt Then
-                                    Ccll += JrsParCyc
-                                Else
-                                    If Ccll > ClsByc.DerColOtt Then
-                                        Ccll -= JrsParCyc
+                                If ModèleCyclique Then
+                                    If Ccll < ClsByc.PreColOtt Then
+                                        Ccll += JrsParCyc
+                                    Else
+                                        If Ccll > ClsByc.DerColOtt Then
+                                            Ccll -= JrsParCyc
+                                        End If
                                     End If
                                 End If
                                 If .SolTry.KolPln(Ccll, Lin) = ClsVac.Id_TouVa Then
@@ -3097,11 +3111,13 @@ Partial Public Class Form_YLL
                     LblTot(Col).Text = ""
                 Else
                     LblTot(Col).Text = MnsEnStringLit(CptTot(Col))
+                    Dim OldFont As Font = LblTot(Col).Font
                     If LblTot(Col).Text.Length > 6 Then
                         LblTot(Col).Font = New Font("Arial Narrow", TailleFontYllLblJrs + 2, FontStyle.Regular)
                     Else
-                        LblTot(Col).Font = New Font("Lucinda Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
+                        LblTot(Col).Font = New Font("Lucida Console", TailleFontYllLblJrs + 1, FontStyle.Regular)
                     End If
+                    If OldFont IsNot Nothing Then OldFont.Dispose()
                 End If
             Next
         End If
@@ -3392,8 +3408,8 @@ Partial Public Class Form_YLL
         End If
         If LiDYllMax > 0 Then
             Dessiner()
-            FormYNT.Dessiner()
-            FormYTT.dessiner()
+            If FormYNT IsNot Nothing Then FormYNT.Dessiner()
+            If FormYTT IsNot Nothing Then FormYTT.dessiner()
             RecalFormLLy = True
             If FormCop IsNot Nothing Then FormCop.Location = New Point(0, FormYll.Location.Y + FormYll.Size.Height + 10)
             RecalFormDgt = True
@@ -3572,6 +3588,7 @@ Partial Public Class Form_YLL
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses whether the picked colour applies to the background or the text of the
         ' clicked element.
         If CoulForB Then
@@ -3609,6 +3626,7 @@ Partial Public Class Form_YLL
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YLL"

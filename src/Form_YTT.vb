@@ -665,7 +665,7 @@ Partial Public Class Form_YTT
         ' the value back into the model.
         SaisieActive = False
         ' Integer division and Mod split minutes back into the two spinners: 450 gives 7 and 30.
-        UpDoHr_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) \ 60
+        If ClsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
@@ -808,7 +808,7 @@ Partial Public Class Form_YTT
 
     Public Sub Rafraichir_Thème()
         Colorer_Me() : ColorAll_CptVis() : ColorAll_CptAtt()
-        Rafraichir_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
+        Afficher_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
         Me.Refresh()
     End Sub
     Private Sub MAJ_Thème()
@@ -825,7 +825,7 @@ Partial Public Class Form_YTT
             Case "LblCptVis" : ColorAll_CptVis()
                 If FormYNT IsNot Nothing Then FormYNT.ColorAll_Bttn_EcarDeVis()
                 If FormDgt IsNot Nothing Then FormDgt.Colorer_PanelVisOtt()
-            Case "LblCptAtt" : ColorAll_CptAtt()
+            Case "LblCptAtt" : ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage()
                 If Not ClsYll.Zérotage Then
                     If FormYNT IsNot Nothing Then FormYNT.ColorAll_Bttn_EcarDeVis()
                 End If
@@ -838,6 +838,7 @@ Partial Public Class Form_YTT
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses between background and text colour; ControlNameSelected, set on
         ' MouseDown, chooses the element.
         If CoulForB Then
@@ -860,6 +861,7 @@ Partial Public Class Form_YTT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YTT" : MonThème.BCoulFormYll.Init(ChoiCoul)

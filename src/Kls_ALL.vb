@@ -70,6 +70,7 @@ Partial Module BBase
                         KooAll2 = OBase.DernKoall
                     End If
 
+                    Dim app As Microsoft.Office.Interop.Excel.Application = Nothing
                     Try
                         Ouvrir_ProgressBar_PourExcel()
                         ' One step per person per slot, matching the single PerformStep in the
@@ -77,7 +78,7 @@ Partial Module BBase
                         OBase.BarreProAll.ProBar.Maximum = (KooAll2 - Koall1 + 1) * OBase.LiDAllMax
                         OBase.BarreProAll.ProBar.Step = 1
 
-                        Dim app As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application()
+                        app = New Microsoft.Office.Interop.Excel.Application()
                         With app
                             'A. CONFIGURATION DE LA FEUILLE EXCEL
 
@@ -110,7 +111,7 @@ Partial Module BBase
                             Dim lcbt As Integer = MaxLongBttnTextSurSel()
 
                             For i = Koall1 To KooAll2
-                                .Columns(PreColExc_PourALL + i).ColumnWidth = Math.Round((lcbt * My.Settings.LarCellExcel) / 12)
+                                .Columns(PreColExc_PourALL + i).ColumnWidth = lcbt
                             Next i
 
                             Creer_CelTitrEtTribs(app)
@@ -196,6 +197,11 @@ Partial Module BBase
                         ' closed progress bar.
                         OBase.MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt + ".", LBase.Form_AIN_ConversERROR, "", OBase.Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
+                        If app IsNot Nothing Then
+                            app.DisplayAlerts = False
+                            app.Quit()
+                            app = Nothing
+                        End If
 
                     End Try
 
@@ -220,6 +226,7 @@ Partial Module BBase
             If MorfAll.TypeCompt = 2 Then  'type 2, tribs, pas type 1 (visé,max,ecart,quotaou ecartmin)
 
                 If iCol Mod EcarKren = EcarKren - 1 Then Return iTextSharp.text.BaseColor.RED
+                Return iTextSharp.text.BaseColor.BLACK
             Else
                 Return iTextSharp.text.BaseColor.BLACK
             End If
@@ -260,6 +267,7 @@ Partial Module BBase
 
                 fi = SavFiledi.FileName
                 If Not My.Computer.FileSystem.FileExists(fi.Trim(" ")) Then
+                    Dim FileStream As System.IO.FileStream = Nothing
                     Try
 
                         If String.IsNullOrEmpty(fi) Then
@@ -268,11 +276,11 @@ Partial Module BBase
                         Else
                             Dim namNoExt As String = System.IO.Path.GetFileNameWithoutExtension(fi)
                             If namNoExt.Length > 15 Then namNoExt = namNoExt.Substring(0, 15)
-                            If fi.Substring(fi.Length - 4, 4) = ".pdf" Then fi = fi.Substring(0, fi.Length - 4)
+                            If fi.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then fi = fi.Substring(0, fi.Length - 4)
                         End If
 
 
-                        Dim FileStream As New System.IO.FileStream(fi + ".pdf", IO.FileMode.Create)
+                        FileStream = New System.IO.FileStream(fi + ".pdf", IO.FileMode.Create)
                         Dim pdfWrite As iTextSharp.text.pdf.PdfWriter = iTextSharp.text.pdf.PdfWriter.GetInstance(adoc, FileStream)
 
 
@@ -321,10 +329,10 @@ Partial Module BBase
 
                         'Calculs de largeurs
 
-                        Dim ajustilium As Single = iTextSharp.text.PageSize.A4.Width
+                        Dim ajustilium As Single = adoc.PageSize.Width
                         ' Turns each relative width into points on the page: share of the total ×
-                        ' A4 width × 95 %. Example: 7 + 28 × 3.18 + 4 ≈ 100 units, so DifEnter ≈
-                        ' 0.07 × 595 × 0.95 ≈ 39.6 points; AjustTextToCell gets these to fit the
+                        ' landscape A4 width × 95 %. Example: 7 + 28 × 3.18 + 4 ≈ 100 units, so DifEnter ≈
+                        ' 0.07 × 842 × 0.95 ≈ 56.0 points; AjustTextToCell gets these to fit the
                         ' text.
                         Dim largeurdeptt As Single = tableWidths(0) + ((nbrcol - 2) * tableWidths(1)) + tableWidths(nbrcol - 1)
                         Dim DifEnter As Single = (tableWidths(0) / largeurdeptt) * ajustilium * ptit.WidthPercentage / 100
@@ -398,13 +406,12 @@ Partial Module BBase
                         Dim pptt As String
                         'Les titres et boucle du planning
                         For rglig = 0 To OBase.LiDAllMax - 1
-                            ' An empty first name throws here, and the whole export ends in the
-                            ' error dialog.
-                            pptt = Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt.Substring(0, 1)
+                            ' An empty first name gives an empty initial.
+                            pptt = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt, 1)
 
                             Dim titi_tit As String = Klsdgt.lstDgt(IdDgt_Lin(rglig)).NomDgt
-                            ' Names longer than 20 characters are cut to 19.
-                            If titi_tit.Length > 20 Then titi_tit = titi_tit.Substring(0, 19)
+                            ' Names longer than 20 characters keep their first 20.
+                            If titi_tit.Length > 20 Then titi_tit = titi_tit.Substring(0, 20)
                             Dim Pmadam As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(pptt + ". " + titi_tit))
                             Pmadam.BackgroundColor = iTextSharp.text.BaseColor.WHITE
 
@@ -523,6 +530,11 @@ Partial Module BBase
                         adoc.Close()
 
                     Catch ex As Exception
+                        Try
+                            If adoc.IsOpen() Then adoc.Close()
+                        Catch
+                        End Try
+                        If FileStream IsNot Nothing Then FileStream.Close()
 
                         OBase.MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt + ".", LBase.Form_AIN_ConversERROR, "", OBase.Ico_ExclamaRouge)
                     End Try

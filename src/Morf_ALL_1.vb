@@ -384,8 +384,8 @@ Partial Public Class Morf_ALL
 
         If OBase.LiDAllMax > 0 Then
             Dessiner()
-            BBase.MorfAnt.Dessiner()
-            BBase.MorfAtt.dessiner()
+            If BBase.MorfAnt IsNot Nothing Then BBase.MorfAnt.Dessiner()
+            If BBase.MorfAtt IsNot Nothing Then BBase.MorfAtt.dessiner()
             OBase.RecalFormLLa = True
             ' The copy panel is placed 10 pixels under this form's new bottom edge.
             If BBase.MorfCop IsNot Nothing Then BBase.MorfCop.Location = New Point(0, BBase.MorfAll.Location.Y + BBase.MorfAll.Size.Height + 10)
@@ -428,7 +428,7 @@ Partial Public Class Morf_ALL
             If BBase.KlsAll.IdGnt_Col(col) = 12 Then .Enabled = BBase.Klsgnt.MnsDebAM <= BBase.Klsgnt.MnsDebPM
         End With
         Me.Controls.Add(BttnPrs(col))
-        AddHandler BttnPrs(col).Click, AddressOf BttnPrs_Click
+        AddHandler BttnPrs(col).Click, Sub(s As Object, ev As EventArgs) BttnPrs_Click(s, TryCast(ev, MouseEventArgs))
         ' KeyDown records the modifiers so the following click can read Shift or Ctrl.
         AddHandler BttnPrs(col).KeyDown, AddressOf Me.Touche_KeyDowned
     End Sub
@@ -1292,6 +1292,7 @@ Partial Public Class Morf_ALL
                         .CoBloq = .LLibre
                         Rafraichir_LLcEnCours()
                     Else
+                        .LLibre = Not .LLibre
                         .CRespect = SauvCRespect
                     End If
                 End With
@@ -1710,7 +1711,7 @@ Partial Public Class Morf_ALL
             .Location = New Point((Col - OBase.DebColAll) * (OBase.BttnAllLLc_Lar + 3) - 1 + Décal_J, OBase.HMrg_Bord_Pln + OBase.BttnAllLLc_Hau + Lin * (OBase.BttnAllLLc_Hau + OBase.SautLblAll))
             .Name = "Lbx" & Col & "Lby" & Lin
             .Size = New Size(OBase.BttnAllLLc_Lar + 2, OBase.LblLLC_Hau - 3)
-            .Font = New System.Drawing.Font("Lucinda console", 7, FontStyle.Regular)
+            .Font = New System.Drawing.Font("Lucida Console", 7, FontStyle.Regular)
             .TextAlign = ContentAlignment.BottomCenter
 
         End With
@@ -1829,12 +1830,12 @@ Partial Public Class Morf_ALL
         Next
     End Sub
     ''' <summary>
-    ''' Only the group containing premCol is refreshed; dernCol is not read. PrsPln is rebuilt
+    ''' The range is widened from the group containing premCol to the group containing dernCol. PrsPln is rebuilt
     ''' before the counters and colours because Colorer_LblJrs reads it.
     ''' </summary>
     Public Sub Refresh_ZoneContrôl(premCol As Integer, dernCol As Integer)
         Dim IdxCren1 As Integer = premCol - premCol Mod BBase.EcarKren
-        Dim IdxCren2 As Integer = IdxCren1 + BBase.EcarKren - 1
+        Dim IdxCren2 As Integer = dernCol - dernCol Mod BBase.EcarKren + BBase.EcarKren - 1
         OBase.CadreColForAll(IdxCren1, IdxCren2)
         BBase.KlsAll.ACTUALL_PrsPln(IdxCren1, IdxCren2)
         Rafraichir_Compteurs()
@@ -2153,11 +2154,13 @@ Partial Public Class Morf_ALL
                     LblTot(iCol).Text = ""
                 Else
                     LblTot(iCol).Text = OBase.MnsEnStringLit(CptTot(iCol))
+                    Dim OldFont As Font = LblTot(iCol).Font
                     If LblTot(iCol).Text.Length > 6 Then
                         LblTot(iCol).Font = New Font("Arial Narrow", CSng(OBase.TailleFontAllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(iCol).Font = New Font("Lucinda Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
+                        LblTot(iCol).Font = New Font("Lucida Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
@@ -2218,11 +2221,13 @@ Partial Public Class Morf_ALL
                     LblTot(iCol).Text = ""
                 Else
                     LblTot(iCol).Text = OBase.MnsEnStringLit(CptTot(iCol))
+                    Dim OldFont As Font = LblTot(iCol).Font
                     If LblTot(iCol).Text.Length > 6 Then
                         LblTot(iCol).Font = New Font("Arial Narrow", CSng(OBase.TailleFontAllBttnPrs + 1), FontStyle.Regular)
                     Else
-                        LblTot(iCol).Font = New Font("Lucinda Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
+                        LblTot(iCol).Font = New Font("Lucida Console", CSng(OBase.TailleFontAllBttnPrs), FontStyle.Regular)
                     End If
+                    If OldFont IsNot Font Then OldFont.Dispose()
                 End If
             Next
         Else
@@ -2698,6 +2703,7 @@ Partial Public Class Morf_ALL
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_ALL" : OBase.MonThème.BCoulFormAll.Init(OBase.ChoiCoul)
@@ -2719,6 +2725,7 @@ Partial Public Class Morf_ALL
     End Sub
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_ALL" : OBase.MonThème.BCoulFormAll.Init(OBase.ChoiCoul)

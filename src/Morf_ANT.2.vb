@@ -11,6 +11,7 @@ Partial Public Class Morf_ANT
 #End Region
 
 #Region "  --►  💟 Déclaration des variables globales"
+    Private CptIndispOtes As Boolean
 
 #End Region
 
@@ -401,9 +402,11 @@ Partial Public Class Morf_ANT
                 If Not MonDial_OuiNon("", FormANT_PrisEnComptExt_Txt, VoulezVous_Continuer_Txt, Ico_ExclamOrange) Then Exit Sub
             End If
 
-            MorfCop.Rafraichir()
-            MorfCop.BackColor = BCoulOptInfo_Rech : MorfCop.ForeColor = FCoulOptInfo_Rech : MorfCop.Refresh()
-            MemLocX = MorfCop.Location.X : MemLocY = MorfCop.Location.Y
+            If MorfCop IsNot Nothing Then
+                MorfCop.Rafraichir()
+                MorfCop.BackColor = BCoulOptInfo_Rech : MorfCop.ForeColor = FCoulOptInfo_Rech : MorfCop.Refresh()
+                MemLocX = MorfCop.Location.X : MemLocY = MorfCop.Location.Y
+            End If
 
             Bttn_Sol_AuMax(0)
 
@@ -420,6 +423,7 @@ Partial Public Class Morf_ANT
                     Cpt_VIndiOtt(Jr) = .Compt_VacIndisp(Jr) : Next
             End If
 
+            CptIndispOtes = .AfficheCP
             If .AfficheCP Then
                 For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) -= Cpt_VIndiOtt(Jr) : Next
             End If
@@ -465,7 +469,8 @@ Partial Public Class Morf_ANT
                 If MorfCop IsNot Nothing Then MorfCop.RestitMorfDéfaut()
             Else
                 .RESTIT_LLcNoDisp()
-                If .AfficheCP Then
+                If CptIndispOtes Then
+                    CptIndispOtes = False
                     For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) += Cpt_VIndiOtt(Jr) : Next
                 End If
                 RESTIT_LstSolFromBack()

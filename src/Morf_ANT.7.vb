@@ -103,6 +103,7 @@ Partial Public Class Morf_ANT
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         ' Ouvre la fenêtre des propriétés de la couleur
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' On continue que s'il y a une couleur de FORE ou de BACK
         If OBase.CoulForB Then
@@ -127,6 +128,8 @@ Partial Public Class Morf_ANT
                     OBase.MonThème.BCoulFormAllBttnExterne.Init(OBase.ChoiCoul)
                 Case "BttnInd"
                     OBase.MonThème.BCoulFormAllBttnIndispo.Init(OBase.ChoiCoul)
+                Case "Bttn_CptJ"
+                    If BBase.MorfAll.VoJ Then OBase.MonThème.BCoulFormANTBttnOn.Init(OBase.ChoiCoul) Else OBase.MonThème.BCoulFormANTBttnOf.Init(OBase.ChoiCoul)
                 Case "Bttn_CptN"
                     If BBase.MorfAll.VoN Then OBase.MonThème.BCoulFormANTBttnOn.Init(OBase.ChoiCoul) Else OBase.MonThème.BCoulFormANTBttnOf.Init(OBase.ChoiCoul)
                 Case "EcarDeVis"

@@ -951,10 +951,9 @@ Public Class Morf_ATT
     'Primitives Query CptVisOtt
     Public Sub Rafraichir_CptVisOtt_Lin(ByVal Lin As Integer)
         SaisieActive = False
-        ' This is the inverse split: 450 \ 60 = 7 h and 450 Mod 60 = 30 min. There is no clamp
-        ' here, so CptVisOtt(Lin) must be between 0 and 999 * 60 + 59, because NumericUpDown.Value
-        ' refuses values outside Minimum..Maximum.
-        UpDoHr_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) \ 60
+        ' This is the inverse split: 450 \ 60 = 7 h and 450 Mod 60 = 30 min. Hours are capped at
+        ' Maximum, because NumericUpDown.Value refuses values outside Minimum..Maximum.
+        If KlsAll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
@@ -1205,7 +1204,7 @@ Public Class Morf_ATT
                     MorfDgt.Colorer_PanelVisOtt()
                 End If
             Case "LblCptAtt"
-                ColorAll_CptAtt()
+                ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage()
                 If KlsAll.Zérotage = False Then
                     If MorfAnt IsNot Nothing Then
                         MorfAnt.ColorAll_Bttn_EcarDeVis()
@@ -1230,6 +1229,7 @@ Public Class Morf_ATT
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         My.Forms.Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB and ChoiCoul are read after the dialog returns. CoulForB selects the background
         ' colour, otherwise the foreground colour is changed.
         If CoulForB = True Then
@@ -1263,6 +1263,7 @@ Public Class Morf_ATT
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         My.Forms.Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB = True Then
             Select Case ControlNameSelected
                 Case "Form_ATT"

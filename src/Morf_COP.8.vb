@@ -11,6 +11,7 @@ Partial Public Class Morf_COP
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As System.Object, e As System.EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then
@@ -409,9 +410,9 @@ Partial Public Class Morf_COP
 
     Private Sub UpDoBifur_ValueChanged(sender As Object, e As System.EventArgs) Handles UpDoBifur.ValueChanged
 
-        ' This snapping runs even while SaisieActive is false. 10 to 0 becomes 9, and 100 to 0
+        ' This snapping runs only while SaisieActive is true. 10 to 0 becomes 9, and 100 to 0
         ' becomes 90.
-        If Old_UpDoBifur > UpDoBifur.Value Then
+        If SaisieActive And Old_UpDoBifur > UpDoBifur.Value Then
 
             If UpDoBifur.Value = 0 Then
                 SaisieActive = False

@@ -908,7 +908,7 @@ Public Class Morf_DAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For Lin = 0 To OBase.LiDAllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = Not Verrou And BBase.KlsAll.DgtLib(Lin)
                 For No = 0 To BBase.Klsvac.RangDerAct
                     UpDoMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -1472,6 +1472,7 @@ Public Class Morf_DAS
         ' Clearing the shared reference makes the other windows' IsNot Nothing checks skip this
         ' closed window.
         BBase.MorfDAS = Nothing
+        If BullAide IsNot Nothing Then BullAide.Dispose()
     End Sub
 
 #End Region
@@ -1645,6 +1646,7 @@ Public Class Morf_DAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB chooses whether the picked colour goes to the background or to the text of the
         ' form.
         If OBase.CoulForB Then
@@ -1663,6 +1665,7 @@ Public Class Morf_DAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Morf_DAS"

@@ -13,6 +13,7 @@ Partial Public Class Morf_Dgt
     Private Sub PAL2_TSMI_Click(sender As System.Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then
@@ -342,6 +343,7 @@ Partial Public Class Morf_Dgt
             DgtId.IdLst = IndexDgt
             ' Same plus-one offset as in the Hebdo colour case.
             IndexBloc = ComboWeekOtt.SelectedIndex + 1
+            If IndexBloc < 1 Then Exit Sub
 
             If ModAll Then
                 BloA_Retir = KlsBlq.TabBlc(IndexBloc).Contient(DgtId) > -1

@@ -333,6 +333,7 @@ Partial Public Class Morf_Dgt
                             If MorfPar.ParEnCours = 11 Then MorfPar.Rafraichir(11)
                             If MorfPar.ParEnCours = 14 Then MorfPar.Rafraichir(14)
                             If MorfPar.ParEnCours = 15 Then MorfPar.Rafraichir(15)
+                            If MorfPar.ParEnCours = 25 Then MorfPar.Rafraichir(25)
                         End If
 
                         If MorfSta IsNot Nothing Then MorfSta.Close()
@@ -374,16 +375,17 @@ Partial Public Class Morf_Dgt
 
                 ' Steps backward with wrap around. With 5 people, going back from index 0 gives 4.
                 ' The loop keeps going until it reaches a person planned in the current mode.
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt -= 1
                 If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
 
                 If ModAll = True Then
-                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt > -1
+                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     End While
                 Else
-                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt > -1
+                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt -= 1
                         If .Id_Dgt = -1 Then .Id_Dgt = .lstDgt.Count - 1
                     End While
@@ -400,16 +402,17 @@ Partial Public Class Morf_Dgt
 
                 ' Steps forward with wrap around, from the last index back to 0, until it reaches
                 ' a person planned in the current mode.
+                Dim IdDep As Integer = .Id_Dgt
                 .Id_Dgt += 1
                 If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
 
                 If ModAll = True Then
-                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt < .lstDgt.Count
+                    While KlsAll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     End While
                 Else
-                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt < .lstDgt.Count
+                    While KlsYll.Dgt_EstPlanifié(KLSdgt.lstDgt(.Id_Dgt)) = False And .Id_Dgt <> IdDep
                         .Id_Dgt += 1
                         If .Id_Dgt = .lstDgt.Count Then .Id_Dgt = 0
                     End While
@@ -646,6 +649,7 @@ Partial Public Class Morf_Dgt
                         Form_AIN.PROGRAMMEXIT()
                     End If
                     Dgt = .TabBlc(Julio).Contient(DgtId)
+                    If Dgt = -1 Then Exit Sub
                     ' The minimum for the chosen week becomes the daily minimum for every week
                     ' that contains the person.
                     MinDefaut = .TabBlc(Julio).MinMnsJournalier(Dgt)
@@ -686,6 +690,7 @@ Partial Public Class Morf_Dgt
                         Form_AIN.PROGRAMMEXIT()
                     End If
                     Dgt = .TabBlc(Julio).Contient(DgtId)
+                    If Dgt = -1 Then Exit Sub
                     MinDefaut = .TabBlc(Julio).MinMnsJournalier(Dgt)
                     FileOpen(.No_FiBlc, .Nom_FiBlc, OpenMode.Binary, , , .Taille_StkBlc)
                     For L = 1 To .BlcParSes

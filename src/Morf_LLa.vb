@@ -193,11 +193,11 @@ Public Class Morf_LLa
         If My.Settings.InfoBulles Then
             With BullAide
                 If KlsAll.LLcPln(ColCellEC, LinCellEC).Forced And Not KlsAll.LLcPln(ColCellEC, LinCellEC).Externe Then
-                    For Bttns As Integer = 0 To 18
+                    For Bttns As Integer = 0 To 19
                         .SetToolTip(BttnApt(Bttns), LBase.BullAid_BttnApt_v2_Txt)
                     Next
                 Else
-                    For Bttns As Integer = 0 To 18
+                    For Bttns As Integer = 0 To 19
                         .SetToolTip(BttnApt(Bttns), LBase.BullAid_BttnApt_v1_Txt)
                     Next
                 End If
@@ -229,7 +229,7 @@ Public Class Morf_LLa
                 .InitialDelay = 2000 ' Durée avant apparition du ToolTip.
                 .ReshowDelay = 500 ' Durée avant réapparition.
 
-                For Cases As Integer = 0 To 18
+                For Cases As Integer = 0 To 19
                     .SetToolTip(CheckApt(Cases), LBase.BullAid_CheckApt_Txt)
                     .SetToolTip(Lblqrs(Cases), LBase.BullAid_LBlqrs_Txt)
                 Next
@@ -399,23 +399,26 @@ Public Class Morf_LLa
         If Pol_Pas_Pol + Larg_GbxT > LLa_Width Then LLa_Width = Pol_Pas_Pol + Larg_GbxT ' Bord droit.
 
         ' Ajuster la largeur des Checkboxes.
+        Dim TxtForced As String = CheckForced.Text
         CheckForced.Text = LBase.FormLLa_CheckForced_v1_Txt
         Dim CheckAna_Lar As Integer = CheckForced.Size.Width
         CheckForced.Text = LBase.FormLLa_CheckForced_v2_Txt
         If CheckForced.Size.Width > CheckAna_Lar Then
             CheckAna_Lar = CheckForced.Size.Width
         End If
+        CheckForced.Text = TxtForced
         If Pol_Pas_Pol + CheckExterne.Size.Width + 4 + CheckAna_Lar > LLa_Width Then
             LLa_Width = Pol_Pas_Pol + CheckExterne.Size.Width + 4 + CheckAna_Lar
         End If
-        ' Same two-caption measure for the lock box, which also ends on its second text until
-        ' refreshed.
+        ' Same two-caption measure for the lock box, which then gets its own text back.
+        Dim TxtBloqued As String = CheckBloqued.Text
         CheckBloqued.Text = LBase.FormLLa_CheckBloqued_v1_Txt
         Dim CheckBlo_Lar As Integer = CheckBloqued.Size.Width
         CheckBloqued.Text = LBase.FormLLa_CheckBloqued_v2_Txt
         If CheckBloqued.Size.Width > CheckBlo_Lar Then
             CheckBlo_Lar = CheckBloqued.Size.Width
         End If
+        CheckBloqued.Text = TxtBloqued
         If Pol_Pas_Pol + CheckBlo_Lar > LLa_Width Then
             LLa_Width = Pol_Pas_Pol + CheckBlo_Lar
         End If
@@ -798,7 +801,7 @@ Public Class Morf_LLa
                     ' run shows a checkbox (see Rafraichir_LblQrs), so the later rows must not add
                     ' the bit again.
                     If Not IdTask = PreIdTask Then
-                        If CheckApt(NoAptReq).Checked And Klsvac.RangAptDeTask(IdTask) > -1 Then
+                        If CheckApt(NoAptReq).Visible And CheckApt(NoAptReq).Checked And Klsvac.RangAptDeTask(IdTask) > -1 Then
                             UnFak += 2 ^ Klsvac.RangAptDeTask(IdTask)
                         End If
                     End If
@@ -1572,10 +1575,10 @@ Public Class Morf_LLa
                     End With
                 End If
             Else
-                ' On a linked slot the box is forced back to unchecked with input off.
+                ' On a linked slot the box is put back to the slot's availability with input off.
                 MonDial_Ok(Action_Cancelled_Txt, LaCellulEstliée_Txt, "", Ico_Interdiction)
                 SaisieActive = False
-                CheckDDispo.Checked = False
+                CheckDDispo.Checked = KlsAll.LLcPln(ColCellEC, LinCellEC).DDispo
                 SaisieActive = True
             End If
         End If
@@ -2026,6 +2029,7 @@ Public Class Morf_LLa
     ''' </summary>
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
 
             ' Changer la valeur de MonThème...
@@ -2099,6 +2103,7 @@ Public Class Morf_LLa
     ''' </summary>
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
 
             ' Changer la valeur de MonThème...
@@ -2285,16 +2290,17 @@ Public Class Morf_LLa
                         End If
                     End With
 
-                    Dim Index_Vac As Integer
+                    Dim Index_Vac As Integer, Pre_Vac As Integer = -1
                     With Klsgnt.lstGnt(KlsAll.IdGnt_Col(ColCellEC))
 
                         For NoPrs As Integer = 0 To .NbrDeReq - 1
                             Index_Vac = Klsvac.Index_LstVak(.PrsReq(NoPrs).NomReq)
-                            If KlsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(Index_Vac) Then
+                            If KlsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(Index_Vac) And Not Index_Vac = Pre_Vac Then
                                 If Klsdgt.lstDgt(KlsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(Index_Vac) Then
                                     Kern += 2 ^ Klsvac.RangAptDeTask(Index_Vac)
                                 End If
                             End If
+                            Pre_Vac = Index_Vac
                         Next
                         KlsAll.LLcPln(ColCellEC, LinCellEC).FiltraV = Kern
                     End With

@@ -298,6 +298,7 @@ Public Class Morf_QYS
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
 
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected
@@ -320,6 +321,7 @@ Public Class Morf_QYS
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
 
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If CoulForB Then
             Select Case ControlNameSelected
@@ -444,6 +446,7 @@ Public Class Morf_QYS
             Else
                 My.Settings.OptyQuotaMax = CheckQuotaMax.Checked
                 Rafraichir_CheckQuotaMax()
+                If MorfYnt IsNot Nothing Then MorfYnt.Colorer_Bttn_Che()
                 If MorfCop IsNot Nothing Then MorfCop.Rafraichir_CheckQuotas()
             End If
         End If
@@ -463,6 +466,7 @@ Public Class Morf_QYS
                 End With
             End If
         Next
+        If MorfYnt IsNot Nothing Then MorfYnt.Colorer_Bttn_Che()
         KlsQty.Enreg_FiQuo()
         ' Rafraichir re-applies the theoretical limits, so a copied value outside them is clamped
         ' again and saved.

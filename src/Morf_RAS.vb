@@ -333,6 +333,7 @@ Public Class Morf_RAS
         ' MorfLLa is refreshed only in that case.
         If BBase.KlsAll.DgtLib(Lin) = False Then
             BBase.KlsAll.VADonc(Lin) = True
+            Colorer_BttnPre(Lin)
             For iCol As Integer = OBase.DebColAll To OBase.FinColAll
                 If Not (BBase.KlsAll.LLcPln(iCol, Lin).Forced) And BBase.KlsAll.LLcPln(iCol, Lin).DDispo Then
                     BBase.KlsAll.LLcPln(iCol, Lin).LLibre = False
@@ -495,7 +496,7 @@ Public Class Morf_RAS
             Bttn_ImporDuModèle.Enabled = Not Verrou
             For Lin As Integer = 0 To OBase.LiDAllMax - 1
                 Bttn_BloqLin(Lin).Enabled = Not Verrou
-                Bttn_Pre(Lin).Enabled = Not Verrou
+                Bttn_Pre(Lin).Enabled = BBase.KlsAll.DgtLib(Lin) And Not Verrou
                 For No As Integer = 0 To BBase.Klsvac.RangDerAct
                     BttnMAD(No, Lin).Enabled = Not Verrou
                 Next
@@ -527,7 +528,7 @@ Public Class Morf_RAS
         ' BullAide_init walks the row buttons, so it is only called when there is at least one
         ' row.
         If OBase.LiDAllMax > 0 Then
-            If My.Settings.InfoBulles = True Then BullAide_init()
+            BullAide_init()
         End If
     End Sub
     Public Sub Colorer_Bttn_Nom(ByVal iLin As Integer)
@@ -811,6 +812,7 @@ Public Class Morf_RAS
 
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects whether the chosen colour replaces the back colour or the fore colour.
         If OBase.CoulForB Then
             Select Case ControlNameSelected
@@ -828,6 +830,7 @@ Public Class Morf_RAS
 
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If OBase.CoulForB Then
             Select Case ControlNameSelected
                 Case "Morf_RAS"

@@ -726,9 +726,9 @@ Public Class Morf_YTT
 
     Public Sub Rafraichir_CptVisOtt_Lin(ByVal Lin As Integer)
         SaisieActive = False
-        ' Unlike Rafraichir_CptVisOtt, this does not cap hours, so the target must not exceed 999
-        ' h 59 min. For example, 450 shows as 7 and 30.
-        UpDoHr_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) \ 60
+        ' As in Rafraichir_CptVisOtt, hours are capped at Maximum. For example, 450 shows as 7
+        ' and 30.
+        If KlsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
         UpDoMn_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) Mod 60
         SaisieActive = True
     End Sub
@@ -901,7 +901,7 @@ Public Class Morf_YTT
     Public Sub Rafraichir_Thème()
         Colorer_Me()
         ColorAll_CptVis() : ColorAll_CptAtt()
-        Rafraichir_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
+        Afficher_BttnZérotage() : Afficher_BttnModShared() : Afficher_BttnModLinear() : Afficher_BttnSelecTout()
         Me.Refresh()
     End Sub
 
@@ -922,13 +922,14 @@ Public Class Morf_YTT
                 If MorfDgt IsNot Nothing Then MorfDgt.Colorer_PanelVisOtt()
             ' The gap buttons on MorfYnt follow the reached-counter colour only while zeroing is
             ' off.
-            Case "LblCptAtt" : ColorAll_CptAtt() : If Not KlsYll.Zérotage Then If MorfYnt IsNot Nothing Then MorfYnt.ColorAll_Bttn_EcarDeVis()
+            Case "LblCptAtt" : ColorAll_CptAtt() : ColorAll_CptVis() : Afficher_BttnZérotage() : If Not KlsYll.Zérotage Then If MorfYnt IsNot Nothing Then MorfYnt.ColorAll_Bttn_EcarDeVis()
             Case "BttnModShared" : Afficher_BttnModShared() : If KlsYll.ModShared Then ColorAll_CptVis()
         End Select
         ControlNameSelected = "" : Me.Refresh()
     End Sub
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
         Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         ' CoulForB selects whether the chosen colour goes to the background (True) or the
         ' foreground of the recorded element. An unrecorded element matches no case and changes
         ' nothing, but MAJ_Thème still saves the theme.
@@ -951,6 +952,7 @@ Public Class Morf_YTT
     End Sub
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
         Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If CoulForB Then
             Select Case ControlNameSelected
                 Case "Form_YTT" : MonThème.BCoulFormYll.Init(ChoiCoul)

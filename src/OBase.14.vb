@@ -90,10 +90,6 @@ Partial Module OBase
                                     TypOfBloc.Insert(NbrOfBloc.Count, scToT)
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(colo, scol, scToT))
                                 End If
-                                ' NumDeSolRet goes up only for entries added while the list is
-                                ' below MaxBlocAnalys. Message_Attente and Message_EndQuest read
-                                ' it to choose the date they show.
-                                NumDeSolRet += 1
 
                             Else
                                 If ColErr > -1 Then
@@ -546,13 +542,12 @@ Partial Module OBase
 
             MonAffExc = Nothing
 
-            ' Only the first letter of the first name is used. An empty first name makes Substring
-            ' throw.
-            Pre = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+            ' Only the first letter of the first name is used; an empty first name gives none.
+            Pre = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).PrenomDgt, 1)
             Nom = ClsDgt.lstDgt.Item(IdDgt_Lin(Lin)).NomDgt
-            ' Names longer than 20 characters are cut to 19.
+            ' Names longer than 20 characters are cut to 20.
             If Nom.Length > 20 Then
-                Nom = Nom.Substring(0, 19)
+                Nom = Nom.Substring(0, 20)
             End If
             RefAppExcel.Cells(PreLinExc_PourAll + 2 * Lin, 1) = Pre & ". " & Nom
 

@@ -40,6 +40,7 @@ Partial Module OBase
                 ' An existing file is never overwritten; the user gets a cancelled-copy message
                 ' instead.
                 If Not My.Computer.FileSystem.FileExists(fic.Trim(" "c)) Then
+                    Dim fs As System.IO.FileStream = Nothing
                     Try
                         If String.IsNullOrEmpty(fic) Then
                             rawdata = Now
@@ -50,15 +51,15 @@ Partial Module OBase
                                 FN_WE = FN_WE.Substring(0, 15)
                             End If
 
-                            ' The comparison is case-sensitive. The extension is removed here and
+                            ' The comparison ignores case. The extension is removed here and
                             ' added back when the stream is created, so the file always ends in
                             ' ".pdf".
-                            If fic.Substring(fic.Length - 4, 4) = ".pdf" Then
+                            If fic.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then
                                 fic = fic.Substring(0, fic.Length - 4)
                             End If
                         End If
 
-                        Dim fs As New System.IO.FileStream(fic & ".pdf", System.IO.FileMode.Create)
+                        fs = New System.IO.FileStream(fic & ".pdf", System.IO.FileMode.Create)
                         Dim writer As PdfWriter = PdfWriter.GetInstance(doc, fs)   '  Création d'un écrivain 
 
                         doc.Open()
@@ -95,14 +96,14 @@ Partial Module OBase
                             colWidths(I) = FSC
                         Next
 
-                        Dim WD_Doc As Single = PageSize.A4.Width
+                        Dim WD_Doc As Single = doc.PageSize.Width
                         Dim nbr As Single = colWidths(0) + (NbrCol - 2) * colWidths(1) + colWidths(NbrCol - 1)
                         ' Converts the relative widths into points so that AjustTextToCell can fit
                         ' text to the real cell width.
                         Dim WDC1 As Single = (colWidths(0) / nbr) * WD_Doc * table.WidthPercentage / 100
                         ' From here on FSC holds a day-column width in points, no longer a
                         ' relative width. With 31 days, nbr ≈ 7 + 31 × 2.87 + 4 ≈ 100, so FSC ≈
-                        ' 2.87 / 100 × A4.Width × 0.95.
+                        ' 2.87 / 100 × page width × 0.95.
                         FSC = (colWidths(1) / nbr) * WD_Doc * table.WidthPercentage / 100
                         Dim WDC2 As Single = (colWidths(NbrCol - 1) / nbr) * WD_Doc * table.WidthPercentage / 100
 
@@ -116,10 +117,10 @@ Partial Module OBase
                         For Col As Int32 = PColAVisu To DColAVisu
 
 
-                            ' Only the first two characters of the name are shown, so every NomGnt
-                            ' needs at least two. Any exception inside the Try ends in the
-                            ' conversion-error dialog.
-                            Dim PLC As New PdfPCell(New Phrase(ClsGnt.lstGnt(IdGnt_Col(Col)).NomGnt.Substring(0, 2)))
+                            ' Only the first two characters of the name are shown; a shorter name is
+                            ' shown whole. Any exception inside the Try ends in the conversion-error
+                            ' dialog.
+                            Dim PLC As New PdfPCell(New Phrase(Microsoft.VisualBasic.Strings.Left(ClsGnt.lstGnt(IdGnt_Col(Col)).NomGnt, 2)))
                             If JrsPln(Col).DayOfWeek = DayOfWeek.Sunday Or JrsPln(Col).DayOfWeek = DayOfWeek.Saturday Then
                                 PLC.BackgroundColor = BaseColor.LightGray
                             End If
@@ -161,11 +162,11 @@ Partial Module OBase
                         table.AddCell("")
 
                         For Lin As Int32 = 0 To (LiDAllMax - 1)
-                            Dim P As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt.Substring(0, 1)
+                            Dim P As String = Microsoft.VisualBasic.Strings.Left(ClsDgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt, 1)
                             Dim N As String = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
-                            ' Names longer than 20 characters are cut to 19.
+                            ' Names longer than 20 characters are cut to 20.
                             If N.Length > 20 Then
-                                N = N.Substring(0, 19)
+                                N = N.Substring(0, 20)
                             End If
                             Dim PLC As New PdfPCell(New Phrase(P & ". " & N))
                             PLC.BackgroundColor = BaseColor.WHITE
@@ -279,6 +280,9 @@ Partial Module OBase
                         doc.Close()
 
                     Catch ex As Exception
+                        If fs IsNot Nothing Then
+                            fs.Close()
+                        End If
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt & ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                     End Try
                 Else

@@ -87,13 +87,13 @@ Partial Module OBase
           If EstOffBanSol_Right(idcol, Lin, EltKol) Then Return False
 
           ' Only at DernKoall is the following Saturday–Sunday pair checked ahead. LLcPln must
-          ' hold a column at DernKoall + 1. In this variant only a TouVa already on the following
-          ' day blocks; an EltKol of TouVa does not.
+          ' hold a column at DernKoall + 1. A TouVa on the following day or an EltKol of TouVa
+          ' blocks.
           If idcol = DernKoall Then
             If Opt_UNIWE Then
               If LLcPln(idcol + 1, Lin).IdTask <> EltKol Then
                 If Not (LLcPln(idcol, Lin).Forced Or LLcPln(idcol + 1, Lin).Forced) Then
-                  If (LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                  If (LLcPln(idcol + 1, Lin).IdTask = ClsVac.Id_TouVa) Or (EltKol = ClsVac.Id_TouVa) Then
                     BlocOfSol(idcol, Lin, 9) += 1
                     Return False
 
@@ -939,8 +939,7 @@ Partial Module OBase
     Public Function NoMoreTimeToWait() As Boolean
 
       ' The threshold is the elapsed time stored at the last renewal plus the allowed wait, both
-      ' in ms. With 90 s elapsed and 60 entered, the restarted clock must pass 90 000 + 60 000 ms
-      ' before the next prompt.
+      ' in ms. With 60 entered, the restarted clock must pass 60 000 ms before the next prompt.
       If ChronoAllQuest.ElapsedMilliseconds > (TimeSinceLastSol + MaxTimeForNewSol) Then
         Dim NewVal As String
         Dim NewValLng As Integer
@@ -958,10 +957,9 @@ Partial Module OBase
             If NewValLng > 36000 Then NewValLng = 36000 '10 heures
             MaxTimeForNewSol = NewValLng * 1000
 
-            ' The elapsed time is saved before the restart, so it still counts in the next
-            ' threshold.
-            TimeSinceLastSol = CInt(ChronoAllQuest.ElapsedMilliseconds)
+            ' The mark is taken after the restart, so the next threshold is the new wait alone.
             ChronoAllQuest.Restart()
+            TimeSinceLastSol = CInt(ChronoAllQuest.ElapsedMilliseconds)
 
           Else
 

@@ -345,7 +345,6 @@ Partial Module OBase
                                     TypOfBloc.Insert(NbrOfBloc.Count, Typ)
                                     NbrOfBloc.Insert(NbrOfBloc.Count, BlocOfSol(Col, Lin, Typ))
                                 End If
-                                NumDeSolRet += 1
                             Else
                                 ' On remplace s'il y a un bloct. sup. trouvé ds la Sol. qui n'a pas encore été retenu : J > -1 
                                 ' On supprime le dernier au rang "NbrOfBloc.Count - 1" , on réinsère le nouveau "bloct. sup." à la place de "J" ! 
@@ -824,13 +823,12 @@ Partial Module OBase
 
             LeNomDgt = ClsDgt.lstDgt(IdDgt_Lin(Lin)).NomDgt
 
-            ' Only the first letter of the first name is kept, so the first name must not be
-            ' empty, or Substring throws.
-            PrenomDgt = PrenomDgt.Substring(0, 1)
-            ' Surnames longer than 15 characters are cut to 14. A surname of exactly 15
+            ' Only the first letter of the first name is kept; an empty first name stays empty.
+            PrenomDgt = Microsoft.VisualBasic.Strings.Left(PrenomDgt, 1)
+            ' Surnames longer than 15 characters are cut to 15. A surname of exactly 15
             ' characters is kept whole.
             If LeNomDgt.Length > 15 Then
-                LeNomDgt = LeNomDgt.Substring(0, 14)
+                LeNomDgt = LeNomDgt.Substring(0, 15)
             End If
             ' Each person takes two rows in column 1: the name on row PreLinExc_PourYLL + 2 *
             ' Lin and the gap on the next row. Example: PreLinExc_PourYLL = 5 and Lin = 3 give

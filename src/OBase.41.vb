@@ -361,9 +361,9 @@ Partial Module OBase
                     If IdCol = DernKoyll Then
                         If Opt_UNIWE Then
                             If Not (LLcPln(IdCol + 1, Lin).IdTask = EltKol) Then
-                                ' Here only a TouVa on the following day blocks a differing task.
-                                ' A TouVa candidate facing another task passes this test.
-                                If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                                ' A TouVa on the following day or a TouVa candidate blocks a
+                                ' differing task.
+                                If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa) Then
                                     Return False
                                 End If
                             End If
@@ -490,7 +490,7 @@ Partial Module OBase
                         If IdCol = DernKoyll Then
                             If Opt_UNIWE Then
                                 If Not (LLcPln(IdCol + 1, Lin).IdTask = EltKol) Then
-                                    If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa) Then
+                                    If (LLcPln(IdCol + 1, Lin).IdTask = ClsVac.Id_TouVa Or EltKol = ClsVac.Id_TouVa) Then
                                         BlocOfSol(IdCol, Lin, 9) += 1
                                         Return False
                                     End If
@@ -643,8 +643,8 @@ Partial Module OBase
                     If NewMaxTime > 0 Then ' Lim Inf temporary
                         If NewMaxTime > 36000 Then NewMaxTime = 36000 ' Lim Sup temporary
                         MaxTimeForNewSol = NewMaxTime * 1000
-                        TimeSinceLastSol = CInt(ChronoYllQuest.ElapsedMilliseconds)
                         ChronoYllQuest.Restart()
+                        TimeSinceLastSol = CInt(ChronoYllQuest.ElapsedMilliseconds)
                     Else 'Si NewMaxTime = 0 stop
                         BarreProYll_Closing = True
                         StopReChe = True
@@ -691,6 +691,7 @@ Partial Module OBase
             If LstSol.Count < My_Settings_MyxSolRet Or FlagSolMoreGood Then
                 Idx_InserMl = -1 : Niv_ARM = 0
                 If My_Settings_Opt_Agrégat = True Or My_Settings_Opt_Mélange = True Then
+                    Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
 
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then
@@ -749,7 +750,7 @@ Partial Module OBase
             For IdxCol = PremKoyll To DernKoyll Step +1
                 StrDeCol = 0
                 For IdxLin = 0 To LiDYllMax - 1
-                    StrDeCol += CType(LLcPln(IdxCol, IdxLin).IdTask * 10 ^ IdxLin, BigInteger)
+                    StrDeCol += New BigInteger(CLng(LLcPln(IdxCol, IdxLin).IdTask)) << (32 * IdxLin)
                 Next
                 SolComb.Add(StrDeCol)
             Next
@@ -831,6 +832,7 @@ Partial Module OBase
             If LstSol.Count < My_Settings_MyxSolRet Or FlagSolMoreGood Then
                 IdxDeepSolToInsert = -1 : Niv_ARM = 0
                 If My_Settings_Opt_Agrégat = True Or My_Settings_Opt_Mélange = True Then
+                    Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
 
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then

@@ -191,6 +191,38 @@ Public Class ModelGridTests
     End Sub
 
     ''' <summary>
+    ''' Weekly model copy imported back while a line is locked: the locked line keeps its cells,
+    ''' its task on the cycle's last slot too.
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyModelCopy_ImportedBack_LeavesALockedLineWhole()
+        Dim Gardé, M As Integer
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("24CopieHebdo", True)
+                   Dim Main = CType(OBase.FormParent, Form_AIN)
+                   Main.ModelMORFImport(0)
+                   Main.Ouvrir_Modèle_Morf(False)
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   Dim Col = BBase.KlsYll.DerColOtt, Lin = 0
+                   ' The slot's service asks for M, as the services window records it.
+                   Dim G = BBase.Klsgnt.lstGnt(BBase.KlsYll.IdGnt_Col(Col))
+                   G.VacPrs(Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M)).Requis = 1
+                   G.MisEnReq()
+                   BBase.Klsgnt.lstGnt(BBase.KlsYll.IdGnt_Col(Col)) = G
+                   BBase.Klsgnt.Enreg_EltGnt(BBase.KlsYll.IdGnt_Col(Col))
+                   Ui.ATaper = "24CopieH"
+                   Ui.Menu("TSMI_FaireUneCopieCycle_Click")
+                   BBase.KlsYll.LLcPln(Col, Lin).IdTask = M
+                   Ui.Menu("TSMI_EnregistrerLeCycle_Click")
+                   ' The line is locked, as the distribution window's lock button leaves it.
+                   BBase.KlsYll.DgtLib(Lin) = False
+                   Ui.Menu("TSMI_ImporterUnModèle_Click")
+                   Gardé = BBase.KlsYll.LLcPln(Col, Lin).IdTask
+               End Sub)
+        Assert.Equal(M, Gardé)
+    End Sub
+
+    ''' <summary>
     ''' Staff window: a competence ticked, in the planning view then in the model view, for a staff
     ''' member added by the window, with no line on the planning nor on the model, is stored.
     ''' </summary>
@@ -293,5 +325,54 @@ Public Class ModelGridTests
         Assert.Equal(0, Vide)
         Assert.Equal(Premier, Retour)
         Assert.Equal(M, Revu)
+    End Sub
+
+    ''' <summary>
+    ''' Weekly-cycle planning, Planning > partial import of a saved planning that holds fewer
+    ''' records than the grid (here its first line only), with the selected zone on the first
+    ''' column: a cell of a later line inside the zone is emptied, and a cell outside the zone keeps
+    ''' its task (the import emptied it too).
+    ''' </summary>
+    <Fact>
+    Public Sub WeeklyPartialImport_OfAShortFile_LeavesCellsOutsideTheZone()
+        Dim M, Vacant, Dedans, Dehors As Integer
+        Ui.Run(Sub()
+                   Dim Main = Session("17eSousImport", True)
+                   Dim K = BBase.KlsAll
+                   M = BBase.Klsvac.Index_LstVak("M")
+                   Vacant = BBase.Klsvac.Id_TouVa
+                   Dim Col = K.PreColOtt
+                   Dim Lin = Enumerable.Range(1, OBase.LiDAllMax - 1).First(Function(L) K.DgtLib(L))
+                   ' Copie du planning (Planning > Faire une copie), dans le dossier des copies.
+                   Directory.CreateDirectory(OBase.RepDeProduction)
+                   Dim Fic = OBase.RepDeProduction & "\17eSousImport" & Now.Ticks & OBase.Extens_FiProdM
+                   K.Enregistrer_Prod(Fic)
+                   ' Le fichier ne garde que sa première ligne de cellules.
+                   Using F As New FileStream(Fic, FileMode.Open)
+                       F.SetLength(F.Length \ Math.Max(OBase.LiDAllMax, 21))
+                   End Using
+                   ' M demandé par le service de la colonne hors zone et tenu par l'agent de la ligne, comme le test ci-dessus.
+                   Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M), IdG = K.IdGnt_Col(Col + 1), IdD = K.IdDgt_Lin(Lin)
+                   Dim G = BBase.Klsgnt.lstGnt(IdG)
+                   G.VacPrs(RangM).Requis = 1
+                   G.MisEnReq()
+                   BBase.Klsgnt.lstGnt(IdG) = G
+                   BBase.Klsgnt.Enreg_EltGnt(IdG)
+                   Dim D = BBase.Klsdgt.lstDgt(IdD)
+                   D.VakApt(RangM).AcqPourPln = True
+                   BBase.Klsdgt.lstDgt(IdD) = D
+                   BBase.Klsdgt.Enreg_EltDgt(IdD)
+                   K.ACTU_PrsPln(Col + 1)
+                   K.LLcPln(Col, Lin).IdTask = M
+                   K.LLcPln(Col + 1, Lin).IdTask = M
+                   OBase.PremKoall = Col : OBase.DernKoall = Col
+                   Main.IMPORT_PARTIEL_MORF(Fic)
+                   Dedans = K.LLcPln(Col, Lin).IdTask
+                   Dehors = K.LLcPln(Col + 1, Lin).IdTask
+                   ' La copie a ouvert la fenêtre d'import : elle est refermée pour les tests suivants.
+                   OBase.FormIMP?.Close()
+               End Sub)
+        Assert.Equal(Vacant, Dedans)
+        Assert.Equal(M, Dehors)
     End Sub
 End Class

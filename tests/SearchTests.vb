@@ -95,6 +95,26 @@ Public Class SearchTests
     End Sub
 
     ''' <summary>
+    ''' The same search with the copy window closed by the user first: it runs all the same and ends
+    ''' with that one solution.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithTheCopyWindowClosed_EndsWithTheSolution()
+        Dim Trouvées As Long
+        Ui.Run(Sub()
+                   Préparer("H16SansCopie", False)
+                   CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
+                   Ui.Menu("TSMI_Planif_ModGénéral_Click")
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormYTT, "BttnSelecTout_Clicked")
+                   OBase.FormCop.Close()
+                   Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                   Trouvées = OBase.ClsYll.NumDeSolFound
+               End Sub)
+        Assert.Equal(1L, Trouvées)
+    End Sub
+
+    ''' <summary>
     ''' The same on the planning, once Planning > Planification générale has planned the three
     ''' staff with their planning skills.
     ''' </summary>
@@ -121,6 +141,29 @@ Public Class SearchTests
         Assert.Equal(3, Lignes)
         Assert.Equal(1L, Trouvées)
         Assert.Empty(Vu)
+    End Sub
+
+    ''' <summary>
+    ''' The same planning search with the copy window closed by the user first: it runs all the same
+    ''' and ends with that one solution.
+    ''' </summary>
+    <Fact>
+    Public Sub PlanningSearch_WithTheCopyWindowClosed_EndsWithTheSolution()
+        Dim Trouvées As Long
+        Ui.Run(Sub()
+                   Préparer("H16PlanningSansCopie", True)
+                   Ui.Menu("TSMI_ProlongePlanif_Click")
+                   Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
+                   For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
+                       Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
+                   Next
+                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
+                   OBase.FormCop.Close()
+                   Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
+                   Trouvées = OBase.ClsAll.NumDeSolFound
+               End Sub)
+        Assert.Equal(1L, Trouvées)
     End Sub
 
     ''' <summary>
@@ -227,5 +270,34 @@ Public Class SearchTests
                End Sub)
         Assert.True(Trouvées > 0)
         Assert.Empty(Écarts)
+    End Sub
+
+    ''' <summary>
+    ''' The model's search zone, cyclic model, Distribution ticked: the zone button makes the zone
+    ''' partial, then whole again, and the selection comes back as it was, first to last day.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelZone_PartialThenWholeAgain_GivesTheSelectionBack()
+        Dim Avant, Après As Integer(), Cyclique As Boolean
+        Ui.Run(Sub()
+                   Cyclique = OBase.ModèleCyclique
+                   Try
+                       ExampleTests.Préparer("H16Zone", False)
+                       CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                       OuvrirModèle()
+                       OBase.ModèleCyclique = True
+                       OBase.FormCop.CheckVacADispo.Checked = True
+                       Avant = {OBase.PremKoyll, OBase.DernKoyll}
+                       For Fois = 1 To 2
+                           Ui.Appel(OBase.FormCop, "BttnDefZone_Click", Nothing, EventArgs.Empty)
+                       Next
+                       Après = {OBase.PremKoyll, OBase.DernKoyll}
+                   Finally
+                       OBase.ModèleCyclique = Cyclique
+                       OBase.FormCop.CheckVacADispo.Checked = False
+                   End Try
+               End Sub)
+        Assert.True(Avant(1) > Avant(0))
+        Assert.Equal(Avant, Après)
     End Sub
 End Class

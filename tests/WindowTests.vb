@@ -197,4 +197,75 @@ Public Class WindowTests
                                     End If
                                 End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Planning > General planning with a team of a hundred, as the staff window adds them: the
+    ''' settings window opens shown on its page, one row per staff member up to its 99 rows.
+    ''' </summary>
+    <Fact>
+    Public Sub GeneralPlanning_WithAHundredStaff_OpensItsPage()
+        DeuxModes("W12Cent", Sub(Hebdo)
+                                 For N = 1 To 100 - If(Hebdo, BBase.Klsdgt.lstDgt.Count, OBase.ClsDgt.lstDgt.Count)
+                                     If Hebdo Then
+                                         Dim D As New Stk_Dgt
+                                         D.Init() : D.NomDgt = "AGENT" & N.ToString("000")
+                                         BBase.Klsdgt.AjoutDgt(D, True)
+                                     Else
+                                         Dim D As New Stc_Dgt
+                                         D.Init() : D.NomDgt = "AGENT" & N.ToString("000")
+                                         OBase.ClsDgt.AjoutDgt(D, True)
+                                     End If
+                                 Next
+                                 Ui.Menu("TSMI_ProlongePlanif_Click")
+                                 Dim Page = Selon(Hebdo, OBase.FormPar, BBase.MorfPar)
+                                 Assert.True(Page IsNot Nothing AndAlso Page.Visible)
+                                 Assert.Equal(99, Ui.Champ(Of Button())(Page, "BttnAll_planif").Count(Function(B) B IsNot Nothing AndAlso B.Visible))
+                                 Page.Close()
+                             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A day header of the planning grid, then of the model grid, clicked from the keyboard (the
+    ''' focused header's click with no mouse, as Space gives it) selects its column.
+    ''' </summary>
+    <Fact>
+    Public Sub GridDayHeaders_AKeyboardClick_SelectsTheColumn()
+        DeuxModes("W12Entete", Sub(Hebdo)
+                                   Dim Cliquer = Function(Grille As Form, C As Integer) As Integer
+                                                     Dim Entête = Ui.Champ(Of Button())(Grille, "BttnPrs")(C)
+                                                     Entête.Focus()
+                                                     Entête.PerformClick()
+                                                     Return C
+                                                 End Function
+                                   Dim Col = Cliquer(Selon(Hebdo, OBase.FormAll, BBase.MorfAll), Math.Max(OBase.DebColAll, If(Hebdo, BBase.KlsAll.PreColRet, OBase.ClsAll.PreColRet)) + 1)
+                                   Assert.Equal({Col, Col}, {OBase.PremKoall, OBase.DernKoall})
+                                   Ui.Menu("TSMI_CycleEnCours_Click")
+                                   Col = Cliquer(Selon(Hebdo, OBase.FormYll, BBase.MorfYll), Math.Max(OBase.DebColYll, If(Hebdo, BBase.KlsYll.PreColRet, OBase.ClsYll.PreColRet)) + 1)
+                                   Assert.Equal({Col, Col}, {OBase.PremKoyll, OBase.DernKoyll})
+                               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Planning > Quotas: the maximum set for M on a day that asks for M is brought back to 0 once
+    ''' the day no longer asks for it, and that 0 is stored in the session's quota file.
+    ''' </summary>
+    <Fact>
+    Public Sub Quotas_AMaximumBroughtBackByTheMission_IsStored()
+        Dim Avant, Stocké As Integer
+        Ui.Run(Sub()
+                   Dim Main = ModelGridTests.Session("W12QuoMax", False)
+                   Dim M = OBase.ClsVac.Index_LstVac("M"), RangM = Array.IndexOf(OBase.ClsVac.IdAptDansLstVac, M)
+                   Main.Ouvrir_FormGnt(OBase.ClsAll.IdGnt_Col(OBase.PremKoall))
+                   OBase.FormGnt.UpDoV(RangM).Value = 1
+                   Ui.Menu("TSMI_Quotas_Click")
+                   Ui.Champ(Of NumericUpDown())(OBase.FormQAS, "UpDoQuotaMax")(RangM).Value = 1
+                   Dim Lu = Function() New OBase.Cls_Quo(OBase.NomSessEnCours, True).LstQuo(M).QuotaMax(OBase.DernKoall - OBase.PremKoall)
+                   Avant = Lu()
+                   OBase.FormGnt.UpDoV(RangM).Value = 0
+                   Stocké = Lu()
+                   OBase.FormQAS.Close()
+               End Sub)
+        Assert.Equal(1, Avant)
+        Assert.Equal(0, Stocké)
+    End Sub
 End Class
