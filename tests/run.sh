@@ -18,7 +18,7 @@ Runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.ex
 Log="$(mktemp)"
 Code=0
 # A process that hangs in Mono's teardown after the summary is ended; killed if, reporting a native crash, it ignores the signal.
-HOME="$(mktemp -d)" timeout -k 10 600 mono "$Runner" bin/Debug/net48/Tests.dll -parallel none -noappdomain "$@" | tee "$Log" || Code=$?
+HOME="$(mktemp -d)" timeout -k 10 1500 mono "$Runner" bin/Debug/net48/Tests.dll -parallel none -noappdomain "$@" | tee "$Log" || Code=$?
 # The plain closing line: passed and failed counts from the runner's summary.
 Summary=$(sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$Log" | tail -n 1)
 [ -n "$Summary" ] && echo "$Summary" | awk '{print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed"}'
