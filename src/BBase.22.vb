@@ -531,10 +531,8 @@ Partial Module BBase
                         ' existing equal scores.
                         If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
                             IdexPos = Tru
-                            NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(Tru).TotEcarot Then
-                            NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If NivDeAgrega >= LstSol(Tru).NivAgregaMix Then
                                 IdexPos = Tru
                                 Exit For
@@ -658,10 +656,8 @@ Partial Module BBase
                     For Tru = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
                             IdexPos = Tru
-                            NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(Tru).TotEcarot Then
-                            NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If NivDeAgrega >= LstSol(Tru).NivAgregaMix Then
                                 IdexPos = Tru
                                 Exit For

@@ -365,10 +365,8 @@ Partial Module BBase
                     For IndexOldSol = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(IndexOldSol).TotEcarot Then '4 9
                             IndexNewSol = IndexOldSol
-                            NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(IndexOldSol).TotEcarot Then '4 0
-                            NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             ' When TotEcarot is equal, the new schedule goes before the first
                             ' equal entry whose NivAgregaMix is not higher than its own, so ties
                             ' are ordered by NivAgregaMix, highest first. Example: scores 2, 4, 4,
@@ -519,10 +517,8 @@ Partial Module BBase
                     For IndexOldSol = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(IndexOldSol).TotEcarot Then '4 9
                             IndexNewSol = IndexOldSol
-                            NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(IndexOldSol).TotEcarot Then '4 0
-                            NivAgregaMix = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             ' This uses the same tie rule as StockerSol: an equal score goes
                             ' before the first equal entry whose NivAgregaMix is not above its
                             ' own.

@@ -41,10 +41,8 @@ Partial Module OBase
                         ' level is not lower; otherwise the scan moves on.
                         If SomEcarDeVisOtt < LstSol(Ix).TotEcarot Then
                             IxSol = Ix
-                            AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(Ix).TotEcarot Then
-                            AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If Not AgregaMixtionParam < LstSol(Ix).NivAgregaMix Then IxSol = Ix : Exit For
                         End If
                     Next
@@ -143,10 +141,8 @@ Partial Module OBase
                     For Ix = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(Ix).TotEcarot Then
                             IxSol = Ix
-                            AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(Ix).TotEcarot Then
-                            AgregaMixtionParam = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If Not AgregaMixtionParam < LstSol(Ix).NivAgregaMix Then IxSol = Ix : Exit For
                         End If
                     Next

@@ -696,10 +696,8 @@ Partial Module OBase
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then
                             Idx_InserMl = i
-                            Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(i).TotEcarot Then
-                            Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If Niv_ARM < LstSol(i).NivAgregaMix Then Continue For
                             Idx_InserMl = i
                             Exit For
@@ -837,10 +835,8 @@ Partial Module OBase
                     For i = 0 To LstSol.Count - 1
                         If SomEcarDeVisOtt < LstSol(i).TotEcarot Then
                             IdxDeepSolToInsert = i
-                            Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             Exit For
                         ElseIf SomEcarDeVisOtt = LstSol(i).TotEcarot Then
-                            Niv_ARM = AgrégaMixtion(PremKoyll, DernKoyll, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
                             If Niv_ARM < LstSol(i).NivAgregaMix Then Continue For
                             IdxDeepSolToInsert = i
                             Exit For
