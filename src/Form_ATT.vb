@@ -1039,14 +1039,7 @@ Partial Public Class Form_ATT
     Public Sub Rafraichir_CptVisOtt()
         SaisieActive = False
         For Lin As Integer = 0 To LiDAllMax - 1
-            ' Targets of 1000 h or more show 999 h, while the minutes still show the true
-            ' remainder.
-            If ClsAll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then
-                UpDoHr_CptVis(Lin).Value = ClsAll.CptVisOtt(Lin) \ 60
-            Else
-                UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
-            End If
-            UpDoMn_CptVis(Lin).Value = ClsAll.CptVisOtt(Lin) Mod 60
+            Rafraichir_CptVisOtt_Lin(Lin)
         Next
         SaisieActive = True
     End Sub

@@ -673,10 +673,7 @@ Partial Public Class Form_YTT
     Public Sub Rafraichir_CptVisOtt()
         SaisieActive = False
         For Lin = 0 To LiDYllMax - 1
-            ' Hours are clamped to the spinner Maximum of 999 because assigning a Value above
-            ' Maximum throws; 61000 minutes shows as 999 h and 40 min while the model keeps 61000.
-            If ClsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then UpDoHr_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) \ 60 Else UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
-            UpDoMn_CptVis(Lin).Value = ClsYll.CptVisOtt(Lin) Mod 60
+            Rafraichir_CptVisOtt_Lin(Lin)
         Next Lin
         SaisieActive = True
     End Sub

@@ -960,17 +960,7 @@ Public Class Morf_ATT
     Public Sub Rafraichir_CptVisOtt()
         SaisieActive = False
         For Lin = 0 To LiDAllMax - 1
-            '0) HEURES COMPTEURS VISEES setup début
-            If Not (KlsAll.CptVisOtt(Lin) \ 60 > UpDoHr_CptVis(Lin).Maximum) Then
-                UpDoHr_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) \ 60
-            Else
-                UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
-            End If
-            '/0 HEURES COMPTEURS VISEES    setup début
-
-            '1) MINUTES COMPTEURS VISEES setup début
-            UpDoMn_CptVis(Lin).Value = KlsAll.CptVisOtt(Lin) Mod 60
-            '/1) MINUTES COMPTEURS VISEES setup début
+            Rafraichir_CptVisOtt_Lin(Lin)
         Next
         SaisieActive = True
     End Sub

@@ -735,15 +735,7 @@ Public Class Morf_YTT
     Public Sub Rafraichir_CptVisOtt()
         SaisieActive = False
         For Lin = 0 To LiDYllMax - 1
-            ' Setting NumericUpDown.Value above Maximum (999) throws ArgumentOutOfRangeException,
-            ' so hours are capped here. Minutes come from Mod 60 and stay within 0..59 for
-            ' non-negative totals.
-            If KlsYll.CptVisOtt(Lin) \ 60 <= UpDoHr_CptVis(Lin).Maximum Then
-                UpDoHr_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) \ 60
-            Else
-                UpDoHr_CptVis(Lin).Value = UpDoHr_CptVis(Lin).Maximum
-            End If
-            UpDoMn_CptVis(Lin).Value = KlsYll.CptVisOtt(Lin) Mod 60
+            Rafraichir_CptVisOtt_Lin(Lin)
         Next
         SaisieActive = True
     End Sub
