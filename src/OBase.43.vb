@@ -312,6 +312,10 @@ Partial Module OBase
             End If
         End Sub
         Private Sub TacheDeFond_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
+            If e.Error IsNot Nothing Then
+                StopReChe = True
+                MonDial_Ok("", e.Error.Message, "", Ico_ExclamaRouge)
+            End If
             If FormYNT IsNot Nothing Then
                 FormYNT.RestitutionDeSol()
             End If
