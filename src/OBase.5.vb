@@ -357,7 +357,8 @@ Partial Module OBase
 
 
             Dim NomFic_OrigFiBlcOld As String
-            Dim NomFic_OldFiBlc As String
+            Dim NomFic_OldFiBlc As String = ""
+            Dim Old_FiBlc As Integer = 0
 
             Dim ListeSerauxblp As New List(Of String)
 
@@ -412,7 +413,7 @@ Partial Module OBase
                     FileOpen(No_FiBlc, SesAMAJ_blp, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Taille_StcBlc)
 
                     ' FreeFile is called after No_FiBlc is opened, so the two numbers differ.
-                    Dim Old_FiBlc As Integer = FreeFile()
+                    Old_FiBlc = FreeFile()
                     FileOpen(Old_FiBlc, NomFic_OldFiBlc, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Taille_OldStcBlc)
 
                     'Mettre dans Zone la totalité des blocs en mémoire.
@@ -427,12 +428,18 @@ Partial Module OBase
                     FileClose(No_FiBlc)
                     FileClose(Old_FiBlc)
                     ' The old file is deleted only after all of its records were copied. A failure
-                    ' before this leaves the "_old" file in place and skips the remaining files.
+                    ' before this restores the original file from the "_old" one and skips the remaining files.
                     My.Computer.FileSystem.DeleteFile(NomFic_OldFiBlc)
 
                 Next
             Catch ex As Exception
                 'repertoire inexistant...
+                FileClose(No_FiBlc)
+                If Old_FiBlc > 0 Then FileClose(Old_FiBlc)
+                If File.Exists(NomFic_OldFiBlc) Then
+                    If File.Exists(NomFic_OrigFiBlcOld) Then File.Delete(NomFic_OrigFiBlcOld)
+                    File.Move(NomFic_OldFiBlc, NomFic_OrigFiBlcOld)
+                End If
                 MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf &
                                   NomFic_OrigFiBlcOld, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
