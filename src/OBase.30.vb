@@ -280,6 +280,10 @@ Partial Module OBase
         '**********************************************************************************************************************************
         Private Sub TacheDeFond_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
             '***********************************************////////////////
+            If e.Error IsNot Nothing Then
+                StopReChe = True
+                MonDial_Ok("", e.Error.Message, "", Ico_ExclamaRouge)
+            End If
             If Not FormANT Is Nothing Then FormANT.RestitutionDeSol()
             If Not FormCop Is Nothing Then FormCop.Rafraichir_UDoMaxSolChe(My_Settings_MaxSolChe)
             '***********************************************////////////////
