@@ -1018,6 +1018,14 @@ Partial Module BBase
 
         Private Sub TacheDeFond_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
 
+            If e.Error IsNot Nothing Then
+
+                StopReChe = True
+
+                MonDial_Ok("", e.Error.Message, "", Ico_ExclamaRouge)
+
+            End If
+
             If MorfAnt IsNot Nothing Then
 
                 MorfAnt.RestitutionDeSol()
