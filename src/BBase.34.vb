@@ -945,6 +945,10 @@ Partial Module BBase
         End Sub
         Private Sub TacheDeFond_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
 
+            If e.Error IsNot Nothing Then
+                StopReChe = True
+                MonDial_Ok("", e.Error.Message, "", Ico_ExclamaRouge)
+            End If
             If MorfYnt IsNot Nothing Then MorfYnt.RestitutionDeSol()
             If MorfCop IsNot Nothing Then MorfCop.Rafraichir_UDoMaxSolChe(OBase.My_Settings_MyxSolChe)
 
