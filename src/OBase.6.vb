@@ -258,6 +258,7 @@ Partial Module OBase
                 FileClose(No_FiBlc)
                 InitTabBlc(IdOttEnCours)
             Catch ex As Exception
+                FileClose(No_FiBlc)
                 MsgBox(ex.ToString)
             End Try
         End Sub
