@@ -556,7 +556,7 @@ Partial Module BBase
 
         Public Sub MAJ_ParOldBlc(ByVal ModA As Boolean)
 
-            Dim Nom_Oldstk_Blc As String
+            Dim Nom_Oldstk_Blc As String = ""
             Dim No_OldstkBlc As Integer
             Dim ListFileName As String
             Dim AncBlc As Stk_OldBlc
@@ -623,7 +623,7 @@ Partial Module BBase
                     FileClose(No_OldstkBlc)
 
                     ' The old copy is deleted only after both files are closed. If an exception
-                    ' occurs, this line is skipped, the "_old" file stays on disk and the
+                    ' occurs, the original file is restored from the "_old" one and the
                     ' remaining files are not converted.
                     My.Computer.FileSystem.DeleteFile(Nom_Oldstk_Blc)
 
@@ -631,6 +631,12 @@ Partial Module BBase
 
             Catch Exc As Exception
 
+                FileClose(No_FiBlc)
+                If No_OldstkBlc > 0 Then FileClose(No_OldstkBlc)
+                If Nom_Oldstk_Blc.EndsWith("_old") AndAlso File.Exists(Nom_Oldstk_Blc) Then
+                    If File.Exists(ListFileName) Then File.Delete(ListFileName)
+                    File.Move(Nom_Oldstk_Blc, ListFileName)
+                End If
                 MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbCrLf & vbCrLf & ListFileName, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End Try
