@@ -228,8 +228,11 @@ Partial Module OBase
             n_FiQuoTmp = FreeFile()
             FileOpen(n_FiQuoTmp, Nom_FiQuoTmp, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Taille_StcQuo)
             For k As Integer = 0 To LstQuo.Count - 1
-                LstQuo(k).AuxNormes()
-                FilePut(n_FiQuoTmp, LstQuo(k), Vk)
+                ' Stc_Quo is a structure: the trimmed copy is stored back into the list.
+                Dim StcQk As Stc_Quo = LstQuo(k)
+                StcQk.AuxNormes()
+                LstQuo(k) = StcQk
+                FilePut(n_FiQuoTmp, StcQk, Vk)
                 Vk = Vk + Taille_StcQuo
             Next k
             FileClose(n_FiQuoTmp)
