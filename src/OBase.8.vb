@@ -771,7 +771,10 @@ Partial Module OBase
 
         Public Sub FiltraBans()
             For Msg As Integer = 1 To lstVac.Count - 1 'min
-                lstVac(Msg).FiltrerBan()
+                ' Stc_Vac is a structure: FiltrerBan runs on a copy, whose NivBanOp is stored back.
+                Dim EltVac As Stc_Vac = lstVac(Msg)
+                EltVac.FiltrerBan()
+                lstVac(Msg) = EltVac
             Next '%min
         End Sub
     End Class
