@@ -93,7 +93,10 @@ Partial Module BBase
         Public Sub FiltraBans()
             ' Starts at 1: entry 0 is the settings record that Enreg_TouVa writes alone at byte 1.
             For Id As Integer = 1 To LstVak.Count - 1
-                LstVak(Id).FiltrerBan()
+                ' Stk_Vak is a structure: FiltrerBan runs on a copy, whose NivBanOp is stored back.
+                Dim EltVak As Stk_Vak = LstVak(Id)
+                EltVak.FiltrerBan()
+                LstVak(Id) = EltVak
             Next
         End Sub
 
