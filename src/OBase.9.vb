@@ -47,7 +47,10 @@ Partial Module OBase
                 Form_AIN.PROGRAMMEXIT()
             Else
                 FileOpen(No_FiVac, Nom_FiVac, OpenMode.Binary, , , Taille_StcVac)
-                lstVac(IdD).AuxNormes()
+                ' Stc_Vac is a structure: the element is normalised on a copy that is stored back.
+                Dim EltVac As Stc_Vac = lstVac(IdD)
+                EltVac.AuxNormes()
+                lstVac(IdD) = EltVac
                 Dim NbreEltLu As Integer = FileLen(Nom_FiVac) / Taille_StcVac
                 For I = 1 To NbreEltLu
                     FileGet(No_FiVac, StcLu, 1 + (I - 1) * Taille_StcVac)
