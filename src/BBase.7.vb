@@ -126,7 +126,10 @@ Partial Module BBase
             End If
 
             FileOpen(No_FiVac, Nom_FiVac, OpenMode.Binary, , , Taille_StkVak)
-            LstVak(IdD).AuxNormes()
+            ' Stk_Vak is a structure: the element is normalised on a copy that is stored back.
+            Dim EltVak As Stk_Vak = LstVak(IdD)
+            EltVak.AuxNormes()
+            LstVak(IdD) = EltVak
             Dim NbEltsVak As Integer = FileLen(Nom_FiVac) / Taille_StkVak
 
             For I As Integer = 1 To NbEltsVak
