@@ -524,8 +524,11 @@ Partial Module BBase
 
             For ii As Integer = 0 To LstQuo.Count - 1
                 'Vérification des normes avant enregistrement
-                LstQuo(ii).AuxNormes()
-                FilePut(NumJock, LstQuo(ii), TmpRg)
+                ' Stk_Quo is a structure: the trimmed copy is stored back into the list.
+                Dim StkQuo As Stk_Quo = LstQuo(ii)
+                StkQuo.AuxNormes()
+                LstQuo(ii) = StkQuo
+                FilePut(NumJock, StkQuo, TmpRg)
                 TmpRg += Taille_StkQuo
             Next
             FileClose(NumJock)
