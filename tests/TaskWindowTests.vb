@@ -65,6 +65,35 @@ Public Class TaskWindowTests
     End Sub
 
     ''' <summary>
+    ''' In both modes, on the imported example session, three tasks added in the tasks window; A26
+    ''' then C26 given B26 as the first exclusion of their first band row: B26 takes both back,
+    ''' C26 in its second band row, and both are in B26's exclusion list (the band level that the
+    ''' save's band filtering recomputed was lost with a copy of the task, and C26 was left out).
+    ''' </summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub TwoTasksExcludingAThird_ThroughTheBandBoxes_AreBothInItsExclusions(Hebdo As Boolean)
+        Ui.Run(Sub()
+                   Dim Fenêtre = Exemple("H26Bandes", Hebdo)
+                   For Each Nom In {"A26", "B26", "C26"}
+                       Saisir(Fenêtre, Nom, "BttnAjoutVac")
+                   Next
+                   For Each Nom In {"A26", "C26"}
+                       Saisir(Fenêtre, Nom)
+                       Ui.Champ(Of ComboBox(,))(Fenêtre, "ComboBan")(0, 0).Text = "B26"
+                   Next
+                   Dim Exclues As Integer()
+                   If Hebdo Then
+                       Exclues = BBase.Klsvac.RightExc(BBase.Klsvac.Index_LstVak("B26")).Select(Function(E) E.VidExc).ToArray()
+                   Else
+                       Exclues = OBase.ClsVac.RightExc(OBase.ClsVac.Index_LstVac("B26")).Select(Function(E) E.VidExc).ToArray()
+                   End If
+                   Assert.Equal({"A26", "C26"}, Exclues.Select(Function(I) Liste(Hebdo)(I)).ToArray())
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' In both modes, on the imported example session (planning view), the task N renamed in the
     ''' tasks window to a name far longer than the others: the window fits the model's cell font
     ''' again, so that this name fits the model cell width, and the cell height is one line at that
