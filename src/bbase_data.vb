@@ -32,13 +32,13 @@ Partial Module BBase
 
         ''' <summary>
         ''' Turns a combination into one number so repeats can be found quickly: item i is
-        ''' multiplied by 10^i and the results are added. Example: [3, 1, 4] gives 3 + 10 + 400 =
-        ''' 413.
+        ''' multiplied by 1000^i and the results are added, so each task id (below 101) keeps its
+        ''' own three digits. Example: [3, 1, 4] gives 3 + 1000 + 4000000 = 4001003.
         ''' </summary>
         Private Function KolEnNomb(ByRef MaKolLst As List(Of Integer)) As BigInteger
             Dim KolEnNb As BigInteger = 0
             For i As Integer = 0 To MaKolLst.Count - 1
-                KolEnNb += MaKolLst(i) * BigInteger.Pow(10, i)
+                KolEnNb += MaKolLst(i) * BigInteger.Pow(1000, i)
             Next
             Return KolEnNb
         End Function
