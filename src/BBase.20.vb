@@ -199,14 +199,14 @@ Partial Module BBase
         End Function
 
         ''' <summary>
-        ''' Builds a numeric key, entry J weighted by 10^J. Example: {3, 0, 2} gives 3 + 0×10 +
-        ''' 2×100 = 203.
+        ''' Builds a numeric key, entry J weighted by 1000^J, so each task id (below 101) keeps its
+        ''' own three digits. Example: {3, 0, 2} gives 3 + 0×1000 + 2×1000000 = 2000003.
         ''' </summary>
         Private Function KolEnNomb(ByRef MaKolLst As List(Of Integer)) As BigInteger
 
             Dim NbrKolEnNomb As BigInteger = 0
             For J = 0 To MaKolLst.Count - 1
-                NbrKolEnNomb += MaKolLst(J) * BigInteger.Pow(10, J)
+                NbrKolEnNomb += MaKolLst(J) * BigInteger.Pow(1000, J)
             Next
             Return NbrKolEnNomb
         End Function

@@ -750,11 +750,12 @@ Partial Module OBase
         ' Pour alimenter partie affichage d'un Planifique
         ' **/
         Private Function KolEnNomb(ByRef MaKolLst As List(Of Integer)) As Numerics.BigInteger
-            ' Packs the list as decimal digits with entry 0 least significant. Example: [3, 1,
-            ' 2] gives 3 + 10 + 200 = 213. Entries of 10 or more spill into the next digit.
+            ' Packs the list with three decimal digits per entry, entry 0 least significant, so
+            ' task ids (below 101) never spill into the next entry. Example: [3, 1, 2] gives
+            ' 3 + 1000 + 2000000 = 2001003.
             Dim Nmb As Numerics.BigInteger = 0
             For Px As Integer = 0 To MaKolLst.Count - 1
-                Nmb = Nmb + (MaKolLst(Px) * Numerics.BigInteger.Pow(10, Px))
+                Nmb = Nmb + (MaKolLst(Px) * Numerics.BigInteger.Pow(1000, Px))
             Next
 
             Return Nmb

@@ -249,16 +249,15 @@ Partial Module OBase
         End Function
         '=====================================================================================================================================YyyyyyyyYyyyyyyyYyyyyyyyYyyyyyyyY
         ''' <summary>
-        ''' Example: [3, 0, 1] gives 103. Lists that differ only by trailing zeros, such as [3] and
-        ''' [3, 0], give the same number.
+        ''' Example: [3, 0, 1] gives 1000003. Lists that differ only by trailing zeros, such as [3]
+        ''' and [3, 0], give the same number.
         ''' </summary>
         Private Function KolEnNomb(ByRef MaKolLst As List(Of Integer)) As BigInteger
             'Transforme une liste d'entiers en un nombre BigInteger
-            'Chaque élément de la liste est un chiffre compris entre 0 et 9
-            'Le premier élément de la liste (indice 0) est le chiffre des unités
+            ' Each entry is a task id below 101 and takes three digits, entry 0 the lowest.
             Dim MonKolNum As BigInteger = 0
             For ndx As Integer = 0 To MaKolLst.Count - 1
-                MonKolNum += MaKolLst(ndx) * BigInteger.Pow(10, ndx)
+                MonKolNum += MaKolLst(ndx) * BigInteger.Pow(1000, ndx)
             Next
             Return MonKolNum
         End Function
