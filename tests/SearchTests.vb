@@ -6,12 +6,13 @@ Imports WindowsApplication
 ''' with the norms and skills set as their windows set them.
 ''' </summary>
 Public Class SearchTests
-    ' The day's norm (Prime0 is Monday's) requires one of each task given, as the services window
-    ' sets it.
+    ' The day's norm (Prime0 is Monday's) requires each task given as many times as it is given,
+    ' as the services window sets it.
     Private Shared Sub Exiger(Jour As Integer, ParamArray Tâches() As String)
         Dim G = OBase.ClsGnt.lstGnt(Jour)
         For k = 0 To G.VacPrs.Length - 1
-            If Tâches.Contains(G.VacPrs(k).NomPrs.Trim) Then G.VacPrs(k).Requis = 1
+            Dim Nom = G.VacPrs(k).NomPrs.Trim
+            If Tâches.Contains(Nom) Then G.VacPrs(k).Requis = Tâches.Count(Function(T) T = Nom)
         Next
         G.MisEnReq()
         OBase.ClsGnt.lstGnt(Jour) = G
@@ -270,6 +271,49 @@ Public Class SearchTests
                End Sub)
         Assert.True(Trouvées > 0)
         Assert.Empty(Écarts)
+    End Sub
+
+    ''' <summary>
+    ''' A task whose id is ten times M's (M is 2, X20 is 20 once the tasks window has added 16
+    ''' tasks): Monday requires M twice and X20 once, exactly one of them left unplaced; BERNARD
+    ''' and PETIT hold M, MARTIN X20. Each Monday has three combinations, by line (M, -, M),
+    ''' (M, X20, -) and (-, X20, M), so the four Mondays give 81 solutions (with one digit per
+    ''' line the first two shared the key 202 and one was dropped: 16 solutions).
+    ''' </summary>
+    <Fact>
+    Public Sub ModelSearch_WithATaskIdTenTimesAnother_FindsEveryCombination()
+        Dim Ids As Integer(), Trouvées As Long
+        Ui.Run(Sub()
+                   ExampleTests.Préparer("H26Cles", False)
+                   CType(OBase.FormParent, Form_AIN).ModelFORMImport(0)
+                   ' Windows > Tasks: X05 to X20 added (the list keeps names in order), then X20
+                   ' given seven hours and activated.
+                   Ui.Menu("TSMI_Tâches_Click")
+                   Dim Saisir = Sub(Nom As String, Bouton As String)
+                                    Do While If(OBase.FormGnt?.TestEnCours, False) : Application.DoEvents() : Loop
+                                    OBase.FormVac.Controls.Find("ComboVac", True).Single().Text = Nom
+                                    If Bouton IsNot Nothing Then CType(OBase.FormVac.Controls.Find(Bouton, True).Single(), Button).PerformClick()
+                                End Sub
+                   Do While OBase.ClsVac.lstVac.Count <= 20
+                       Saisir("X" & OBase.ClsVac.lstVac.Count.ToString("00"), "BttnAjoutVac")
+                   Loop
+                   Saisir("X20", Nothing)
+                   Dim Heures = CType(OBase.FormVac.Controls.Find("CombDureeHr1", True).Single(), ComboBox)
+                   Heures.SelectedIndex = Heures.FindStringExact("7")
+                   Saisir("X20", "BttnActiver")
+                   Ids = {OBase.ClsVac.Index_LstVac("M"), OBase.ClsVac.Index_LstVac("X20")}
+                   Exiger(0, "M", "M", "X20")
+                   Dim G = OBase.ClsGnt.lstGnt(0)
+                   G.ModYVoW = True : G.FacultatiMin = 1 : G.FacultatiMax = 1
+                   OBase.ClsGnt.lstGnt(0) = G
+                   OBase.ClsGnt.Enreg_EltGnt(0)
+                   Doter("BERNARD", "M", False) : Doter("MARTIN", "X20", False) : Doter("PETIT", "M", False)
+                   OuvrirModèle()
+                   Chercher(OBase.FormYNT, Function() Not OBase.ClsYll.TachEnCours)
+                   Trouvées = OBase.ClsYll.NumDeSolFound
+               End Sub)
+        Assert.Equal({2, 20}, Ids)
+        Assert.Equal(81L, Trouvées)
     End Sub
 
     ''' <summary>
