@@ -148,32 +148,6 @@ Partial Public Class Form_VAC
             End If
         Next
     End Sub
-    Private PaletteOk As Boolean
-    ''' <summary>
-    ''' The chosen colours are copied into OBase only when the dialog returns OK. Cancel or closing
-    ''' leaves CoulForB and ChoiCoul unchanged, and PaletteOk False so the caller recolours nothing.
-    ''' </summary>
-    Private Sub OpenDialogPAL1() 'Paramétrage Charte Couleur
-        Using Form_DG As New Form_PA1
-            PaletteOk = (Form_DG.ShowDialog() = DialogResult.OK)
-            If PaletteOk Then
-                OBase.CoulForB = Form_DG.CoulForBack
-                OBase.ChoiCoul = Form_DG.CoulEnCours
-            End If
-        End Using
-    End Sub
-    ''' <summary>
-    ''' Same contract as OpenDialogPAL1, using the Form_PA2 dialog.
-    ''' </summary>
-    Private Sub OpenDialogPAL2() 'Paramétrage Charte Couleur
-        Using Form_DG As New Form_PA2
-            PaletteOk = (Form_DG.ShowDialog() = DialogResult.OK)
-            If PaletteOk Then
-                OBase.CoulForB = Form_DG.CoulForBack
-                OBase.ChoiCoul = Form_DG.CoulEnCours
-            End If
-        End Using
-    End Sub
 
     ''' <summary>
     ''' Stores MonThème as the current theme entry and saves it, then recolours only the area named

@@ -285,8 +285,8 @@ Partial Public Class Form_VAC
     Private Sub PAL1_TSMI_Click(sender As Object, e As EventArgs) Handles PAL1_TSMI.Click
 
         ' ChoiCoul is only read after this call returns.
-        Call OpenDialogPAL1()
-        If Not PaletteOk Then Exit Sub
+        Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         If ModAll Then
             If CoulForB Then

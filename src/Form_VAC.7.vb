@@ -8,8 +8,8 @@ Partial Public Class Form_VAC
 
 #Region "GroupBox Couleur"
     Private Sub PAL2_TSMI_Click(sender As Object, e As EventArgs) Handles PAL2_TSMI.Click
-        OpenDialogPAL2()
-        If Not PaletteOk Then Exit Sub
+        Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
 
         ' ModAll selects the A or Y set of theme entries, and CoulForB selects back (B) or fore
         ' (F) colour. An area name matched by no case leaves the theme untouched.

@@ -33,7 +33,6 @@ Public Class Morf_VAC
     ''' "LblHplus" or empty. The palette menu items recolour that area.
     ''' </summary>
     Private ControlNameSelected As String
-    Private PaletteOk As Boolean
     Private MargeHPanel, MargeVPanel As Integer
     ''' <summary>
     ''' Runs once every control exists, including those created at run time, so all are scaled
@@ -1688,28 +1687,6 @@ Public Class Morf_VAC
         Next
     End Sub
     '================================================================
-    Private Sub OpenDialogPAL1()
-        ' If the dialog is not confirmed, CoulForB and ChoiCoul keep the values of the previous
-        ' choice.
-        Dim PAL1_TSMI As New Form_PA1()
-        Dim drs_0_19 As DialogResult = PAL1_TSMI.ShowDialog()
-        PaletteOk = (drs_0_19 = DialogResult.OK)
-        If drs_0_19 = DialogResult.OK Then
-            CoulForB = PAL1_TSMI.CoulForBack
-            ChoiCoul = PAL1_TSMI.CoulEnCours
-        End If
-        PAL1_TSMI.Dispose()
-    End Sub
-    Private Sub OpenDialogPAL2()
-        Dim PAL2_TSMI As New Form_PA2()
-        Dim drs_0_19 As DialogResult = PAL2_TSMI.ShowDialog()
-        PaletteOk = (drs_0_19 = DialogResult.OK)
-        If drs_0_19 = DialogResult.OK Then
-            CoulForB = PAL2_TSMI.CoulForBack
-            ChoiCoul = PAL2_TSMI.CoulEnCours
-        End If
-        PAL2_TSMI.Dispose()
-    End Sub
     ''' <summary>
     ''' Saves the theme before recolouring. The chosen area is recoloured, then all day labels are
     ''' recoloured whatever was chosen. "PanelDep" needs nothing here because task colours go
@@ -1933,8 +1910,8 @@ Public Class Morf_VAC
     ''' changes nothing.
     ''' </summary>
     Private Sub PAL1_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL1_TSMI.Click
-        OpenDialogPAL1()
-        If Not PaletteOk Then Exit Sub
+        Form_AIN.OpenDialogPAL1()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 With OBase.MonThème
@@ -2004,8 +1981,8 @@ Public Class Morf_VAC
         End If
     End Sub
     Private Sub PAL2_TSMI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAL2_TSMI.Click
-        OpenDialogPAL2()
-        If Not PaletteOk Then Exit Sub
+        Form_AIN.OpenDialogPAL2()
+        If Not Form_AIN.PaletteOk Then Exit Sub
         If ModAll Then
             If CoulForB Then
                 With OBase.MonThème
