@@ -126,37 +126,10 @@ Partial Module BBase
         End Function
 
         Public Sub TestDeMAJ()
-            Dim StkDgtSav As Stk_Dgt
-            StkDgtSav = New Stk_Dgt
-            StkDgtSav.Init()
-            Dim MAJNeces As Boolean = False
-            Dim chatch As Boolean = False
-            ' An empty file has no record to test and is left as is.
-            If FileLen(Nom_FiDgt) > 0 Then 'l'idee est de provoquer
-                Try
-                    ' fichier VIDE(H0)
-                    FileOpen(No_FiDgt, Nom_FiDgt, OpenMode.Binary,
-                      OpenAccess.Default, OpenShare.Default, Taille_StkDgt)
-                    ' Set once the open has succeeded, so a failure in FileGet or ValidStruc still
-                    ' gets the file closed after the Catch. If FileOpen itself throws, no close is
-                    ' attempted.
-                    chatch = True
-                    FileGet(No_FiDgt, StkDgtSav, 1)
-                    ' A first record that fails validation or cannot be read means the file is in
-                    ' the old layout and every file still in it is converted.
-                    MAJNeces = Not (StkDgtSav.ValidStruc())
-                    FileClose(No_FiDgt)
-                    chatch = False
-                Catch ex As Exception
-                    MAJNeces = True
-                End Try
-                If chatch Then
-                    FileClose(No_FiDgt)
-                End If
-                If MAJNeces Then
-                    MAJ_ParOldDgt()
-                End If
-            End If
+            ' An empty file has no record to test and is left as is. A first record that fails
+            ' validation or cannot be read means the file is in the old layout and every file still
+            ' in it is converted.
+            If FileLen(Nom_FiDgt) > 0 AndAlso Not Est_NouvFormat(Nom_FiDgt) Then MAJ_ParOldDgt()
         End Sub 'TestDeMAJ
 
         Public Sub New(NomFic As String)

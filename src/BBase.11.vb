@@ -355,31 +355,9 @@ Partial Module BBase
         End Sub
 
         Public Sub TestDeMAJ(NomSes As String)
-            Dim MngGnt As New Stk_Gnt
-            Dim GntMalade As Boolean = False
-            Dim OuverTture As Boolean = False
-            ' An empty file is not checked.
-            If FileLen(Nom_FiGnt) > 0 Then
-                Try
-                    FileOpen(No_FiGnt, Nom_FiGnt, OpenMode.Binary, , , Taille_StkGnt)
-                    OuverTture = True
-                    ' Only the record at index 1 is validated. Either a failed read or an invalid
-                    ' structure triggers conversion from the old layout.
-                    FileGet(No_FiGnt, MngGnt, 1 + Taille_StkGnt)
-                    GntMalade = Not MngGnt.ValidStruc()
-                    FileClose(No_FiGnt)
-                    OuverTture = False
-                Catch ex As Exception
-                    GntMalade = True
-                End Try
-                ' Closes the file when an exception struck after it was opened.
-                If OuverTture Then
-                    FileClose(No_FiGnt)
-                End If
-                If GntMalade Then
-                    MAJ_ParOldGnt(NomSes)
-                End If
-            End If
+            ' An empty file is not checked. Only the record at index 1 is validated: either a failed
+            ' read or an invalid structure triggers conversion from the old layout.
+            If FileLen(Nom_FiGnt) > 0 AndAlso Not Est_NouvFormat(Nom_FiGnt) Then MAJ_ParOldGnt(NomSes)
         End Sub
 
         Public Sub Créer_FiGnt(NomSes As String)

@@ -235,8 +235,8 @@ Partial Module OBase
             RefComp.Init()
             If FileLen(UnFic) = 0 Then Return False
             Dim NoFic As Integer = FreeFile()
-            FileOpen(NoFic, UnFic, OpenMode.Binary, , , Taille_StcDgt)
             Try
+                FileOpen(NoFic, UnFic, OpenMode.Binary, , , Taille_StcDgt)
                 FileGet(NoFic, RefComp, 1)
                 Return Not RefComp.ValidStruc
             Catch ex As Exception
@@ -342,30 +342,7 @@ Partial Module OBase
         ''' why New calls this only for an existing file.
         ''' </summary>
         Public Sub TestDeMAJ()
-            Dim Anomalie As Boolean = False
-            Dim RefComp As New Stc_Dgt
-
-            RefComp.Init()
-            Dim TestFileOpen As Boolean = False
-
-            If FileLen(Nom_FiDgt) > 0 Then
-                Try
-                    FileOpen(No_FiDgt, Nom_FiDgt, OpenMode.Binary, , , Taille_StcDgt)
-                    TestFileOpen = True
-                    FileGet(No_FiDgt, RefComp, 1)
-                    Anomalie = Not RefComp.ValidStruc
-                    FileClose(No_FiDgt)
-                    TestFileOpen = False
-                Catch ex As Exception
-
-                    Anomalie = True
-                End Try
-
-                ' Closes the file when the exception was thrown after FileOpen.
-                If TestFileOpen Then FileClose(No_FiDgt)
-                If Anomalie Then MAJ_ParOldDgt()
-            End If
-
+            If EstAncienFormat(Nom_FiDgt) Then MAJ_ParOldDgt()
         End Sub
 
         Public Sub New(ByVal NomFic As String)
