@@ -197,11 +197,7 @@ Partial Module BBase
                         ' closed progress bar.
                         OBase.MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt + ".", LBase.Form_AIN_ConversERROR, "", OBase.Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
-                        If app IsNot Nothing Then
-                            app.DisplayAlerts = False
-                            app.Quit()
-                            app = Nothing
-                        End If
+                        OBase.Quitter_Excel_SurErreur(app)
 
                     End Try
 

@@ -216,17 +216,7 @@ Partial Module BBase
                     Catch ex As Exception
                         MonDial_Ok(LBase.FormANT_Bttn_Che_v1_Txt & ".", LBase.Form_AIN_ConversERROR, "", Ico_ExclamaRouge) 'Erreur de Conversion
                         Fermer_ProgressBar_PourExcel()
-                        If AppExcel IsNot Nothing Then
-                            Try
-                                AppExcel.Workbooks.Close()
-                            Catch
-                            End Try
-                            Try
-                                AppExcel.Quit()
-                            Catch
-                            End Try
-                            AppExcel = Nothing
-                        End If
+                        OBase.Quitter_Excel_SurErreur(AppExcel)
                     End Try
                     '.(-.).Maj  Sauvegarde Courant Plannings
                     PremKoyll = Per1 : DernKoyll = Per2

@@ -311,14 +311,7 @@ Partial Module OBase
                     Catch ex As Exception
                         MonDial_Ok(FormANT_Bttn_Che_v1_Txt + ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
                         Fermer_ProgressBar_PourExcel()
-                        If RefAppExcel IsNot Nothing Then
-                            Try
-                                RefAppExcel.DisplayAlerts = False
-                                RefAppExcel.Quit()
-                            Catch
-                            End Try
-                            RefAppExcel = Nothing
-                        End If
+                        Quitter_Excel_SurErreur(RefAppExcel)
                     End Try
 
                     ' Placed after Try/Catch so the saved range is put back whether the export

@@ -904,5 +904,18 @@ Partial Module OBase
 
 #End Region
 
+    ''' <summary>
+    ''' Quits the Excel that a failed export leaves open, without asking to save, and clears the
+    ''' reference. Nothing is done when Excel was never started.
+    ''' </summary>
+    Friend Sub Quitter_Excel_SurErreur(ByRef App As Excel.Application)
+        If App Is Nothing Then Exit Sub
+        Try
+            App.DisplayAlerts = False
+            App.Quit()
+        Catch
+        End Try
+        App = Nothing
+    End Sub
 
 End Module
