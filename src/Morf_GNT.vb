@@ -534,7 +534,7 @@ Public Class Morf_GNT
         ' Checked on every call, so clearing TestEnCours unwinds the whole recursion.
         ' The CancellationPending of the worker running this call is read too, so an abandoned
         ' search stops even when a newer one has set TestEnCours again.
-        If Not TestEnCours OrElse (TestDeFondCourant IsNot Nothing AndAlso TestDeFondCourant.CancellationPending) Then
+        If RechercheAnnulée() Then
             Exit Sub
         End If
 
@@ -599,6 +599,10 @@ Public Class Morf_GNT
         End With
     End Sub
 
+    Private Function RechercheAnnulée() As Boolean
+        Return Not TestEnCours OrElse (TestDeFondCourant IsNot Nothing AndAlso TestDeFondCourant.CancellationPending)
+    End Function
+
     ''' <summary>
     ''' Same search as KolOverAllOne, on KlsYll lines with ModYVoW, LiDYllMax and AptEst_AcqForCyc.
     ''' Keep both in step when changing one.
@@ -609,7 +613,7 @@ Public Class Morf_GNT
         Dim KolegA As List(Of Integer)
         Dim KolegR As List(Of Integer)
 
-        If Not TestEnCours OrElse (TestDeFondCourant IsNot Nothing AndAlso TestDeFondCourant.CancellationPending) Then
+        If RechercheAnnulée() Then
             Exit Sub
         End If
         If SubIndex = 1 Then
