@@ -355,8 +355,8 @@ Partial Module OBase
             Dim G As New Stc_Gnt
             If FileLen(Fic) = 0 Then Return False
             Dim NoFT As Int32 = FreeFile()
-            FileOpen(NoFT, Fic, OpenMode.Binary, , , Taille_StcGnt)
             Try
+                FileOpen(NoFT, Fic, OpenMode.Binary, , , Taille_StcGnt)
                 FileGet(NoFT, G, 1 + 1 * Taille_StcGnt)
                 Return Not G.ValidStruc
             Catch ex As Exception
@@ -392,26 +392,9 @@ Partial Module OBase
             End If
         End Sub
         Public Sub TestDeMAJ(ByVal NomSes As String)
-            Dim Gnt As New Stc_Gnt
-            Dim ShouldUpdate As Boolean = False
-            Dim FileOpened As Boolean = False
-            ' An empty file is never converted.
-            If FileLen(Nom_FiGnt) > 0 Then
-                Try
-                    FileOpen(No_FiGnt, Nom_FiGnt, OpenMode.Binary, , , Taille_StcGnt)
-                    FileOpened = True
-                    ' The second record is read as a probe. An invalid structure or a failed read
-                    ' means the file is in the old format and gets converted.
-                    FileGet(No_FiGnt, Gnt, 1 + 1 * Taille_StcGnt)
-                    ShouldUpdate = Not Gnt.ValidStruc
-                    FileClose(No_FiGnt)
-                    FileOpened = False
-                Catch ex As Exception
-                    ShouldUpdate = True
-                End Try
-                If FileOpened Then FileClose(No_FiGnt)
-                If ShouldUpdate Then MAJ_ParOldGnt(NomSes)
-            End If
+            ' An empty file is never converted. The second record is read as a probe: an invalid
+            ' structure or a failed read means the file is in the old format and gets converted.
+            If EstAncFormat(Nom_FiGnt) Then MAJ_ParOldGnt(NomSes)
         End Sub
         Public Sub Créer_FiGnt(ByVal NomSes As String)
 
