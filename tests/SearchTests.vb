@@ -35,6 +35,16 @@ Public Class SearchTests
         Doter("BERNARD", "M", PourPlanning) : Doter("MARTIN", "S", PourPlanning) : Doter("PETIT", "N", PourPlanning)
     End Sub
 
+    ' Planning > Planification générale: each staff member's button, then OK.
+    Private Shared Sub Planifier()
+        Ui.Menu("TSMI_ProlongePlanif_Click")
+        Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
+        For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
+            Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
+        Next
+        Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+    End Sub
+
     ' The example's model, opened with the whole cycle selected.
     Private Shared Sub OuvrirModèle()
         CType(OBase.FormParent, Form_AIN).Ouvrir_Modèle_Form(False)
@@ -124,13 +134,7 @@ Public Class SearchTests
         Dim Trouvées As Long, Lignes As Integer, Vu As List(Of String) = Nothing
         Ui.Run(Sub()
                    Préparer("H16Planning", True)
-                   ' Planning > Planification générale: each staff member's button, then OK.
-                   Ui.Menu("TSMI_ProlongePlanif_Click")
-                   Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
-                   For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
-                       Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
-                   Next
-                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Planifier()
                    Lignes = OBase.LiDAllMax
                    Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
                    Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
@@ -153,12 +157,7 @@ Public Class SearchTests
         Dim Trouvées As Long
         Ui.Run(Sub()
                    Préparer("H16PlanningSansCopie", True)
-                   Ui.Menu("TSMI_ProlongePlanif_Click")
-                   Dim Boutons = Ui.Champ(Of Button())(OBase.FormPar, "BttnAll_planif")
-                   For i = 0 To OBase.ClsDgt.lstDgt.Count - 1
-                       Ui.Appel(OBase.FormPar, "BttnAllPlanif_Clicked", Boutons(i), EventArgs.Empty)
-                   Next
-                   Ui.Appel(OBase.FormPar, "BttnProlongOk_Click", Nothing, EventArgs.Empty)
+                   Planifier()
                    Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
                    OBase.FormCop.Close()
                    Chercher(OBase.FormANT, Function() Not OBase.ClsAll.TachEnCours)
