@@ -18,6 +18,20 @@ Public Class ModelGridTests
         OBase.FormGnt.UpDoV(Rang(Tâche)).Value = 1
     End Sub
 
+    ' Mode hebdomadaire : le service IdG demande un agent pour la tâche de rang RangM, et l'agent IdD la tient pour le
+    ' planning, enregistrés comme la fenêtre des services et celle des agents le font.
+    Private Shared Sub DemanderEtDoterHebdo(RangM As Integer, IdG As Integer, IdD As Integer)
+        Dim G = BBase.Klsgnt.lstGnt(IdG)
+        G.VacPrs(RangM).Requis = 1
+        G.MisEnReq()
+        BBase.Klsgnt.lstGnt(IdG) = G
+        BBase.Klsgnt.Enreg_EltGnt(IdG)
+        Dim D = BBase.Klsdgt.lstDgt(IdD)
+        D.VakApt(RangM).AcqPourPln = True
+        BBase.Klsdgt.lstDgt(IdD) = D
+        BBase.Klsdgt.Enreg_EltDgt(IdD)
+    End Sub
+
     ' Prépare une session de l'exemple, du mode choisi, dont le planning tient les trois agents (bouton Intégrer de la fenêtre des agents).
     Friend Shared Function Session(Nom As String, Hebdo As Boolean) As Form_AIN
         ExampleTests.Préparer(Nom, Hebdo)
@@ -286,15 +300,7 @@ Public Class ModelGridTests
                    Dim Lin = LigneB(), IdD = BBase.KlsAll.IdDgt_Lin(Lin), IdG = BBase.KlsAll.IdGnt_Col(Col)
                    ' Demande et aptitude enregistrées comme la fenêtre des services et celle des agents le font
                    ' (leurs graphiques ne tiennent pas une tâche plus longue que ses créneaux, cas des tâches de l'exemple).
-                   Dim G = BBase.Klsgnt.lstGnt(IdG)
-                   G.VacPrs(RangM).Requis = 1
-                   G.MisEnReq()
-                   BBase.Klsgnt.lstGnt(IdG) = G
-                   BBase.Klsgnt.Enreg_EltGnt(IdG)
-                   Dim D = BBase.Klsdgt.lstDgt(IdD)
-                   D.VakApt(RangM).AcqPourPln = True
-                   BBase.Klsdgt.lstDgt(IdD) = D
-                   BBase.Klsdgt.Enreg_EltDgt(IdD)
+                   DemanderEtDoterHebdo(RangM, IdG, IdD)
                    BBase.KlsAll.ACTU_PrsPln(Col)
                    ' Clic sur la cellule (même dépôt sur elle-même que dans le modèle mensuel), puis la tâche.
                    Dim Bttn = Ui.Champ(Of Button(,))(BBase.MorfAll, "BttnLLC")(Col, Lin)
@@ -353,15 +359,7 @@ Public Class ModelGridTests
                    End Using
                    ' M demandé par le service de la colonne hors zone et tenu par l'agent de la ligne, comme le test ci-dessus.
                    Dim RangM = Array.IndexOf(BBase.Klsvac.IdAptDansLstVak, M), IdG = K.IdGnt_Col(Col + 1), IdD = K.IdDgt_Lin(Lin)
-                   Dim G = BBase.Klsgnt.lstGnt(IdG)
-                   G.VacPrs(RangM).Requis = 1
-                   G.MisEnReq()
-                   BBase.Klsgnt.lstGnt(IdG) = G
-                   BBase.Klsgnt.Enreg_EltGnt(IdG)
-                   Dim D = BBase.Klsdgt.lstDgt(IdD)
-                   D.VakApt(RangM).AcqPourPln = True
-                   BBase.Klsdgt.lstDgt(IdD) = D
-                   BBase.Klsdgt.Enreg_EltDgt(IdD)
+                   DemanderEtDoterHebdo(RangM, IdG, IdD)
                    K.ACTU_PrsPln(Col + 1)
                    K.LLcPln(Col, Lin).IdTask = M
                    K.LLcPln(Col + 1, Lin).IdTask = M
