@@ -3,17 +3,17 @@ Partial Module OBase
     ' Icon codes index the white half of Form_DIA's lists; with a title Form_DIA adds NbrIco_01
     ' (PetitIconList, 44 white then 44 grey) or NbrIco_02 (GrosIconList1/2/3, 10 white then 10 grey).
     Public Const NbrIco_01 As Integer = 44 , NbrIco_02 As Integer = 10
-    ' PetitIconList (dialogs with TaiIcon 1). Ico_Interdiction = 1 is in OBase.2.vb.
+    ' PetitIconList (dialogs with TaiIcon 1). Ico_Interdiction = 1 is in OBase.DialogsAndTime.vb.
     Public Const Ico_Information As Integer = 0 , Ico_ExclamOrange As Integer = 2 , Ico_ExclamaRouge As Integer = 3 ,
                  Ico_Question As Integer = 4 , Ico_EnregistrAll As Integer = 6 , Ico_EnregistrYll As Integer = 7 ,
                  Ico_Finger As Integer = 8 , Ico_Ecrire As Integer = 9 , Ico_Taille As Integer = 10 , Ico_Halte As Integer = 11 ,
                  Ico_ImporSes As Integer = 13 , Ico_ImporMod As Integer = 14 , Ico_Exit As Integer = 15 , Ico_Quitter As Integer = 16 ,
                  Ico_Coeur As Integer = 17 , Ico_Déçu As Integer = 40
-    ' GrosIconList1/2/3 (dialogs with TaiIcon 2). Ico_Engrenage = 3 is in OBase.2.vb.
+    ' GrosIconList1/2/3 (dialogs with TaiIcon 2). Ico_Engrenage = 3 is in OBase.DialogsAndTime.vb.
     Public Const Ico_Cerveau As Integer = 0 , Ico_Stagne As Integer = 1 , Ico_Prépa As Integer = 2 , Ico_Attente As Integer = 4 ,
                  Ico_Affichage As Integer = 5 , Ico_Arrêt As Integer = 6 , Ico_Combi As Integer = 7 , Ico_NoFound As Integer = 8 ,
                  Ico_Admin As Integer = 9
-    ' Box kinds of Form_DIA. Box_Ok = 1, Box_Rep_OkCancel = 2 and Box_Rep_OuiNon = 3 are in OBase.2.vb.
+    ' Box kinds of Form_DIA. Box_Ok = 1, Box_Rep_OkCancel = 2 and Box_Rep_OuiNon = 3 are in OBase.DialogsAndTime.vb.
     Public Const Box_NOk As Integer = 0 , Box_Rep_String As Integer = 4 , Box_Rep_MoreSol As Integer = 5 , Box_Rep_Stagne As Integer = 6
 
     ''' <summary>

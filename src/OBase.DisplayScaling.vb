@@ -9,7 +9,7 @@ Partial Module OBase
     Public CoeffCellAff As Single = My.Settings.CoeffAff4
     Public CoeffTaskAff As Single = My.Settings.CoeffAff5
     Public CoeffDistAff As Single = My.Settings.CoeffAff6
-    ' Font offset of the Excel exports, 3 below the setting (Form_PAR.12, Morf_PAR.11).
+    ' Font offset of the Excel exports, 3 below the setting (Form_PAR.LicenceContactResources, Morf_PAR.LicenceContactResources).
     Public AjustFontExcel As Integer = My.Settings.TFontExcel - 3
 #End Region
 

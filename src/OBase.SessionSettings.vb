@@ -308,7 +308,7 @@ Partial Module OBase
         Pr_ListePlanif = 36
     End Enum
 
-    ' Morf_PAR pages refreshed after a change of staff (Form_Dgt.8 refreshes 11, 14 and 15).
+    ' Morf_PAR pages refreshed after a change of staff (Form_Dgt.LockAndRefresh refreshes 11, 14 and 15).
     Public Enum ParamAction
         Param_Trans = 11
         Param_Disp = 14
