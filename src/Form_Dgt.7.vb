@@ -22,15 +22,15 @@ Partial Public Class Form_Dgt
         If ModAll Then
             ndgt = ClsAll.Lin_DgtAll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsAll.DgtLib(ndgt), Boolean)
-                DgS = CType(ClsAll.VADonc(ndgt), Boolean)
+                croissant = ClsAll.DgtLib(ndgt)
+                DgS = ClsAll.VADonc(ndgt)
             End If
         Else
             'CasYll
             ndgt = ClsYll.Lin_DgtYll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsYll.DgtLib(ndgt), Boolean)
-                DgS = CType(ClsYll.VADonc(ndgt), Boolean)
+                croissant = ClsYll.DgtLib(ndgt)
+                DgS = ClsYll.VADonc(ndgt)
             End If
         End If
         Montrer_BttnCalerVAD()
@@ -206,14 +206,14 @@ Partial Public Class Form_Dgt
         If ModAll Then
             indx = ClsAll.Lin_DgtAll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsAll.DgtLib(indx), Boolean)
+                croissant = ClsAll.DgtLib(indx)
             End If
             BttnCalerVAD.Visible = My_Settings_OptaVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         Else
             'CasYll
             indx = ClsYll.Lin_DgtYll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsYll.DgtLib(indx), Boolean)
+                croissant = ClsYll.DgtLib(indx)
             End If
             BttnCalerVAD.Visible = My_Settings_OptyVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         End If
