@@ -511,14 +511,14 @@ Partial Public Class Form_COP
                     EcartVert = winHeight - (height3 + height4)
                     ' CInt rounds halves to even, so an odd gap loses a pixel. An EcartVert of 5
                     ' gives 2.5, which becomes 2, so 4 pixels are added in total.
-                    height3 = CInt(height3 + CInt(EcartVert / 2))
-                    height4 = CInt(height4 + CInt(EcartVert / 2))
+                    height3 = height3 + CInt(EcartVert / 2)
+                    height4 = height4 + CInt(EcartVert / 2)
 
                 Else
                     winHeight = height3 + height4
                     EcartVert = winHeight - (height1 + height2)
-                    height1 = CInt(height1 + CInt(EcartVert / 2))
-                    height2 = CInt(height2 + CInt(EcartVert / 2))
+                    height1 = height1 + CInt(EcartVert / 2)
+                    height2 = height2 + CInt(EcartVert / 2)
                 End If
                 TMinHP3 = 25
                 TMinWP3 = 59

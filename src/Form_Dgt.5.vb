@@ -249,11 +249,11 @@ Partial Public Class Form_Dgt
                 PlanifOk = (No > -1)
                 ' Only the active mode's remembered index is updated; the other keeps its last
                 ' value.
-                IdComboBlp = CInt(IdBlc - 1)
+                IdComboBlp = IdBlc - 1
             Else
                 No = ClsByc.TabBlc(IdBlc).Contient(DgtId)
                 PlanifOk = (No > -1)
-                IdComboByc = CInt(IdBlc - 1)
+                IdComboByc = IdBlc - 1
             End If
 
             Colorer_PanelHebdo()

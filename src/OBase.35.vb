@@ -346,7 +346,7 @@ Partial Module OBase
             ' NbrColZone holds the last column index, not the count. PremKoyll 10 and DernKoyll 13
             ' give NbrColZone 3, so four columns. The previous width is kept in NbrColZonAnt for
             ' Echanger_ZoneSelect.
-            NbrColZone = CInt(DernKoyll - PremKoyll)
+            NbrColZone = DernKoyll - PremKoyll
             For Lin As Integer = 0 To LiDYllMax - 1
                 For Col As Integer = 0 To NbrColZone
                     With LLcPln(PremKoyll + Col, Lin)
@@ -364,7 +364,7 @@ Partial Module OBase
         Public Sub Couper_ZoneSelect()
             ReDim Copie_Zone(0 To DernKoyll - PremKoyll, 0 To LiDYllMax)
             NbrColZonAnt = NbrColZone
-            NbrColZone = CInt(DernKoyll - PremKoyll)
+            NbrColZone = DernKoyll - PremKoyll
             For Lin As Integer = 0 To LiDYllMax - 1
                 For Col As Integer = 0 To NbrColZone
                     With LLcPln(PremKoyll + Col, Lin)
@@ -386,7 +386,7 @@ Partial Module OBase
             ' The paste is clipped to the current selection. A 4-column clipboard pasted into a
             ' 2-column selection writes only columns 0 to 2 relative to PremKoyll.
             If PremKoyll + NbrColZone > DernKoyll Then
-                ColMaxi = CInt(DernKoyll - PremKoyll)
+                ColMaxi = DernKoyll - PremKoyll
             Else
                 ColMaxi = NbrColZone
             End If
