@@ -255,7 +255,7 @@ Public Class Form_ALL
             ' Columns are BttnAllLLc_Lar + 3 apart, plus the week gap Décal_J built up by the
             ' caller's loop. Example: width 50, the ninth visible column after one gap of 3 sits
             ' at 8 * 53 + 3 = 427.
-            .Location = New Point(CInt((col - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J), HMrg_Bord_LblJrs)
+            .Location = New Point((col - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J, HMrg_Bord_LblJrs)
             .Size = New Size(BttnAllLLc_Lar, LblJrs_Hau)
             .FlatStyle = FlatStyle.Flat
             .TextAlign = ContentAlignment.MiddleCenter
@@ -375,7 +375,7 @@ Public Class Form_ALL
         With BttnPrs(col)
             ' Offset by -1 and one pixel wider so the header lines up with the cells below, which
             ' use the same -1 offset.
-            .Location = New Point(CInt((col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J), Hmrg_Bord_BttnPrs)
+            .Location = New Point((col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J, Hmrg_Bord_BttnPrs)
             .Size = New Size(BttnAllLLc_Lar + 1, BttnPrs_Hau)
             .FlatStyle = FlatStyle.Flat
             .TextAlign = ContentAlignment.MiddleCenter
@@ -1798,7 +1798,7 @@ Public Class Form_ALL
             .AutoSize = False
             ' x matches the header offset. y steps by cell height plus SautLblAll, which holds the
             ' counter label in normal mode.
-            .Location = New Point(CInt((Col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J), HMrg_Bord_Pln + Lin * (BttnAllLLc_Hau + SautLblAll))
+            .Location = New Point((Col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J, HMrg_Bord_Pln + Lin * (BttnAllLLc_Hau + SautLblAll))
             ' With the BttnAllLLc_Lar + 3 column step, this width leaves one pixel between
             ' neighbouring cells.
             .Size = New Size(BttnAllLLc_Lar + 2, BttnAllLLc_Hau)
@@ -1838,7 +1838,7 @@ Public Class Form_ALL
         LblLLC(Col, Lin) = New Label
         With LblLLC(Col, Lin)
             ' Sits right under its button, at the same x.
-            .Location = New Point(CInt((Col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J), _
+            .Location = New Point((Col - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J, _
                                  HMrg_Bord_Pln + BttnAllLLc_Hau + (Lin * (BttnAllLLc_Hau + SautLblAll)))
             ' This name is never parsed back; only cell button names are.
             .Name = "Lbx" & Col & "Lby" & Lin
@@ -1872,7 +1872,7 @@ Public Class Form_ALL
         LblTot(col) = New Label
         With LblTot(col)
             ' Below the last line: one step of cell height plus SautLblAll per line.
-            .Location = New Point(CInt((col - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J), HMrg_Bord_Pln + (LiDAllMax * (BttnAllLLc_Hau + SautLblAll)))
+            .Location = New Point((col - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J, HMrg_Bord_Pln + (LiDAllMax * (BttnAllLLc_Hau + SautLblAll)))
             .Size = New Size(BttnAllLLc_Lar, LblJrs_Hau)
             .Name = "Tot" & col
             LblTot_Name(col) = .Name
@@ -2090,7 +2090,7 @@ Public Class Form_ALL
         '=============================
         LblOTT(NoLbl) = New Label
         With LblOTT(NoLbl)
-            .Location = New Point(CInt((PreCol - DebColAll) * (BttnAllLLc_Lar + 3) + DécarJ), 1)
+            .Location = New Point((PreCol - DebColAll) * (BttnAllLLc_Lar + 3) + DécarJ, 1)
             .Name = "OTT" & NoLbl
             .Font = New Font("Tahoma", 10, FontStyle.Bold)
             ' The width covers LarCol columns minus the trailing 3-pixel spacing. Example: 7
@@ -2196,11 +2196,11 @@ Public Class Form_ALL
         For i As Integer = DebColAll To FinColAll
             If i > DebColAll And i < FinColAll And i Mod 7 = 0 Then Décal_J += Inter_J
             For Lin = 0 To LiDAllMax - 1
-                BttnLLC(i, Lin).Location = New Point(CInt((i - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J), HMrg_Bord_Pln + (Lin * (BttnAllLLc_Hau + SautLblAll)))
-                LblLLC(i, Lin).Location = New Point(CInt((i - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J), HMrg_Bord_Pln + BttnAllLLc_Hau + (Lin * (BttnAllLLc_Hau + SautLblAll)))
+                BttnLLC(i, Lin).Location = New Point((i - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J, HMrg_Bord_Pln + (Lin * (BttnAllLLc_Hau + SautLblAll)))
+                LblLLC(i, Lin).Location = New Point((i - DebColAll) * (BttnAllLLc_Lar + 3) - 1 + Décal_J, HMrg_Bord_Pln + BttnAllLLc_Hau + (Lin * (BttnAllLLc_Hau + SautLblAll)))
                 LblLLC(i, Lin).Visible = ClsAll.LLcPln(i, Lin).Planif And Not My.Settings.FormAllReduct
             Next
-            LblTot(i).Location = New Point(CInt((i - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J), HMrg_Bord_Pln + (LiDAllMax * (BttnAllLLc_Hau + SautLblAll)))
+            LblTot(i).Location = New Point((i - DebColAll) * (BttnAllLLc_Lar + 3) + Décal_J, HMrg_Bord_Pln + (LiDAllMax * (BttnAllLLc_Hau + SautLblAll)))
         Next
         Refresh_BttnRéduct()
         Me.Visible = True

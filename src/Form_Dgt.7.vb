@@ -483,7 +483,7 @@ Partial Public Class Form_Dgt
             ' CoeffPersAff. With no shift rank, the previous bounds are kept.
             If ClsVac.RangDerAct > -1 Then
                 Chart1.Location = New System.Drawing.Point(BttnCalerVAD.Location.X - 4, BttnCalerVAD.Location.Y - CInt(8 * CoeffPersAff))
-                Chart1.Size = New System.Drawing.Size(CInt((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10),
+                Chart1.Size = New System.Drawing.Size((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10,
                                                   CInt((LblCptAttribués.Location.Y + LblCptAttribués.Size.Height) - BttnCalerVAD.Location.Y + Math.Round(18 * CoeffPersAff)))
             End If
         Else
@@ -625,7 +625,7 @@ Partial Public Class Form_Dgt
 
             If ClsVac.RangDerAct > -1 Then
                 Chart1.Location = New System.Drawing.Point(BttnCalerVAD.Location.X - 4, BttnCalerVAD.Location.Y - CInt(8 * CoeffPersAff))
-                Chart1.Size = New System.Drawing.Size(CInt((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10),
+                Chart1.Size = New System.Drawing.Size((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10,
                                                       CInt((LblCptAttribués.Location.Y + LblCptAttribués.Size.Height) - BttnCalerVAD.Location.Y + Math.Round(18 * CoeffPersAff)))
             End If
         Else
@@ -673,7 +673,7 @@ Partial Public Class Form_Dgt
                     If ExtensVOk Then
                         Size = New System.Drawing.Size(Lar_Fiche, Hau_Fiche)
                     Else
-                        Size = New System.Drawing.Size(Lar_Fiche, CInt(Lbl_Compétences.Location.Y + 36))
+                        Size = New System.Drawing.Size(Lar_Fiche, Lbl_Compétences.Location.Y + 36)
                     End If
                 Else
                     'Affichage réduit sans PlanHebdo de cycle.
@@ -681,7 +681,7 @@ Partial Public Class Form_Dgt
                     If ExtensVOk Then
                         Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), Hau_Fiche)
                     Else
-                        Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), CInt(Lbl_Compétences.Location.Y + 36))
+                        Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), Lbl_Compétences.Location.Y + 36)
                     End If
                 End If
             Else
@@ -701,10 +701,10 @@ Partial Public Class Form_Dgt
                 ' When not planned, the height stops 46 below BttnExtensH and ExtensVOk has no
                 ' effect.
                 PanelHebdo.Visible = True
-                Size = New System.Drawing.Size(Lar_Fiche, CInt(BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46))
+                Size = New System.Drawing.Size(Lar_Fiche, BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46)
             Else
                 PanelHebdo.Visible = False
-                Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), CInt(BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46))
+                Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46)
             End If
 
         End If
@@ -713,9 +713,9 @@ Partial Public Class Form_Dgt
         ' measured from PanelVisOtt's X. When compact, it ends at BttnSupprDgt's right edge.
         If My.Settings.GestionDepend And ModAll Then
             If ExtensHOk Then
-                PanelDepend.Size = New System.Drawing.Size((CInt(Lar_Fiche - BordDroit) - PanelVisOtt.Location.X), PanelDepend.Size.Height)
+                PanelDepend.Size = New System.Drawing.Size(((Lar_Fiche - BordDroit) - PanelVisOtt.Location.X), PanelDepend.Size.Height)
             Else
-                PanelDepend.Size = New System.Drawing.Size(CInt(BttnSupprDgt.Location.X + BttnSupprDgt.Size.Width) - PanelDepend.Location.X, PanelDepend.Size.Height)
+                PanelDepend.Size = New System.Drawing.Size((BttnSupprDgt.Location.X + BttnSupprDgt.Size.Width) - PanelDepend.Location.X, PanelDepend.Size.Height)
             End If
         End If
 

@@ -149,7 +149,7 @@ Partial Public Class Form_YNT
         AddHandler Bttn_Fin.Paint, AddressOf Bttn_Paint3D
         Controls.Add(Bttn_Fin)
 
-        Dim LargEcarANT As Integer = (CInt(EcarUtil) - 2 - BttnHaut_Lar) / 2
+        Dim LargEcarANT As Integer = (EcarUtil - 2 - BttnHaut_Lar) / 2
         Bttn_Blo = New Button
         With Bttn_Blo
             ' Starts flush against Reset with no 1-pixel gap and spans to the right margin. For
