@@ -598,7 +598,7 @@ Partial Module OBase
                     ' An answer of more than 10 characters is replaced by the remaining headroom
                     ' up to LimMaxDeSolChe, which keeps the CLng conversion in range.
                     If RetRep.Length > 10 Then RetRep = (LimMaxDeSolChe - My_Settings_MyxSolChe).ToString ' If number to long 
-                    MoreSolChe = Convert.ToInt64(CLng(RetRep))
+                    MoreSolChe = CLng(RetRep)
                     If MoreSolChe > 0 Then
                         ' Caps the total at LimMaxDeSolChe. With 1000 already and a limit of 1200,
                         ' a request of 500 is cut to 200.
@@ -639,7 +639,7 @@ Partial Module OBase
                     ' An answer of more than 5 characters is treated as the 36000 s ceiling, which
                     ' keeps CInt in range.
                     If RetRep.Length > 5 Then RetRep = "36000" ' If number to long 
-                    NewMaxTime = Convert.ToInt32(CInt(RetRep))
+                    NewMaxTime = CInt(RetRep)
                     If NewMaxTime > 0 Then ' Lim Inf temporary
                         If NewMaxTime > 36000 Then NewMaxTime = 36000 ' Lim Sup temporary
                         MaxTimeForNewSol = NewMaxTime * 1000
