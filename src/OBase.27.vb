@@ -901,7 +901,7 @@ Partial Module OBase
           ' A number longer than 10 characters is replaced by the remaining headroom before CLng,
           ' so an oversized entry cannot overflow.
           If NewVal.Length > 10 Then NewVal = (LimMaxDeSolChe - My_Settings_MaxSolChe).ToString
-          NewValLng = Round(CLng(NewVal))
+          NewValLng = CLng(NewVal)
           If NewValLng > 0 Then
             ' The added amount is clamped so the total never exceeds LimMaxDeSolChe. With
             ' MaxSolChe = 1000, a limit of 5000 and an entry of 9000, only 4000 is added and
@@ -952,7 +952,7 @@ Partial Module OBase
           ' A number longer than 5 characters becomes 36000 s, so CInt cannot overflow. The
           ' largest value kept, 36000 × 1000 = 36 000 000 ms, still fits in an Integer.
           If NewVal.Length > 5 Then NewVal = "36000" '10 Heures
-          NewValLng = Round(CInt(NewVal))
+          NewValLng = CInt(NewVal)
           If NewValLng > 0 Then
             If NewValLng > 36000 Then NewValLng = 36000 '10 heures
             MaxTimeForNewSol = NewValLng * 1000
