@@ -214,9 +214,9 @@ Partial Public Class Form_AIN
             ' A view is rebuilt only when the 3D style or border brightness differs from the
             ' cached copy. The cache is updated first, so repeated calls with unchanged settings
             ' do nothing.
-            If My_Settings_Style3DA <> My.Settings.Style3DA Or CInt(My.Settings.ClairBordA) <> My_Settings_ClairBordA Then
+            If My_Settings_Style3DA <> My.Settings.Style3DA Or My.Settings.ClairBordA <> My_Settings_ClairBordA Then
                 My_Settings_Style3DA = My.Settings.Style3DA
-                My_Settings_ClairBordA = CInt(My.Settings.ClairBordA)
+                My_Settings_ClairBordA = My.Settings.ClairBordA
                 If CycleHebdo Then
                     ' The old view is closed and cleared before it is created again, so the new
                     ' one starts from the current 3D settings.
@@ -234,9 +234,9 @@ Partial Public Class Form_AIN
                 End If
             End If
         Else
-            If My_Settings_Style3DY <> My.Settings.Style3DY Or CInt(My.Settings.ClairBordY) <> My_Settings_ClairBordY Then
+            If My_Settings_Style3DY <> My.Settings.Style3DY Or My.Settings.ClairBordY <> My_Settings_ClairBordY Then
                 My_Settings_Style3DY = My.Settings.Style3DY
-                My_Settings_ClairBordY = CInt(My.Settings.ClairBordY)
+                My_Settings_ClairBordY = My.Settings.ClairBordY
                 If CycleHebdo Then
                     If MorfYll IsNot Nothing Then MorfYll.Close() : MorfYll = Nothing
                     Créer_MORFYLL()
