@@ -85,13 +85,13 @@ Partial Public Class Form_ATT
 
             ' Bevel thickness follows height. Up to 20 px gives 1, 21 to 40 gives 2, above 40
             ' gives 3. The second test only runs once the first has passed.
-            Dim Eepss As Integer = 1 : If Ht > 20 Then Eepss = 2 : If Ht > 40 Then Eepss = 3
+            Dim Epaisseur As Integer = 1 : If Ht > 20 Then Epaisseur = 2 : If Ht > 40 Then Epaisseur = 3
 
             With e.Graphics
                 Using LB As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, Wd, Ht), Color.White, Color.LightGray, Drawing2D.LinearGradientMode.Vertical)
 
-                    .FillRectangle(LB, New Rectangle(0, 0, Wd - 1, Eepss))
-                    .FillRectangle(LB, New Rectangle(0, 0, Eepss, Ht - 1))
+                    .FillRectangle(LB, New Rectangle(0, 0, Wd - 1, Epaisseur))
+                    .FillRectangle(LB, New Rectangle(0, 0, Epaisseur, Ht - 1))
                 End Using
                 Using LB As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, Wd, Ht), Color.LightGray, Color.Gray, Drawing2D.LinearGradientMode.Vertical)
                     Using Pn As New Pen(LB)
@@ -100,17 +100,17 @@ Partial Public Class Form_ATT
                         .DrawLine(Pn, Wd - 1, 0, Wd - 1, Ht - 1)
                         .DrawLine(Pn, Wd - 2, 1, Wd - 2, Ht - 2)
 
-                        If Eepss > 1 Then
+                        If Epaisseur > 1 Then
                             .DrawLine(Pn, 2, Ht - 3, Wd - 2, Ht - 3)
 
                             .DrawLine(Pn, Wd - 3, 2, Wd - 3, Ht - 3)
                         End If
-                        If Eepss > 2 Then
+                        If Epaisseur > 2 Then
                             .DrawLine(Pn, 3, Ht - 4, Wd - 3, Ht - 4)
 
                             .DrawLine(Pn, Wd - 4, 3, Wd - 4, Ht - 4)
                         End If
-                        If Eepss > 3 Then
+                        If Epaisseur > 3 Then
                             .DrawLine(Pn, 4, Ht - 5, Wd - 4, Ht - 5)
 
                             .DrawLine(Pn, Wd - 5, 4, Wd - 5, Ht - 5)

@@ -1437,19 +1437,19 @@ Partial Public Class Form_YLL
                             Dim Couleur3D As Color
                             Dim w As Integer = sender.Width
                             Dim h As Integer = sender.Height
-                            Dim nerval As Integer = 1
+                            Dim Epaisseur As Integer = 1
                             ' Border thickness follows the cell height: 1 up to 20 px, 2 up to 40
                             ' px, 3 above. A faulted cell gets one more line in the fault colour.
                             ' Example: a 30 px faulted cell gets 3.
                             If h > 20 Then
-                                nerval = 2
+                                Epaisseur = 2
                             End If
                             If h > 40 Then
-                                nerval = 3
+                                Epaisseur = 3
                             End If
                             If .DéfautCompt Or .DéfautReg Or .DéfautAttrib Then
                                 Couleur3D = CoulBordure_3D(Col, Lin)
-                                nerval += 1
+                                Epaisseur += 1
                             Else
                                 If My_Settings_ClairBordY Then
                                     Couleur3D = Color.Gray
@@ -1459,10 +1459,10 @@ Partial Public Class Form_YLL
                             End If
                             With e.Graphics
                                 ' The light gradient paints the top and left bands. The dark lines
-                                ' below paint the bottom and right edges, nerval lines deep.
+                                ' below paint the bottom and right edges, Epaisseur lines deep.
                                 Using clairHaut As New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, w, h), Color.White, Color.LightGray, Drawing2D.LinearGradientMode.Vertical)
-                                    .FillRectangle(clairHaut, New Rectangle(0, 0, w - 1, nerval))
-                                    .FillRectangle(clairHaut, New Rectangle(0, 0, nerval, h - 1))
+                                    .FillRectangle(clairHaut, New Rectangle(0, 0, w - 1, Epaisseur))
+                                    .FillRectangle(clairHaut, New Rectangle(0, 0, Epaisseur, h - 1))
                                 End Using
                                 Using FoncBas As New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, w, h), Color.LightGray, Couleur3D, Drawing2D.LinearGradientMode.Vertical)
                                     Using crayon As New Pen(FoncBas)
@@ -1470,15 +1470,15 @@ Partial Public Class Form_YLL
                                         .DrawLine(crayon, 1, h - 2, w - 1, h - 2)
                                         .DrawLine(crayon, w - 1, 0, w - 1, h - 1)
                                         .DrawLine(crayon, w - 2, 1, w - 2, h - 2)
-                                        If nerval > 1 Then
+                                        If Epaisseur > 1 Then
                                             .DrawLine(crayon, 2, h - 3, w - 2, h - 3)
                                             .DrawLine(crayon, w - 3, 2, w - 3, h - 3)
                                         End If
-                                        If nerval > 2 Then
+                                        If Epaisseur > 2 Then
                                             .DrawLine(crayon, 3, h - 4, w - 3, h - 4)
                                             .DrawLine(crayon, w - 4, 3, w - 4, h - 4)
                                         End If
-                                        If nerval > 3 Then
+                                        If Epaisseur > 3 Then
                                             .DrawLine(crayon, 4, h - 5, w - 4, h - 5)
                                             .DrawLine(crayon, w - 5, 4, w - 5, h - 5)
                                         End If
