@@ -397,7 +397,7 @@ Partial Public Class Form_YNT
     ''' cell of the row. Other views are refreshed only if at least one row's DgtLib changed.
     ''' </summary>
     Private Sub Bttn_BloqAll_Clicked(sender As Object, e As EventArgs)
-        Dim Ouhla As Boolean = False
+        Dim CheckIfRafraichDgt As Boolean = False
         Dim Ancien_BloqAllLib As Boolean
         ':::::::::::::::::::::::::::::::
         If Bttn_BloqAll_Lock Then Bttn_BloqAll.BackgroundImage = LstGrosCad.Images(0) Else Bttn_BloqAll.BackgroundImage = LstGrosCad.Images(1)
@@ -425,12 +425,12 @@ Partial Public Class Form_YNT
                 .DgtLib(Lin) = Not (.LinBloqued(Lin))
                 If Ancien_BloqAllLib <> .DgtLib(Lin) Then
                     Montrer_LigneVisée(Lin)
-                    Ouhla = True
+                    CheckIfRafraichDgt = True
                 End If
             Next Lin
 
             ' The views are refreshed once after the loop, not once per changed row.
-            If Ouhla Then
+            If CheckIfRafraichDgt Then
                 If .ModShared Then
                     .CptVisOtt_EstCptShared() 'Pour le EstSt du compteur
                     If FormYTT IsNot Nothing Then FormYTT.Rafraichir_CptVisOtt()

@@ -383,7 +383,7 @@ Partial Module OBase
             'Recherche de la place du détenu à ajouter :
             Dim TmpDate As Date
             Dim DeltaDate As TimeSpan = System.TimeSpan.FromDays(1)
-            Dim JankiDebaek As Boolean = False
+            Dim PlaceTrouvée As Boolean = False
             Dim CoordCll As Integer
             Dim Newcoord As New Stc_Coo
 
@@ -397,10 +397,10 @@ Partial Module OBase
             ' one sorts before DRef, and DRef goes just below it. Shifted rows keep their
             ' destination IdLin.
             For IndexDgt = NbrDeDgt - 1 To 0 Step -1
-                If Not JankiDebaek Then JankiDebaek = (String.Compare(TabCll(0, IndexDgt).NomDgt.Trim, DRef.NomDgt) = -1) Or ((String.Compare(TabCll(0, IndexDgt).NomDgt.Trim, DRef.NomDgt) = 0) And (String.Compare(TabCll(0, IndexDgt).PrenomDgt.Trim, DRef.PrenomDgt) = -1))
+                If Not PlaceTrouvée Then PlaceTrouvée = (String.Compare(TabCll(0, IndexDgt).NomDgt.Trim, DRef.NomDgt) = -1) Or ((String.Compare(TabCll(0, IndexDgt).NomDgt.Trim, DRef.NomDgt) = 0) And (String.Compare(TabCll(0, IndexDgt).PrenomDgt.Trim, DRef.PrenomDgt) = -1))
                 Newcoord.IdLin = IndexDgt + 1
 
-                If JankiDebaek Then
+                If PlaceTrouvée Then
                     For CJr = 0 To 6
                         Newcoord.IdCol = CJr
                         ' New cells take the rank of the row above and are dated DayBlot plus the
@@ -422,7 +422,7 @@ Partial Module OBase
                 MaxMnsHebdom(IndexDgt + 1) = MaxMnsHebdom(IndexDgt)
             Next IndexDgt
             'Traitement du premier Détenu qui n'est pas traité dans la boucle :
-            If Not JankiDebaek Then
+            If Not PlaceTrouvée Then
                 ' Reached when DRef sorts first or the block is empty; ranks then come from row 1.
                 Newcoord.IdLin = 0
                 For i = 0 To 6
