@@ -297,11 +297,11 @@ Partial Module OBase
                 AncGnt.Init("Prime")
                 Dim AncPrs As Stc_OldPrs = New Stc_OldPrs
                 AncPrs.Init("")
-                Dim BleReq As Stc_OldReq = New Stc_OldReq
-                BleReq.Init(NulReq.NomPrs)
+                Dim AncReq As Stc_OldReq = New Stc_OldReq
+                AncReq.Init(NulReq.NomPrs)
                 ' Old records are sized the same way from the old structures. They must be read
                 ' with this length, not with Taille_StcGnt.
-                TailleAncStcGnt = Len(AncGnt) + 20 * Len(AncPrs) + 20 * Len(BleReq)
+                TailleAncStcGnt = Len(AncGnt) + 20 * Len(AncPrs) + 20 * Len(AncReq)
 
                 Dim Gnt As New Stc_Gnt
                 Gnt.Init_ParOld(AncGnt)

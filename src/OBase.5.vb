@@ -383,18 +383,18 @@ Partial Module OBase
                     Next
                 End If
 
-                Dim ZoligneOldLesCllsDuBlc = New Stc_OldCll
-                ZoligneOldLesCllsDuBlc.Init_parMaud()
+                Dim OldCll = New Stc_OldCll
+                OldCll.Init_parMaud()
                 Dim OldIndBlc = New Stc_OldBlc
                 OldIndBlc.Init(0, 0)
 
-                Dim b_ZYXYZ As Integer = 0
+                Dim UnEntier As Integer = 0
                 ' Old record length uses the same layout rule as Taille_StcBlc: one block, 231
                 ' cells and 66 integers, built from the old structures.
-                Dim Taille_OldStcBlc As Integer = Len(OldIndBlc) + (231 * Len(ZoligneOldLesCllsDuBlc)) + (66 * Len(b_ZYXYZ))
+                Dim Taille_OldStcBlc As Integer = Len(OldIndBlc) + (231 * Len(OldCll)) + (66 * Len(UnEntier))
 
-                Dim TrucBlc As New Stc_Blc
-                TrucBlc.Init_ParOld(OldIndBlc)
+                Dim NouvBlc As New Stc_Blc
+                NouvBlc.Init_ParOld(OldIndBlc)
 
                 For Each SesAMAJ_blp As String In ListeSerauxblp
 
@@ -422,8 +422,8 @@ Partial Module OBase
                         FileGet(Old_FiBlc, OldIndBlc, 1 + (c_OldBlcCurrentInFic - 1) * Taille_OldStcBlc)
                         ' Each old block is converted and written at the same index, using the
                         ' current record length.
-                        TrucBlc.Init_ParOld(OldIndBlc)
-                        FilePut(No_FiBlc, TrucBlc, 1 + (c_OldBlcCurrentInFic - 1) * Taille_StcBlc)
+                        NouvBlc.Init_ParOld(OldIndBlc)
+                        FilePut(No_FiBlc, NouvBlc, 1 + (c_OldBlcCurrentInFic - 1) * Taille_StcBlc)
                     Next
                     FileClose(No_FiBlc)
                     FileClose(Old_FiBlc)
@@ -449,9 +449,9 @@ Partial Module OBase
         Public Sub TestDeMAJ(ByVal mode As Boolean)
 
             Dim NouPas As Boolean = False
-            Dim AttrapePindelot As Stc_Blc = New Stc_Blc
+            Dim PremBlc As Stc_Blc = New Stc_Blc
 
-            Dim OuvertLazard As Boolean = False
+            Dim Ouvert As Boolean = False
             ' An empty file is neither checked nor converted.
             If (FileLen(Nom_FiBlc) > 0) Then
 
@@ -460,13 +460,13 @@ Partial Module OBase
 
                     '●●············································
                     'Test de validation.
-                    OuvertLazard = True
+                    Ouvert = True
                     ' Only the first record is checked, and it is read with the current record
                     ' length. An exception counts as invalid too.
-                    FileGet(No_FiBlc, AttrapePindelot, 1)
-                    NouPas = Not (AttrapePindelot.ValidStruc())
+                    FileGet(No_FiBlc, PremBlc, 1)
+                    NouPas = Not (PremBlc.ValidStruc())
                     FileClose(No_FiBlc)
-                    OuvertLazard = False
+                    Ouvert = False
                     '·················································●●
 
                 Catch ex As Exception
@@ -476,9 +476,9 @@ Partial Module OBase
                     '·················································●●
                 End Try
 
-                ' OuvertLazard is still True only if the check threw between the open and the
+                ' Ouvert is still True only if the check threw between the open and the
                 ' close. The file must be closed before the conversion renames it.
-                If OuvertLazard Then
+                If Ouvert Then
                     FileClose(No_FiBlc)
                 End If
 
@@ -526,10 +526,10 @@ Partial Module OBase
             H1.Init(0, 0, 0)
             G1.Init(H1, "", "", 0, Date.Today)
 
-            Dim Fake_Fitt As Integer = 0
+            Dim UnEntier As Integer = 0
             ' Record length must equal the on-disk layout of one block: the block, 231 cells and
             ' 66 integers.
-            Taille_StcBlc = Len(BlocCour) + (231 * Len(G1)) + (66 * Len(Fake_Fitt))
+            Taille_StcBlc = Len(BlocCour) + (231 * Len(G1)) + (66 * Len(UnEntier))
 
             ' The file number is taken before any open below and is kept for the life of the
             ' object.

@@ -241,11 +241,11 @@ Partial Module OBase
         End Sub
 
         Public Sub MAJ_ParOldQuo() 'Conversion des vieux formats
-            Dim Nfaqo As String
+            Dim Nom_OldFiQuo As String
             ' The old file is looked for in Rep_RePlan, with the extension chosen by the same mode
             ' as the current file.
-            If Moddal <> 0 Then Nfaqo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQta Else Nfaqo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQty
-            If My.Computer.FileSystem.FileExists(Nfaqo) Then
+            If Moddal <> 0 Then Nom_OldFiQuo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQta Else Nom_OldFiQuo = Rep_RePlan & System.IO.Path.GetFileNameWithoutExtension(Nom_FiQuo) & Extens_FiQty
+            If My.Computer.FileSystem.FileExists(Nom_OldFiQuo) Then
                 Dim n_OFiQuo As Integer
                 Try
                     Dim OldStcQ As New Stc_OldQuo
@@ -253,21 +253,21 @@ Partial Module OBase
                     ' read.
                     OldStcQ.Init("...")
                     Dim NbExt As Integer
-                    Dim Nbocts As Integer = 0
+                    Dim UnEntier As Integer = 0
                     ' Len of an Integer is 4, so this adds 2 * 99 * 4 = 792 bytes to Len(OldStcQ).
                     ' NbExt is the record stride of the old file and must match the way that file
                     ' was written.
-                    NbExt = Len(OldStcQ) + (2 * 99) * Len(Nbocts)
+                    NbExt = Len(OldStcQ) + (2 * 99) * Len(UnEntier)
                     Dim VStcQuo As New Stc_Quo
                     VStcQuo.Init_ParOld(OldStcQ)
                     ' The old file is renamed before conversion so it is not found again under its
                     ' own name. If conversion throws, the _old file gets its name back.
-                    My.Computer.FileSystem.RenameFile(Nfaqo, System.IO.Path.GetFileName(Nfaqo) & "_old")
-                    Nfaqo = Nfaqo & "_old"
+                    My.Computer.FileSystem.RenameFile(Nom_OldFiQuo, System.IO.Path.GetFileName(Nom_OldFiQuo) & "_old")
+                    Nom_OldFiQuo = Nom_OldFiQuo & "_old"
                     FileOpen(Me.No_FiQuo, Me.Nom_FiQuo, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, Me.Taille_StcQuo)
                     n_OFiQuo = FreeFile()
-                    FileOpen(n_OFiQuo, Nfaqo, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, NbExt)
-                    Dim NbEnrg As Integer = CInt(FileLen(Nfaqo) / NbExt)
+                    FileOpen(n_OFiQuo, Nom_OldFiQuo, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, NbExt)
+                    Dim NbEnrg As Integer = CInt(FileLen(Nom_OldFiQuo) / NbExt)
                     For k As Integer = 1 To NbEnrg
                         ' Records are read at the old stride NbExt and written at the new stride,
                         ' so record k keeps its rank k.
@@ -279,12 +279,12 @@ Partial Module OBase
                     FileClose(n_OFiQuo)
                     ' The old file is deleted only after every record has been written at the new
                     ' stride.
-                    My.Computer.FileSystem.DeleteFile(Nfaqo)
+                    My.Computer.FileSystem.DeleteFile(Nom_OldFiQuo)
                 Catch ex As Exception
                     FileClose(Me.No_FiQuo)
                     If n_OFiQuo <> 0 Then FileClose(n_OFiQuo)
-                    If Nfaqo.EndsWith("_old") AndAlso My.Computer.FileSystem.FileExists(Nfaqo) Then
-                        My.Computer.FileSystem.RenameFile(Nfaqo, System.IO.Path.GetFileName(Nfaqo.Substring(0, Nfaqo.Length - 4)))
+                    If Nom_OldFiQuo.EndsWith("_old") AndAlso My.Computer.FileSystem.FileExists(Nom_OldFiQuo) Then
+                        My.Computer.FileSystem.RenameFile(Nom_OldFiQuo, System.IO.Path.GetFileName(Nom_OldFiQuo.Substring(0, Nom_OldFiQuo.Length - 4)))
                     End If
                     MessageBox.Show(Anomalie_Echec_MAJ_Txt & vbNewLine & vbNewLine & Nom_FiQuo, "Planificotron  ⭍ ⭍ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
