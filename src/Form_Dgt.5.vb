@@ -149,27 +149,27 @@ Partial Public Class Form_Dgt
     ''' leaves the selection unchanged.
     ''' </summary>
     Public Sub Rafraichir_GroupPlanifParCell()
-        Dim IdolBlon As Integer
+        Dim IdBlc As Integer
 
         If ModAll Then
-            IdolBlon = ClsAll.LLcPln(ColCellEC, LinCellEC).RefCll.IdBlc
-            If IdolBlon > 0 And IdolBlon <= ClsBlp.BlcParSes Then
-                If Not ComboWeekOtt.SelectedIndex = IdolBlon - 1 Then
-                    ComboWeekOtt.SelectedIndex = IdolBlon - 1
+            IdBlc = ClsAll.LLcPln(ColCellEC, LinCellEC).RefCll.IdBlc
+            If IdBlc > 0 And IdBlc <= ClsBlp.BlcParSes Then
+                If Not ComboWeekOtt.SelectedIndex = IdBlc - 1 Then
+                    ComboWeekOtt.SelectedIndex = IdBlc - 1
                 End If
             End If
         Else
-            IdolBlon = ClsYll.LLcPln(ColCellEC, LinCellEC).RefCll.IdBlc
-            If IdolBlon > 0 And IdolBlon <= ClsByc.BlcParSes Then
-                If Not ComboWeekOtt.SelectedIndex = IdolBlon - 1 Then
-                    ComboWeekOtt.SelectedIndex = IdolBlon - 1
+            IdBlc = ClsYll.LLcPln(ColCellEC, LinCellEC).RefCll.IdBlc
+            If IdBlc > 0 And IdBlc <= ClsByc.BlcParSes Then
+                If Not ComboWeekOtt.SelectedIndex = IdBlc - 1 Then
+                    ComboWeekOtt.SelectedIndex = IdBlc - 1
                 End If
             End If
         End If
     End Sub
 
     Public Sub Rafraichir_ComboWeekOtt()
-        Dim Semen As Integer
+        Dim NumSem As Integer
         Dim TxtBack As String = ComboWeekOtt.Text
 
         SaisieActive = False
@@ -188,14 +188,14 @@ Partial Public Class Form_Dgt
                         ' Displayed week number. Example: SemParCyc 4, CyclOtt 2, WeekOtt 3,
                         ' CalendAjust 1 gives 4 + 3 - 1 = 6. SemParAn is added only once, so a
                         ' result at or below -SemParAn stays non-positive.
-                        Semen = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
-                        If Semen <= 0 Then Semen += SemParAn
+                        NumSem = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
+                        If NumSem <= 0 Then NumSem += SemParAn
 
                         If CycleMensuel Then
-                            ComboWeekOtt.Items.Add("    " & Semaine_Txt & "  " & Semen.ToString("00") & "  -  [ " & .DayBlot.ToString("yyyy") & " ]")
+                            ComboWeekOtt.Items.Add("    " & Semaine_Txt & "  " & NumSem.ToString("00") & "  -  [ " & .DayBlot.ToString("yyyy") & " ]")
                         Else
                             ' Semaine_Txt needs at least three characters for Substring.
-                            ComboWeekOtt.Items.Add(Semaine_Txt.Substring(0, 3) & ". " & Semen.ToString("00") & "  -  " & FormALL_OTT_Txt & "   " & .WeekOtt.ToString("00") & "." & .CyclOtt.ToString("00") & "." & .YearOtt.ToString)
+                            ComboWeekOtt.Items.Add(Semaine_Txt.Substring(0, 3) & ". " & NumSem.ToString("00") & "  -  " & FormALL_OTT_Txt & "   " & .WeekOtt.ToString("00") & "." & .CyclOtt.ToString("00") & "." & .YearOtt.ToString)
                         End If
                     End With
                 Next
@@ -203,13 +203,13 @@ Partial Public Class Form_Dgt
                 For IdBlc As Integer = 1 To ClsByc.BlcParSes
                     With ClsByc.TabBlc(IdBlc)
                         ' Same week computation as the ModAll loop.
-                        Semen = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
-                        If Semen <= 0 Then Semen += SemParAn
+                        NumSem = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
+                        If NumSem <= 0 Then NumSem += SemParAn
 
                         If CycleMensuel Then
-                            ComboWeekOtt.Items.Add("    " & Semaine_Txt & "  " & Semen.ToString("00") & "  -  [ " & .DayBlot.ToString("yyyy") & " ]")
+                            ComboWeekOtt.Items.Add("    " & Semaine_Txt & "  " & NumSem.ToString("00") & "  -  [ " & .DayBlot.ToString("yyyy") & " ]")
                         Else
-                            ComboWeekOtt.Items.Add(Semaine_Txt.Substring(0, 3) & ". " & Semen.ToString("00") & "  -  " & FormALL_OTT_Txt & "   " & .WeekOtt.ToString("00") & "." & .CyclOtt.ToString("00") & "." & .YearOtt.ToString)
+                            ComboWeekOtt.Items.Add(Semaine_Txt.Substring(0, 3) & ". " & NumSem.ToString("00") & "  -  " & FormALL_OTT_Txt & "   " & .WeekOtt.ToString("00") & "." & .CyclOtt.ToString("00") & "." & .YearOtt.ToString)
                         End If
                     End With
                 Next

@@ -174,35 +174,35 @@ Partial Public Class Form_PAR
     'modèles
 
     Public Sub Refresh_LblComboWeekOtt(ByVal IdBlc As Integer)
-        Dim NbrSemUser As Integer
+        Dim NumSem As Integer
 
         If ModAll Then
             With ClsBlp.TabBlc(IdBlc)
                 ' Week number as the user sees it, e.g. SemParCyc = 4, CyclOtt = 2, WeekOtt = 3,
                 ' CalendAjust = 5 gives 4 + 3 - 5 = 2.
-                NbrSemUser = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
+                NumSem = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
                 ' SemParAn is added once to a result of zero or less, e.g. -1 becomes 51 when
                 ' SemParAn is 52.
-                If NbrSemUser <= 0 Then 'cycle<>calendaire
-                    NbrSemUser = NbrSemUser + SemParAn
+                If NumSem <= 0 Then 'cycle<>calendaire
+                    NumSem = NumSem + SemParAn
                 End If
                 If CycleMensuel Then
-                    LblComboWeekOtt.Text = Semaine_Txt + "  " + NbrSemUser.ToString("00") + "  -  [ " + .DayBlot.ToString("yyyy") + " ]"
+                    LblComboWeekOtt.Text = Semaine_Txt + "  " + NumSem.ToString("00") + "  -  [ " + .DayBlot.ToString("yyyy") + " ]"
                 Else
                     ' Substring(0, 3) throws if Semaine_Txt is shorter than three characters.
-                    LblComboWeekOtt.Text = Semaine_Txt.Substring(0, 3) + ". " + NbrSemUser.ToString("00") + "  [ " + FormALL_OTT_Txt + "  " + .WeekOtt.ToString("00") + " - " + .CyclOtt.ToString("00") + " - " + .YearOtt.ToString + " ]"
+                    LblComboWeekOtt.Text = Semaine_Txt.Substring(0, 3) + ". " + NumSem.ToString("00") + "  [ " + FormALL_OTT_Txt + "  " + .WeekOtt.ToString("00") + " - " + .CyclOtt.ToString("00") + " - " + .YearOtt.ToString + " ]"
                 End If
             End With
         Else
             With ClsByc.TabBlc(IdBlc)
-                NbrSemUser = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
-                If NbrSemUser <= 0 Then 'cycle<>calendaire
-                    NbrSemUser = NbrSemUser + SemParAn
+                NumSem = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
+                If NumSem <= 0 Then 'cycle<>calendaire
+                    NumSem = NumSem + SemParAn
                 End If
                 If CycleMensuel Then
-                    LblComboWeekOtt.Text = Semaine_Txt + "  " + NbrSemUser.ToString("00") + "  -  [ " + .DayBlot.ToString("yyyy") + " ]"
+                    LblComboWeekOtt.Text = Semaine_Txt + "  " + NumSem.ToString("00") + "  -  [ " + .DayBlot.ToString("yyyy") + " ]"
                 Else
-                    LblComboWeekOtt.Text = Semaine_Txt.Substring(0, 3) + ". " + NbrSemUser.ToString("00") + "  [ " + FormALL_OTT_Txt + "  " + .WeekOtt.ToString("00") + " - " + .CyclOtt.ToString("00") + " - " + .YearOtt.ToString + " ]"
+                    LblComboWeekOtt.Text = Semaine_Txt.Substring(0, 3) + ". " + NumSem.ToString("00") + "  [ " + FormALL_OTT_Txt + "  " + .WeekOtt.ToString("00") + " - " + .CyclOtt.ToString("00") + " - " + .YearOtt.ToString + " ]"
                 End If
             End With
         End If

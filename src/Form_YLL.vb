@@ -182,7 +182,7 @@ Partial Public Class Form_YLL
     End Sub
 
     Private Sub Refresh_LblOTT(NoLbl As Integer, Precol As Integer)
-        Dim Val_ As Integer
+        Dim NumSem As Integer
 
         With LblOTT(NoLbl)
             BlcEnCours.InitParJour(ClsYll.JrsPln(Precol))
@@ -190,12 +190,12 @@ Partial Public Class Form_YLL
                 ' The week number counts from the cycle start, minus a calendar offset. A result
                 ' of zero or below wraps into the previous year once. Example: cycle 1, week 1 and
                 ' offset 3 give -2, which becomes 50 when SemParAn is 52.
-                Val_ = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
-                If Val_ <= 0 Then Val_ += SemParAn
+                NumSem = (.CyclOtt - 1) * SemParCyc + .WeekOtt - My.Settings.CalendAjust
+                If NumSem <= 0 Then NumSem += SemParAn
                 If CycleMensuel = False Then
-                    LblOTT(NoLbl).Text = Semaine_Txt & Val_.ToString & " - " & FormALL_OTT_Txt & " [ " & .WeekOtt.ToString & "." & .CyclOtt.ToString & "." & .YearOtt.ToString & " ]"
+                    LblOTT(NoLbl).Text = Semaine_Txt & NumSem.ToString & " - " & FormALL_OTT_Txt & " [ " & .WeekOtt.ToString & "." & .CyclOtt.ToString & "." & .YearOtt.ToString & " ]"
                 Else
-                    LblOTT(NoLbl).Text = Semaine_Txt & Val_.ToString & " -  [ " & .DayBlot.Year.ToString & " ]"
+                    LblOTT(NoLbl).Text = Semaine_Txt & NumSem.ToString & " -  [ " & .DayBlot.Year.ToString & " ]"
                 End If
             End With
 
