@@ -109,9 +109,9 @@ Partial Module OBase
         End Sub
         Public Sub CptVisOtt_EstCptShared()
             Zérotage = False : ModLinear = False
-            Dim Gn As Integer = Cpt_Shared()
+            Dim CptShared As Integer = Cpt_Shared()
             For i = 0 To LiDAllMax - 1
-                CptVisOtt(i) = Gn + (LLcPln(ClsBlp.DerColOtt, i).ComptT - LLcPln(DernKoall, i).ComptT)
+                CptVisOtt(i) = CptShared + (LLcPln(ClsBlp.DerColOtt, i).ComptT - LLcPln(DernKoall, i).ComptT)
             Next
         End Sub
         Public Sub CptVisOtt_Return()
@@ -506,7 +506,7 @@ Partial Module OBase
             Dim CptLin As Integer = 0
             Dim Numlin As Integer
             For Each EltDgtAll As Stc_Dgt In ClsDgt.lstDgt
-                Dim TyerzPrsetAjout As Boolean = False
+                Dim DgtTrouvé As Boolean = False
                 For NCol = 0 To ColMaxAll
                     'la démaarche consiste a rechercher pour chaque jour de la semaine la page blc du dgt : Dgt.GetPageBlcByDay i
                     'puis la ligne Lin : Clstab.search
@@ -514,12 +514,12 @@ Partial Module OBase
                     If Numlin > -1 Then
                         LLcPln(NCol, CptLin).Planif = True
                         ClsBlp.TabBlc(IndexOtt(NCol)).TabCll(IndexJour(NCol), Numlin).InitParLLc(LLcPln(NCol, CptLin))
-                        TyerzPrsetAjout = True
+                        DgtTrouvé = True
                     End If
                 Next
                 ' CptLin advances only for people found in at least one block, so plan rows are
                 ' packed without gaps.
-                If TyerzPrsetAjout Then CptLin += 1
+                If DgtTrouvé Then CptLin += 1
             Next
         End Sub
         Private Sub INIT_BackSol()

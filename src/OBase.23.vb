@@ -312,7 +312,7 @@ Partial Module OBase
             Dim IC As Integer
             Dim NewLi As Integer
             Dim Lig As Stc_Dgt
-            Dim LidIl As Integer
+            Dim Numlin As Integer
             Dim JrCol0 As Date
             Dim TrouvLign As Boolean
             NewLi = 0            ' Numérotation dernière ligne disponibles
@@ -336,12 +336,12 @@ Partial Module OBase
                 JrCol0 = ClsBlp.Jour_ColZ0
                 TrouvLign = False
                 For C As Integer = 0 To ColMaxZon
-                    LidIl = ClsBlp.ZonBlc(ZindexOtt(C)).Contient(Lig)
-                    If LidIl > -1 Then
+                    Numlin = ClsBlp.ZonBlc(ZindexOtt(C)).Contient(Lig)
+                    If Numlin > -1 Then
                         'Planif False seulement dans le cas
                         'où une personne est nommée dans Blp, mais qu'aucune tâche n'est Codée.
                         ' cela arrive lorsque Blp est vierge mais contient une Intitulehead Pln ou Zon Exact ou semblable
-                        LLcZon(C, NewLi).Init(ClsBlp.ZonBlc(ZindexOtt(C)).TabCll(ZindexJour(C), LidIl), C, NewLi)
+                        LLcZon(C, NewLi).Init(ClsBlp.ZonBlc(ZindexOtt(C)).TabCll(ZindexJour(C), Numlin), C, NewLi)
                         LLcZon(C, NewLi).Planif = True
                         TrouvLign = True
                     Else

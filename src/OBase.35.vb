@@ -247,9 +247,9 @@ Partial Module OBase
             'V1.09
             Zérotage = False
             ModLinear = False
-            Dim Vaccrch As Integer = Cpt_Shared()
+            Dim CptShared As Integer = Cpt_Shared()
             For Mbr As Integer = 0 To LiDYllMax - 1
-                CptVisOtt(Mbr) = Vaccrch + LLcPln(ClsByc.DerColOtt, Mbr).ComptT - LLcPln(DernKoyll, Mbr).ComptT
+                CptVisOtt(Mbr) = CptShared + LLcPln(ClsByc.DerColOtt, Mbr).ComptT - LLcPln(DernKoyll, Mbr).ComptT
             Next
         End Sub
         Public Sub CptVisOtt_Return()
@@ -648,26 +648,26 @@ Partial Module OBase
             End If
         End Sub
         Public Sub TabInitParPln()
-            Dim CptBib As Integer = 0
-            Dim IdBlc As Integer
-            Dim Condition As Boolean
+            Dim CptLin As Integer = 0
+            Dim Numlin As Integer
+            Dim DgtTrouvé As Boolean
             For Each ItmLstDgt As Stc_Dgt In ClsDgt.lstDgt
-                Condition = False
+                DgtTrouvé = False
                 For Col As Integer = 0 To ColMaxYll
                     ' The block is looked up only on Mondays, so its result applies to the rest of
                     ' that week.
                     If JrsPln(Col).DayOfWeek = DayOfWeek.Monday Then
-                        IdBlc = ClsByc.TabBlc(IndexOtt(Col)).Contient(ItmLstDgt)
+                        Numlin = ClsByc.TabBlc(IndexOtt(Col)).Contient(ItmLstDgt)
                     End If
-                    If IdBlc > -1 Then
-                        LLcPln(Col, CptBib).Planif = True
-                        ClsByc.TabBlc(IndexOtt(Col)).TabCll(IndexJour(Col), IdBlc).InitParLLc(LLcPln(Col, CptBib))
-                        Condition = True
+                    If Numlin > -1 Then
+                        LLcPln(Col, CptLin).Planif = True
+                        ClsByc.TabBlc(IndexOtt(Col)).TabCll(IndexJour(Col), Numlin).InitParLLc(LLcPln(Col, CptLin))
+                        DgtTrouvé = True
                     End If
                 Next
                 ' A grid line is used only by members who belong to a block, so the lines follow
                 ' lstDgt order without gaps.
-                If Condition Then CptBib = CptBib + 1
+                If DgtTrouvé Then CptLin = CptLin + 1
             Next
         End Sub
     End Class
