@@ -102,7 +102,7 @@ Partial Public Class Form_LLa
     ''' gives -20.
     ''' </summary>
     Private Sub CombExtraHr_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CombAnnexeHr.SelectedIndexChanged
-        Dim ItmX As Integer
+        Dim Hrs As Integer
         Dim OkCompt As Boolean
 
         If SaisieActive = True Then
@@ -112,15 +112,15 @@ Partial Public Class Form_LLa
                     ' either way.
                     If .Coll > 0 Then
                         If CombAnnexeHr.SelectedIndex > 13 Then
-                            ItmX = 13 - CombAnnexeHr.SelectedIndex
+                            Hrs = 13 - CombAnnexeHr.SelectedIndex
                             ' CombAnnexeMn.Text must be an integer or CInt throws.
-                            .ComptAnn = (ItmX * 60) - CInt(CombAnnexeMn.Text)
+                            .ComptAnn = (Hrs * 60) - CInt(CombAnnexeMn.Text)
                         ElseIf CombAnnexeHr.SelectedIndex < 13 Then
-                            ItmX = 12 - CombAnnexeHr.SelectedIndex
-                            .ComptAnn = (ItmX * 60) + CInt(CombAnnexeMn.Text)
+                            Hrs = 12 - CombAnnexeHr.SelectedIndex
+                            .ComptAnn = (Hrs * 60) + CInt(CombAnnexeMn.Text)
                         Else
-                            ItmX = 0
-                            .ComptAnn = (ItmX * 60) - CInt(CombAnnexeMn.Text)
+                            Hrs = 0
+                            .ComptAnn = (Hrs * 60) - CInt(CombAnnexeMn.Text)
                         End If
                     End If
                     OkCompt = ClsAll.ComptColOk_m(ColCellEC, LinCellEC, .IdTask)
@@ -153,25 +153,25 @@ Partial Public Class Form_LLa
     ''' minutes gives -150.
     ''' </summary>
     Private Sub CombExtraMn_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CombAnnexeMn.SelectedIndexChanged
-        Dim ItmX As String
-        Dim ItmY As String
+        Dim Hrs As String
+        Dim Mns As String
         Dim OkCompt As Boolean
 
         If SaisieActive = True Then
             If CombAnnexeMn.Items.Contains(CombAnnexeMn.Text) = True Then
 
-                ItmX = CombAnnexeHr.Text
-                ItmX = ItmX.Replace(" ", "")
-                ItmY = CombAnnexeMn.Text
-                ItmY = ItmY.Replace(" ", "")
+                Hrs = CombAnnexeHr.Text
+                Hrs = Hrs.Replace(" ", "")
+                Mns = CombAnnexeMn.Text
+                Mns = Mns.Replace(" ", "")
 
                 With ClsAll.LLcPln(ColCellEC, LinCellEC)
                     ' Here the guard is ColCellEC > 0, not .Coll > 0.
                     If ColCellEC > 0 Then
                         If CombAnnexeHr.SelectedIndex < 13 Then
-                            .ComptAnn = (CInt(ItmX) * 60) + CInt(ItmY)
+                            .ComptAnn = (CInt(Hrs) * 60) + CInt(Mns)
                         Else
-                            .ComptAnn = (CInt(ItmX) * 60) - CInt(ItmY)
+                            .ComptAnn = (CInt(Hrs) * 60) - CInt(Mns)
                         End If
                     End If
 

@@ -197,7 +197,7 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
     Private Sub ComboJourMn_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboJourMn.SelectedIndexChanged
         Dim NLieMCll As Boolean
-        Dim Mns As String                               '   '   ON CREE LA VARIABLE STRING DES HEURES
+        Dim Hrs As String                               '   '   ON CREE LA VARIABLE STRING DES HEURES
         If SaisieActive Then
             If ComboJourMn.Items.Contains(ComboJourMn.Text) Then
 
@@ -207,9 +207,9 @@ Partial Public Class Form_LLa : Inherits System.Windows.Forms.Form
 
                     ' The hours come from ComboJourHr even in the minutes handler, so both combos
                     ' always feed the same limit.
-                    Mns = ComboJourHr.Text                 'Récupère les heures
-                    Mns = Mns.Replace(" ", "")              'Retire les blancs
-                    If .Coll > 0 Then .LLcMaxMns = CInt(Mns) * 60 + CInt(ComboJourMn.Text) 'Durée maximale en minutes
+                    Hrs = ComboJourHr.Text                 'Récupère les heures
+                    Hrs = Hrs.Replace(" ", "")              'Retire les blancs
+                    If .Coll > 0 Then .LLcMaxMns = CInt(Hrs) * 60 + CInt(ComboJourMn.Text) 'Durée maximale en minutes
                     ' The same check and reset as the hours handler follow. Any change to one
                     ' handler has to be made in the other too.
                     NLieMCll = ClsAll.ComptColOk_m(ColCellEC, LinCellEC, ClsAll.LLcPln(ColCellEC, LinCellEC).IdTask)        '//CF. DUREE ANNEXES
