@@ -1341,8 +1341,8 @@ Public Class Form_GNT
     End Sub
 
     Private Sub ComboReq_change(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' xampled records a saved change; without one, the combo text is restored below.
-        Dim xampled As Boolean = False
+        ' TestChgmt records a saved change; without one, the combo text is restored below.
+        Dim TestChgmt As Boolean = False
         If SaisieActive = True Then
             Dim No As Integer = Index_ComboReq(sender) 'teste si contrôle existe
             If No > -1 Then
@@ -1354,7 +1354,7 @@ Public Class Form_GNT
                     ComboReqVis_Redim(False)
                     Rafraichir_ValGroupBil()
                     Dimmensionner()
-                    xampled = True
+                    TestChgmt = True
                     ' Switched off so Rafraichir_GroupVoW can set the range boxes without writing
                     ' FacultatiMin and FacultatiMax back.
                     SaisieActive = False
@@ -1377,7 +1377,7 @@ Public Class Form_GNT
                         End If
                     End If
                 End If
-                If Not xampled Then
+                If Not TestChgmt Then
                     SaisieActive = False
                     ComboReq(No).Text = ComboTextBack(No)
                     SaisieActive = True
@@ -2115,13 +2115,13 @@ Public Class Form_GNT
             ' The window is first sized as if the totals area were closed. The flags are then
             ' restored and GroupBilPrêt cleared, so the area is laid out again at the new
             ' positions.
-            Dim Sto1 As Boolean = ExtensBil1Ok
-            Dim Sto2 As Boolean = ExtensBil2Ok
+            Dim SauvBil1 As Boolean = ExtensBil1Ok
+            Dim SauvBil2 As Boolean = ExtensBil2Ok
             ExtensBil1Ok = False
             ExtensBil2Ok = False
             Dimmensionner() 'Redimensionne le form avant affichage afin que le chart ne soit  pas superposé à la grille de disponibilité
-            ExtensBil1Ok = Sto1
-            ExtensBil2Ok = Sto2
+            ExtensBil1Ok = SauvBil1
+            ExtensBil2Ok = SauvBil2
             GroupBilPrêt = False
         End If
     End Sub
