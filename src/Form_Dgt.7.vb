@@ -248,19 +248,19 @@ Partial Public Class Form_Dgt
     ''' </summary>
     Private Sub Colorer_LblVAttrib_NF_2()
 
-        Dim Ircc As Integer
+        Dim Rang As Integer
         Dim top As Label
 
-        For Ircc = 0 To ClsVac.RangDerAct
-            If IndexCombAcq(Ircc) > -1 Then
-                top = Me.LblVAttrib_NF(IndexCombAcq(Ircc))
+        For Rang = 0 To ClsVac.RangDerAct
+            If IndexCombAcq(Rang) > -1 Then
+                top = Me.LblVAttrib_NF(IndexCombAcq(Rang))
 
-                top.BackColor = ColorPoints(Ircc)
+                top.BackColor = ColorPoints(Rang)
                 top.ForeColor = Drawing.Color.Black
 
                 top = Nothing
             End If
-        Next Ircc
+        Next Rang
     End Sub
 
     'Colorer_LblVAttrib_NF

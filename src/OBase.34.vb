@@ -357,11 +357,11 @@ Partial Module OBase
         End Function
 
         Public Function CptConsec_PourFormYllTry(Col As Integer, Lin As Integer, TypC As Integer) As Integer
-            Dim lid As Integer
+            Dim IdTask As Integer
             ' Inside the window the trial solution decides whether this is an Id_TouVa cell;
             ' outside, the current plan does.
-            If Col >= PremKoyll And Col <= DernKoyll Then lid = SolTry.KolPln(Col, Lin) Else lid = LLcPln(Col, Lin).IdTask
-            If lid = ClsVac.Id_TouVa Then Return 0
+            If Col >= PremKoyll And Col <= DernKoyll Then IdTask = SolTry.KolPln(Col, Lin) Else IdTask = LLcPln(Col, Lin).IdTask
+            If IdTask = ClsVac.Id_TouVa Then Return 0
 
             Dim NbrConsec As Integer = ConsecEnAmontTry(Col, Lin)
             If Col > NbrConsec Then

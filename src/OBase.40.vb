@@ -524,15 +524,15 @@ Partial Module OBase
         Private Function TropDeWELC_Deep(ByVal iCol As Integer, ByRef StcKol As List(Of Integer)) As Boolean
             'Compte dans l'historique et dans STckol
             If My_Settings_OptyMaxDeWELC = True And (JrsPln(iCol).DayOfWeek = DayOfWeek.Sunday) Then ' Col. 'dimanche-samedi'
-                Dim ctn3 As Integer
+                Dim NbrWEConsec As Integer
                 For k As Integer = 0 To LiDYllMax - 1
                     If StcKol(k) = ClsVac.Id_TouVa Then
-                        ctn3 = 0
+                        NbrWEConsec = 0
                         ' Step -7 lands on the same weekday each earlier week, down to PremKoyll.
-                        ' ctn3 counts a run of consecutive leave weekends and drops to 0 on any
+                        ' NbrWEConsec counts a run of consecutive leave weekends and drops to 0 on any
                         ' break, so a run longer than the limit anywhere in the range blocks, not
                         ' just the latest one. Example: limit 2 with leave on iCol, iCol - 7 and
-                        ' iCol - 14 gives ctn3 = 3 > 2 and returns True.
+                        ' iCol - 14 gives NbrWEConsec = 3 > 2 and returns True.
                         For i As Integer = iCol To PremKoyll Step -7
                             With LLcPln(i, k)
                                 If My_Settings_FullWE Then
@@ -540,21 +540,21 @@ Partial Module OBase
                                     ' for the weekend to count. This reads the column just before
                                     ' i, which lies before PremKoyll when i reaches it.
                                     If (.IdTask = ClsVac.Id_TouVa) = True And LLcPln(i - 1, k).IdTask = ClsVac.Id_TouVa Then
-                                        ctn3 += 1
+                                        NbrWEConsec += 1
                                     Else
-                                        ctn3 = 0
+                                        NbrWEConsec = 0
                                     End If
                                 Else
                                     If (LLcPln(i, k).IdTask = ClsVac.Id_TouVa) = True Then
-                                        ctn3 += 1
+                                        NbrWEConsec += 1
                                     Else
-                                        ctn3 = 0
+                                        NbrWEConsec = 0
                                     End If
                                 End If
                             End With
                             ' The limit comes from the diagram of each line through IdDgt_Lin, so
                             ' lines can have different limits.
-                            If ctn3 > ClsDgt.lstDgt(IdDgt_Lin(k)).MyxDeWELC Then Return True
+                            If NbrWEConsec > ClsDgt.lstDgt(IdDgt_Lin(k)).MyxDeWELC Then Return True
                         Next
                     End If
                 Next

@@ -652,23 +652,23 @@ Partial Module OBase
 
             Dim LaVac As Integer = 1 '% élimination vacation "..."
             Dim RfrVac As New Stc_Vac
-            Dim Fivp As Integer
+            Dim NoFic As Integer
 
             ActivéeDans_SonRep_RePlan = False
             If My.Computer.FileSystem.FileExists(FiVacExt) Then
-                Fivp = FreeFile()
-                FileOpen(Fivp, FiVacExt, OpenMode.Binary, , , Taille_StcVac)
+                NoFic = FreeFile()
+                FileOpen(NoFic, FiVacExt, OpenMode.Binary, , , Taille_StcVac)
                 Dim NBvac As Integer
                 ' Binary mode positions are byte offsets, so record vc starts at 1 + (vc - 1) *
                 ' Taille_StcVac; with a 5000-byte record, record 3 starts at byte 10001.
                 NBvac = CInt(FileLen(FiVacExt) / Taille_StcVac)
                 For vc As Integer = 1 To NBvac
-                    FileGet(Fivp, RfrVac, 1 + (vc - 1) * Taille_StcVac)
+                    FileGet(NoFic, RfrVac, 1 + (vc - 1) * Taille_StcVac)
                     If String.Equals(RfrVac.NomVac.Trim(Chr(32)), VNom.Trim(Chr(32))) Then
                         If RfrVac.ActivéeDansRep_RePlan(SonRep_RePlan) Then ActivéeDans_SonRep_RePlan = True : Exit For
                     End If
                 Next
-                FileClose(Fivp)
+                FileClose(NoFic)
             End If
         End Function
 
