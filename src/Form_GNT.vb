@@ -859,8 +859,8 @@ Public Class Form_GNT
                     If New_IdPrs > -1 Then
                         GntId.VacPrs(New_IdPrs).Requis = 1
                     End If
-                    ' 20 is the number of rows available.
-                    If GntId.NbrDeReq <= 20 Then
+                    ' TAI_MaxitMaxit is the number of PrsReq slots that MisEnReq fills.
+                    If GntId.NbrDeReq <= OBase.TAI_MaxitMaxit Then
                         GntId.MisEnReq()
                         OBase.ClsGnt.Enreg_EltGnt(OBase.ClsGnt.Id_Gnt)
                         UpDoMinReq.Maximum = CDec(GntId.NbrDeReq)
@@ -2173,7 +2173,7 @@ Public Class Form_GNT
         ' 19 with this task at 1; raising it to 3 gives 21 and is refused.
         Dim RequisAv As Integer = GntId.VacPrs(No).Requis
         GntId.VacPrs(No).Requis = Convert.ToInt32(UpDoV(No).Value)
-        If (GntId.NbrDeReq - RequisAv + GntId.VacPrs(No).Requis) > 20 Then
+        If (GntId.NbrDeReq - RequisAv + GntId.VacPrs(No).Requis) > OBase.TAI_MaxitMaxit Then
             GntId.VacPrs(No).Requis = RequisAv
             ' Resetting the box with SaisieActive off keeps UpDoV_change from running again.
             SaisieActive = False
@@ -2243,7 +2243,7 @@ Public Class Form_GNT
         If Old_IdPrs > -1 Then
             Dim RequisAv As Integer = GntId.VacPrs(Old_IdPrs).Requis
             GntId.VacPrs(Old_IdPrs).Requis = Convert.ToInt32(UpDoV(No).Value)
-            If (GntId.NbrDeReq - RequisAv + GntId.VacPrs(Old_IdPrs).Requis) > 20 Then
+            If (GntId.NbrDeReq - RequisAv + GntId.VacPrs(Old_IdPrs).Requis) > OBase.TAI_MaxitMaxit Then
                 GntId.VacPrs(Old_IdPrs).Requis = RequisAv
                 SaisieActive = False
                 UpDoV(No).Value = CDec(RequisAv)

@@ -74,7 +74,7 @@ Partial Module OBase
 
             ' Slots after the last active duty code are cleared, so staff of codes no longer
             ' active do not stay in the record.
-            For i1 As Int32 = lstPrv.Count To 19
+            For i1 As Int32 = lstPrv.Count To TAI_MaxitMaxit - 1
                 RefGnt.VacPrs(i1).Init("")
             Next
 
@@ -101,7 +101,7 @@ Partial Module OBase
             Else
                 RefGnt.NomGnt = RefGnt.NomGnt.Trim(" "c)
             End If
-            For k As Int32 = 0 To 19
+            For k As Int32 = 0 To TAI_MaxitMaxit - 1
                 RefGnt.VacPrs(k).NomPrs = (RefGnt.VacPrs(k).NomPrs).Trim(" "c)
             Next
         End Sub
