@@ -85,7 +85,7 @@ Partial Module OBase
             RefGnt.NomGnt = GntPrime(i)
         End Sub
         Public Sub Ecrire_GntNoms()
-            For i As Int32 = 0 To 9
+            For i As Int32 = 0 To NbrGntPrime - 1
                 ' lstGnt(i) is passed ByRef, so VB writes the changed copy back through the list
                 ' indexer. The list must hold at least ten templates.
                 Ecrire_NomGnt(lstGnt(i), i)
@@ -96,7 +96,7 @@ Partial Module OBase
             RefGnt.IdLst = IdL
             ' The first ten records are the prime templates, whose names are always reset from
             ' GntPrime. Other names are only trimmed, so comparisons ignore padding.
-            If RefGnt.IdLst < 10 Then
+            If RefGnt.IdLst < NbrGntPrime Then
                 RefGnt.NomGnt = GntPrime(RefGnt.IdLst)
             Else
                 RefGnt.NomGnt = RefGnt.NomGnt.Trim(" "c)
@@ -158,11 +158,11 @@ Partial Module OBase
         'détermine le rang de la Gnt dans la liste chronologique
         Private Function GntChronoId(ByRef RefGnt As Stc_Gnt) As Int32
             ' Positions 0 to 9 hold the prime templates, so the name-ordered search starts at 10.
-            Dim k0 As Int32 = 10            '10 ème element car Gnt prime préalablement ordonnées 
+            Dim k0 As Int32 = NbrGntPrime            '10 ème element car Gnt prime préalablement ordonnées 
 
             ' Returns the first position whose name sorts after the new one, or Count to append.
             ' With "B", "D", "F" at 10 to 12, "C" gives 11.
-            For k As Int32 = 10 To lstGnt.Count - 1
+            For k As Int32 = NbrGntPrime To lstGnt.Count - 1
                 If (String.Compare(RefGnt.NomGnt, lstGnt(k).NomGnt) = -1) Then
                     Exit For
                 Else
@@ -174,7 +174,7 @@ Partial Module OBase
         Public Sub AjoutGnt(ByRef RefGnt As Stc_Gnt)
             ' Index 10 keeps the name from being replaced by a prime name. Enreg_FiGnt renumbers
             ' IdLst when the whole list is saved.
-            MisAuxNormes(RefGnt, 10)
+            MisAuxNormes(RefGnt, NbrGntPrime)
             Id_Gnt = GntChronoId(RefGnt)
             lstGnt.Insert(Id_Gnt, RefGnt)
             Enreg_FiGnt()
@@ -383,7 +383,7 @@ Partial Module OBase
             If My.Computer.FileSystem.FileExists(Nom_FiGnt) Then
                 FileOpen(No_FiGnt, Nom_FiGnt, OpenMode.Binary, , , Taille_StcGnt)
                 ' This assumes the file begins with the ten prime records written by Créer_FiGnt.
-                For i As Int32 = 0 To 9
+                For i As Int32 = 0 To NbrGntPrime - 1
                     FileGet(No_FiGnt, Gnt, 1 + i * Taille_StcGnt)
                     MisAuxNormes(Gnt, i)
                     FilePut(No_FiGnt, Gnt, 1 + i * Taille_StcGnt)
@@ -414,7 +414,7 @@ Partial Module OBase
             If Not My.Computer.FileSystem.FileExists(Nom_FiGnt) Then
                 ' A new file starts with the ten prime templates.
                 FileOpen(No_FiGnt, Nom_FiGnt, OpenMode.Binary, , , Taille_StcGnt)
-                For i As Int32 = 0 To 9
+                For i As Int32 = 0 To NbrGntPrime - 1
                     Gnt.Init(GntPrime(i))
                     FilePut(No_FiGnt, Gnt, 1 + i * Taille_StcGnt)
                 Next
