@@ -398,9 +398,7 @@ Partial Module OBase
                 ' Returns True if any column in PremKoall to DernKoall is flexible (ModAVoW).
                 ' FlexInOneHasChanged reports whether this result differs from the previous
                 ' call.
-                Dim PremCoLAY As Integer = PremKoall
-                Dim DernCoLAY As Integer = DernKoall
-                For CColLay As Integer = PremCoLAY To DernCoLAY
+                For CColLay As Integer = PremKoall To DernKoall
                     If ClsGnt.lstGnt(IdGnt_Col(CColLay)).ModAVoW Then
                         ' The change flag is computed before LastFlexInOne is overwritten.
                         ' Otherwise it would compare the new value with itself.

@@ -562,11 +562,9 @@ Partial Public Class Form_Dgt
 
     Private Function Index_UpDo_MAD(ByRef Sender As Object) As Integer
 
-        Dim DerAct As Integer = ClsVac.RangDerAct
-
         ' Only indices 0 to ClsVac.RangDerAct are searched, so a spinner created beyond that rank
         ' is never matched and its edits are dropped (-1).
-        For Index As Integer = 0 To DerAct
+        For Index As Integer = 0 To ClsVac.RangDerAct
 
             If UpDo_MAD_Name(Index) = Sender.name Then Return Index
 

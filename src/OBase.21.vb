@@ -120,8 +120,7 @@ Partial Module OBase
         End Sub
         Public Function VisOtt_isCompOtt(ByVal Lin As Integer) As Boolean
             ' Both sides are in minutes. Example: 7 h 30 gives 450.
-            Dim Rst As Boolean = CptVisOtt(Lin) = ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.hr * 60 + ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.mn
-            Return Rst
+            Return CptVisOtt(Lin) = ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.hr * 60 + ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.mn
         End Function
         Public Sub CptVisOtt_EstCompOtt(ByVal Lin As Integer)
             With ClsDgt.lstDgt(IdDgt_Lin(Lin))

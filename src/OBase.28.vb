@@ -488,9 +488,7 @@ Partial Module OBase
 
         Public Function Compt_VacIndisp(Lin As Integer) As Integer
             Dim CptVac As Integer = 0
-            Dim Preco As Integer = ClsBlp.PreColOtt
-            Dim Derco As Integer = ClsBlp.DerColOtt
-            For Colo = Preco To Derco
+            For Colo = ClsBlp.PreColOtt To ClsBlp.DerColOtt
                 ' Only unavailable cells count, each as the task's HTGlobal plus the cell's
                 ' ComptAnn. Between INIT_LLcNoDispAnn and RESTIT_LLcNoDisp, those cells hold
                 ' Id_TouVa and 0.
@@ -504,10 +502,8 @@ Partial Module OBase
 
         Public Function Compt_VacExterne(Lin As Integer) As Integer
             Dim CptVac As Integer = 0
-            Dim Preco As Integer = ClsBlp.PreColOtt
-            Dim Derco As Integer = ClsBlp.DerColOtt
 
-            For Colo = Preco To Derco
+            For Colo = ClsBlp.PreColOtt To ClsBlp.DerColOtt
                 If LLcPln(Colo, Lin).Externe Then
                     CptVac = CptVac + (ClsVac.lstVac(LLcPln(Colo, Lin).IdTask).HTGlobal + LLcPln(Colo, Lin).ComptAnn)
                 End If

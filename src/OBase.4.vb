@@ -217,8 +217,7 @@ Partial Module OBase
             SemDuCyc(Today.AddDays((IdCombOtt - (CyclADispPourForm - PostCyclePourForm)) * JrsParCyc), 1)
             ' Adding JrsParCyc before Mod keeps the result positive for days up to one cycle
             ' before DayBlot. For example, 3 days before with 28-day cycles gives 26.
-            Dim ResRang As Integer = CInt(((DateDiff(DateInterval.Day, DayBlot, CeJour) + JrsParCyc) Mod JrsParCyc) + 1)
-            Return ResRang
+            Return CInt(((DateDiff(DateInterval.Day, DayBlot, CeJour) + JrsParCyc) Mod JrsParCyc) + 1)
         End Function
 
         'Renvoie l'index du détenu DgtRef dans le bloc, -1 s'il n'y est pas :
