@@ -110,8 +110,8 @@ Partial Module OBase
                         table.SetWidths(colWidths)
                         Dim DebNomFic As String = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
 
-                        Dim kal As New PdfPCell(New Phrase(DebNomFic.Substring(0, DebNomFic.Length - 1)))
-                        table.AddCell(AjustTextToCell(kal, writer, Mrg, System.Drawing.FontStyle.Regular, BaseColor.BLACK, WDC1))
+                        Dim titreGch As New PdfPCell(New Phrase(DebNomFic.Substring(0, DebNomFic.Length - 1)))
+                        table.AddCell(AjustTextToCell(titreGch, writer, Mrg, System.Drawing.FontStyle.Regular, BaseColor.BLACK, WDC1))
 
 
                         For Col As Int32 = PColAVisu To DColAVisu
