@@ -182,7 +182,7 @@ Partial Public Class Form_ANT
             ' With no rows, the whole bottom group stays hidden.
             .Visible = LiDAllMax > 0
         End With
-        Me.Controls.Add(CType(Lbl_TitrEcarTot, Control))
+        Me.Controls.Add(Lbl_TitrEcarTot)
         AddHandler Lbl_TitrEcarTot.MouseClick, AddressOf Lbl_TitrEcarTot_Clicked
 
         Lbl_EcarTot = New Label
@@ -198,7 +198,7 @@ Partial Public Class Form_ANT
             .Text = ""
             .Visible = LiDAllMax > 0
         End With
-        Me.Controls.Add(CType(Lbl_EcarTot, Control))
+        Me.Controls.Add(Lbl_EcarTot)
 
 
 
@@ -217,7 +217,7 @@ Partial Public Class Form_ANT
 
         End With
 
-        Me.Controls.Add(CType(Lbl_TitrEcarZon, Control))
+        Me.Controls.Add(Lbl_TitrEcarZon)
 
         Lbl_TotEcarZon = New Label
         With Lbl_TotEcarZon
@@ -235,7 +235,7 @@ Partial Public Class Form_ANT
 
             .Visible = LiDAllMax > 0
         End With
-        Me.Controls.Add(CType(Lbl_TotEcarZon, Control))
+        Me.Controls.Add(Lbl_TotEcarZon)
 
         '###########   Bttn_Stats   #   Bttn_Caler   #   Bttn_CopIni   #   Bttn_IniPar   ##################
 
@@ -257,7 +257,7 @@ Partial Public Class Form_ANT
         End With
         AddHandler Bttn_Stats.MouseClick, AddressOf Bttn_Stats_Clicked
         AddHandler Bttn_Stats.Paint, AddressOf Bttn_Paint3D
-        Me.Controls.Add(CType(Bttn_Stats, Control))
+        Me.Controls.Add(Bttn_Stats)
 
         Bttn_Caler = New Button
         With Bttn_Caler
@@ -279,7 +279,7 @@ Partial Public Class Form_ANT
 
         AddHandler Bttn_Caler.MouseClick, AddressOf Bttn_Caler_Clicked
         AddHandler Bttn_Caler.Paint, AddressOf Bttn_Paint3D
-        Me.Controls.Add(CType(Bttn_Caler, Control))
+        Me.Controls.Add(Bttn_Caler)
 
         Bttn_CopIni = New Button
         With Bttn_CopIni
@@ -299,7 +299,7 @@ Partial Public Class Form_ANT
         End With
         AddHandler Bttn_CopIni.MouseClick, AddressOf Bttn_CopIni_Clicked
         AddHandler Bttn_CopIni.Paint, AddressOf Bttn_Paint3D
-        Me.Controls.Add(CType(Bttn_CopIni, Control))
+        Me.Controls.Add(Bttn_CopIni)
 
         ' Centres Bttn_IniPar in the space between Bttn_Caler and Bttn_CopIni. For example, Caler
         ' at X=100 and width 30 with CopIni at X=200 gives (100 - 60) \ 2 = 20, placing IniPar at
@@ -325,7 +325,7 @@ Partial Public Class Form_ANT
 
         AddHandler Bttn_IniPar.MouseClick, AddressOf Bttn_Inipar_Clicked
         AddHandler Bttn_IniPar.Paint, AddressOf Bttn_Paint3D
-        Me.Controls.Add(CType(Bttn_IniPar, Control))
+        Me.Controls.Add(Bttn_IniPar)
 
     End Sub
     ''' <summary>
