@@ -132,7 +132,7 @@ Partial Module OBase
                             Dim TexttitreGch As String
                             ' Cuts off the first Rep_RePlan.Length characters of RepDeSession.
                             ' RepDeSession must start with a prefix at least that long.
-                            TexttitreGch = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+                            TexttitreGch = RepDeSession.Remove(0, Rep_RePlan.Length)
                             ' Drops the last character. An empty remainder would throw here and
                             ' end the export through the Catch.
                             Dim titreGch As New PdfPCell(New Phrase(TexttitreGch.Substring(0, TexttitreGch.Length - 1)))

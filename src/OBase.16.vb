@@ -30,7 +30,7 @@ Partial Module OBase
                 End With
                 ' Strips the Rep_RePlan prefix, then the next line drops the last character; an
                 ' empty remainder makes Substring throw.
-                Dim st As String = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+                Dim st As String = RepDeSession.Remove(0, Rep_RePlan.Length)
                 .Cells(1, 1) = st.Substring(0, st.Length - 1)
                 .Columns(DerColExc_PourALL + 1).ColumnWidth = Math.Round((10 * My.Settings.LarCellExcel) / 12)
                 With .Cells(1, DerColExc_PourALL + 1)

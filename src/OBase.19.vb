@@ -108,7 +108,7 @@ Partial Module OBase
                         Dim WDC2 As Single = (colWidths(NbrCol - 1) / nbr) * WD_Doc * table.WidthPercentage / 100
 
                         table.SetWidths(colWidths)
-                        Dim DebNomFic As String = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+                        Dim DebNomFic As String = RepDeSession.Remove(0, Rep_RePlan.Length)
 
                         Dim titreGch As New PdfPCell(New Phrase(DebNomFic.Substring(0, DebNomFic.Length - 1)))
                         table.AddCell(AjustTextToCell(titreGch, writer, Mrg, System.Drawing.FontStyle.Regular, BaseColor.BLACK, WDC1))

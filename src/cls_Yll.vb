@@ -27,7 +27,7 @@ Partial Module OBase
             ' Drops as many leading characters of RepDeSession as Rep_RePlan has, and the next
             ' line drops the last character. CodTem must hold at least one character, or Substring
             ' throws.
-            CodTem = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+            CodTem = RepDeSession.Remove(0, Rep_RePlan.Length)
             RefAppExcel.Cells(1, 1) = CodTem.Substring(0, CodTem.Length - 1)
 
             RefAppExcel.Columns(DerColExc_PourYLL + 1).ColumnWidth = System.Math.Round(10 * My.Settings.LarCellExcel / 12)
