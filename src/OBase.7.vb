@@ -335,13 +335,13 @@ Partial Module OBase
             Else
                 Nom_FiQuo = RepDeSession & NomFic.Trim(" "c) & Extens_FiQty
             End If
-            Dim Vn As Integer = 0
+            Dim UnEntier As Integer = 0
             Dim StcQuo As New Stc_Quo
             StcQuo.Init("...")
             ' Same stride rule: Len(StcQuo) plus 2 * 99 * 4 = 792 bytes. Every quota record starts
             ' at byte 1 + (k - 1) * Taille_StcQuo, so the third record starts at 1 + 2 *
             ' Taille_StcQuo.
-            Taille_StcQuo = Len(StcQuo) + (2 * 99) * Len(Vn)
+            Taille_StcQuo = Len(StcQuo) + (2 * 99) * Len(UnEntier)
             No_FiQuo = FreeFile()
             ' A new file gets one default quota per shift, named after it and in lstVac order, so
             ' the first Compatible check matches.
