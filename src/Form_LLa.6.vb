@@ -8,7 +8,7 @@ Partial Public Class Form_LLa
     ''' the user confirms; otherwise the combo goes back to the cell's current task.
     ''' </summary>
     Private Sub ComboVac_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboVac.SelectedIndexChanged
-        Dim Wx As Integer
+        Dim IdVac As Integer
         Dim OkCompt As Boolean = False
 
         If SaisieActive = True Then
@@ -21,19 +21,19 @@ Partial Public Class Form_LLa
                         ' Item text is TextAmplitudeVac(index) followed by the task name, so the
                         ' prefix is cut off before the lookup; a 6-character prefix in a
                         ' 14-character item leaves the last 8 characters.
-                        Wx = ClsVac.Index_LstVac(ComboVac.Text.Substring(TextAmplitudeVac(ComboVac.SelectedIndex).Length, ComboVac.Text.Length - TextAmplitudeVac(ComboVac.SelectedIndex).Length))
+                        IdVac = ClsVac.Index_LstVac(ComboVac.Text.Substring(TextAmplitudeVac(ComboVac.SelectedIndex).Length, ComboVac.Text.Length - TextAmplitudeVac(ComboVac.SelectedIndex).Length))
 
                         ' Rules are only checked for an available person; for an unavailable one
                         ' any task is accepted without asking.
                         If .DDispo = True Then
-                            If ClsAll.EstOffBan(ColCellEC, LinCellEC, Wx) = False Then
-                                If ClsAll.ComptColOk_m(ColCellEC, LinCellEC, Wx) = True Then
+                            If ClsAll.EstOffBan(ColCellEC, LinCellEC, IdVac) = False Then
+                                If ClsAll.ComptColOk_m(ColCellEC, LinCellEC, IdVac) = True Then
                                     OkCompt = True
                                 End If
                             Else
                                 ' A banned task only shows the message; OkCompt stays False, so
                                 ' the user is still offered to keep it below.
-                                MonDial_Ok("", "[ " & ClsVac.lstVac(Wx).NomVac & " ] " & Ne_respecte_pas_les_règles_Txt, "", Ico_Finger)
+                                MonDial_Ok("", "[ " & ClsVac.lstVac(IdVac).NomVac & " ] " & Ne_respecte_pas_les_règles_Txt, "", Ico_Finger)
                             End If
                         Else
                             OkCompt = True
@@ -54,7 +54,7 @@ Partial Public Class Form_LLa
                                 End If
                             End If
 
-                            .IdTask = Wx
+                            .IdTask = IdVac
                             ' An available person's choice is marked as both forced and external;
                             ' for an unavailable one both are cleared.
                             .Forced = .DDispo

@@ -697,8 +697,8 @@ Partial Module OBase
             'Elle sert au calcul de l'alerte d'affichage et aux Statistiques. Positif.
             Dim cpt As Integer = 0
 
-            Dim tmp1 As Integer = PreColRet
-            Dim tmp2 As Integer = DerColRet
+            Dim PreCol As Integer = PreColRet
+            Dim DerCol As Integer = DerColRet
             ' The loop lets a case hand over to another through Continue While when CyclePartiel
             ' is False: 1 goes to 2, 4 to 5 and 6 to 0. Exit While ends the loop after one counted
             ' pass.
@@ -706,7 +706,7 @@ Partial Module OBase
                 ' An unlisted ChoixZone adds nothing and returns 0.
                 Select Case ChoixZone
                     Case 0 'On recherche les Cp de la Zone Entière
-                        For col = tmp1 To tmp2
+                        For col = PreCol To DerCol
                             With LLcPln(col, lin)
                                 If AfficheCP And Not .DDispo _
                                 Or AffichExt And .Externe _
@@ -774,7 +774,7 @@ Partial Module OBase
                         End If
 
                     Case 5 'On recherche les Cp de la Zone Entière
-                        For col = tmp1 To tmp2
+                        For col = PreCol To DerCol
                             With LLcPln(col, lin)
                                 If AfficheCP And Not .DDispo _
                                 Or AffichExt And .Externe _

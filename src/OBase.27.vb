@@ -889,13 +889,13 @@ Partial Module OBase
 
       Dim NewValLng As Int64
       Dim NewVal As String
-      Dim weal As String = My_Settings_MaxSolChe.ToString
+      Dim RépDéf As String = My_Settings_MaxSolChe.ToString
 
       If NumDeSolFound >= My_Settings_MaxSolChe Then
         ' The dialog opens 10 px to the right of FormCop and 5 px below its top edge.
         If FormCop IsNot Nothing Then DIAPosX = FormCop.Location.X + FormCop.Size.Width + 10 : DIAPosY = FormCop.Location.Y + 5
 
-        NewVal = MonDial_MoreSol("", Message_Attente, LBase.Combien_de_sol_Txt, Ico_Attente, weal)
+        NewVal = MonDial_MoreSol("", Message_Attente, LBase.Combien_de_sol_Txt, Ico_Attente, RépDéf)
 
         If IsNumeric(NewVal) Then
           ' A number longer than 10 characters is replaced by the remaining headroom before CLng,

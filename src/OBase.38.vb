@@ -117,14 +117,14 @@ Partial Module OBase
         ''' nothing is shown.
         ''' </summary>
         Public Function EstOffBan_v(col As Integer, Lin As Integer) As Boolean
-            Dim NiD As Integer = LLcPln(col, Lin).IdTask
-            If NiD = ClsVac.Id_TouVa Then Return False
+            Dim IdTask As Integer = LLcPln(col, Lin).IdTask
+            If IdTask = ClsVac.Id_TouVa Then Return False
             If Not LLcPln(col + 1, Lin).Planif Then
-                If ClsVac.lstVac(NiD).Deborde Then Return True
+                If ClsVac.lstVac(IdTask).Deborde Then Return True
             End If
 
             If col >= ClsByc.PreColOtt And col <= ClsByc.DerColOtt Then
-                With ClsVac.lstVac(NiD)
+                With ClsVac.lstVac(IdTask)
                     For ndx2 = 0 To .NivBanOp
                         For ndx3 = 0 To 1
                             If Not LLcPln(col + (ndx3 - 2), Lin).IdTask = ClsVac.Id_TouVa And .Papos(ndx2).AJmoins(ndx3).CteVac <> "..." Then
@@ -143,7 +143,7 @@ Partial Module OBase
                     Next
                 End With
             ElseIf col < ClsByc.PreColOtt Then
-                With ClsVac.lstVac(NiD)
+                With ClsVac.lstVac(IdTask)
                     For ndx2 = 0 To .NivBanOp
                         For ndx3 = 3 To 4
                             If Not LLcPln(col + (ndx3 - 2), Lin).IdTask = ClsVac.Id_TouVa And .Papos(ndx2).AJmoins(ndx3).CteVac <> "..." Then
@@ -156,7 +156,7 @@ Partial Module OBase
                 End With
 
             ElseIf col > ClsByc.DerColOtt Then
-                With ClsVac.lstVac(NiD)
+                With ClsVac.lstVac(IdTask)
                     For ndx2 = 0 To .NivBanOp
                         For ndx3 = 0 To 1
                             If Not LLcPln(col + (ndx3 - 2), Lin).IdTask = ClsVac.Id_TouVa And .Papos(ndx2).AJmoins(ndx3).CteVac <> "..." Then
@@ -172,24 +172,24 @@ Partial Module OBase
             ' col - 1 and col + 1 are read without the guards EstOffBan uses, so col must have a
             ' neighbour on each side.
             If Not LLcPln(col - 1, Lin).IdTask = ClsVac.Id_TouVa Then
-                If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).VacDeNuit = ClsVac.lstVac(NiD).VacDeNuit Then
-                    If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).ZoneRep > MnsParJour + ClsVac.lstVac(NiD).PoinDeb Then
+                If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).VacDeNuit = ClsVac.lstVac(IdTask).VacDeNuit Then
+                    If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).ZoneRep > MnsParJour + ClsVac.lstVac(IdTask).PoinDeb Then
                         Return True
                     End If
                 Else
-                    If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).ZoneRep + ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).Inactiv > MnsParJour + ClsVac.lstVac(NiD).PoinDeb Then
+                    If ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).ZoneRep + ClsVac.lstVac(LLcPln(col - 1, Lin).IdTask).Inactiv > MnsParJour + ClsVac.lstVac(IdTask).PoinDeb Then
                         Return True
                     End If
                 End If
             End If
 
             If Not LLcPln(col + 1, Lin).IdTask = ClsVac.Id_TouVa Then
-                If ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).VacDeNuit = ClsVac.lstVac(NiD).VacDeNuit Then
-                    If ClsVac.lstVac(NiD).ZoneRep > MnsParJour + ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).PoinDeb Then
+                If ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).VacDeNuit = ClsVac.lstVac(IdTask).VacDeNuit Then
+                    If ClsVac.lstVac(IdTask).ZoneRep > MnsParJour + ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).PoinDeb Then
                         Return True
                     End If
                 Else
-                    If ClsVac.lstVac(NiD).ZoneRep + ClsVac.lstVac(NiD).Inactiv > MnsParJour + ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).PoinDeb Then
+                    If ClsVac.lstVac(IdTask).ZoneRep + ClsVac.lstVac(IdTask).Inactiv > MnsParJour + ClsVac.lstVac(LLcPln(col + 1, Lin).IdTask).PoinDeb Then
                         Return True
                     End If
                 End If

@@ -807,21 +807,21 @@ SuivantnextIcxr:
 
             ' AtteintItés is reused: before this line it holds a leaf count, after it a
             ' percentage.
-            Dim lonj As Single = CSng(AtteintItés / MaximumItés * 100.0#)
+            Dim Pourcent As Single = CSng(AtteintItés / MaximumItés * 100.0#)
             ' Precision grows as the percentage shrinks: 2 decimals from 0.01, 3 from 0.001, 4
             ' from 0.0001, and below that the result is 0. Example: 7 of 12 gives 58.33.
-            If lonj < 0.01 Then
-                If lonj < 0.001 Then
-                    If lonj < 0.0001 Then
+            If Pourcent < 0.01 Then
+                If Pourcent < 0.001 Then
+                    If Pourcent < 0.0001 Then
                         AtteintItés = 0.0#
                     Else
-                        AtteintItés = Round(lonj, 4)
+                        AtteintItés = Round(Pourcent, 4)
                     End If
                 Else
-                    AtteintItés = Round(lonj, 3)
+                    AtteintItés = Round(Pourcent, 3)
                 End If
             Else
-                AtteintItés = Round(lonj, 2)
+                AtteintItés = Round(Pourcent, 2)
             End If
 
 
