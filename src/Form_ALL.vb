@@ -884,7 +884,7 @@ Public Class Form_ALL
             If VoirTotJ Or VoirTotN Then
                 ' Any LLcMaxMns other than 720 shows the label in the forced colours and returns
                 ' at once. The annex, reinforcement and red marks below are then skipped.
-                If ClsAll.LLcPln(iCol, iLin).LLcMaxMns > 720 Or ClsAll.LLcPln(iCol, iLin).LLcMaxMns < 720 Then
+                If ClsAll.LLcPln(iCol, iLin).LLcMaxMns > MaxMnsParJourForm Or ClsAll.LLcPln(iCol, iLin).LLcMaxMns < MaxMnsParJourForm Then
                     .BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnForced
                     .ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnForced
                     Exit Sub

@@ -203,7 +203,7 @@ Partial Public Class Form_LLa
     ''' </summary>
     Private Sub Colorer_LblMaxJour()
 
-        If ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns < 720 Or ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns > 720 Then
+        If ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns < MaxMnsParJourForm Or ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns > MaxMnsParJourForm Then
             LblDuréeLimite.BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnForced
             LblDuréeLimite.ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnForced
 
