@@ -130,7 +130,7 @@ Partial Public Class Form_COP
 
         ' These maximums are raised in code before any value is loaded. A NumericUpDown throws
         ' when given a Value above its Maximum, which defaults to 100.
-        UpDoMaxSolChe.Maximum = 1000000000
+        UpDoMaxSolChe.Maximum = LimMaxDeSolChe
         UpDoMaxSolRet.Maximum = 1000
 
         Old_UpDoMaxSolChe = 0

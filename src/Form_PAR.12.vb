@@ -1016,7 +1016,7 @@ Partial Public Class Form_PAR
                 My.Settings.MaxDeComb = NRab
 
                 ' The per-column limit is 100 times the setting, for example 500 gives 50000.
-                LimDeCombParKoll = My.Settings.MaxDeComb * 100
+                LimDeCombParKoll = My.Settings.MaxDeComb * MultiComb
 
                 Rafraichir_LblValComb(NRab)
 
@@ -1033,7 +1033,7 @@ Partial Public Class Form_PAR
         ' way as when scrolling.
         My.Settings.MaxDeComb = 500
 
-        LimDeCombParKoll = My.Settings.MaxDeComb * 100
+        LimDeCombParKoll = My.Settings.MaxDeComb * MultiComb
 
         Actu_TrackBarComb()
 

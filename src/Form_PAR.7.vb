@@ -643,7 +643,7 @@ Partial Public Class Form_PAR
         'Max comb=50 000
 
         If My.Settings.MaxDeComb < 1 Then My.Settings.MaxDeComb = 1
-        If My.Settings.MaxDeComb > 50000 Then My.Settings.MaxDeComb = 50000
+        If My.Settings.MaxDeComb > LimMaxDeComb Then My.Settings.MaxDeComb = LimMaxDeComb
         Select Case My.Settings.MaxDeComb
             Case <= 10
                 ValTemp = My.Settings.MaxDeComb

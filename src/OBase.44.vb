@@ -428,7 +428,7 @@ Partial Module OBase
         My_Settings_OptyMaxDeTouVa = My.Settings.OptyMaxDeTouVa And Not My.Settings.MyxDeTouVaStrict
         My_Settings_OptaStricDeTouVa = My.Settings.OptaMaxDeTouVa And My.Settings.MaxDeTouVaStrict
         My_Settings_OptyStricDeTouVa = My.Settings.OptyMaxDeTouVa And My.Settings.MyxDeTouVaStrict
-        LimDeCombParKoll = My.Settings.MaxDeComb * 100
+        LimDeCombParKoll = My.Settings.MaxDeComb * MultiComb
     End Sub
 #End Region
 
