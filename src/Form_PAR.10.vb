@@ -138,7 +138,7 @@ Partial Public Class Form_PAR
             Col -= 1 'elle dépasse d'un cran sinon
             Largeur_BttnDeRef = .PreferredSize.Width
             ' The stored width is capped at 130, matching the top of the zoom range.
-            If Largeur_BttnDeRef > 130 Then Largeur_BttnDeRef = 130
+            If Largeur_BttnDeRef > LarMaxBttnDeRef Then Largeur_BttnDeRef = LarMaxBttnDeRef
             Hauteur_BttnDeRef = .PreferredSize.Height
         End With
         Return Col
@@ -148,7 +148,7 @@ Partial Public Class Form_PAR
         If SaisieActive Then
             ' Maps the trackbar range onto a width of 30 to 130. Example: Value 50 of Maximum 100
             ' gives 30 + 50 = 80.
-            Largeur_BttnDeRef = 30 + (TrackBarZoomCell.Value * 100) / TrackBarZoomCell.Maximum
+            Largeur_BttnDeRef = LarMinBttnDeRef + (TrackBarZoomCell.Value * 100) / TrackBarZoomCell.Maximum
             TailleFont_BttnDeRef = NewTailleFont_BttnDeRef(Largeur_BttnDeRef)
             BttnLLcDeRefVis.Font = New Font("century", TailleFont_BttnDeRef, FontStyle.Regular)
             ' Final width is base + stretch percent of base + 2. Example: base 80, stretch 25

@@ -155,12 +155,12 @@ Partial Public Class Form_PAR
                 If ModAll Then
                     ' The stored width is clamped to 30..130 and the clamped value is written back
                     ' to My.Settings.
-                    If My.Settings.LarBttnFormAll > 130 Then My.Settings.LarBttnFormAll = 130
-                    If My.Settings.LarBttnFormAll < 30 Then My.Settings.LarBttnFormAll = 30
+                    If My.Settings.LarBttnFormAll > LarMaxBttnDeRef Then My.Settings.LarBttnFormAll = LarMaxBttnDeRef
+                    If My.Settings.LarBttnFormAll < LarMinBttnDeRef Then My.Settings.LarBttnFormAll = LarMinBttnDeRef
                     Largeur_BttnDeRef = My.Settings.LarBttnFormAll
                     ' This maps the 30..130 width onto the 0..100 track bar. For example, a width
                     ' of 95 gives Fix((95 - 30) / 100 * 100) = 65.
-                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormAll - 30) / 100 * TrackBarZoomCell.Maximum))
+                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormAll - LarMinBttnDeRef) / 100 * TrackBarZoomCell.Maximum))
 
                     ' The stretch value is clamped into the track bar range and written back to
                     ' the setting before assignment, because TrackBar.Value rejects out-of-range
@@ -169,12 +169,12 @@ Partial Public Class Form_PAR
                     If My.Settings.EtirCellA < TrackBarEtirCell.Minimum Then My.Settings.EtirCellA = TrackBarEtirCell.Minimum
                     TrackBarEtirCell.Value = My.Settings.EtirCellA
                 Else
-                    If My.Settings.LarBttnFormYll > 130 Then My.Settings.LarBttnFormYll = 130
-                    If My.Settings.LarBttnFormYll < 30 Then My.Settings.LarBttnFormYll = 30
+                    If My.Settings.LarBttnFormYll > LarMaxBttnDeRef Then My.Settings.LarBttnFormYll = LarMaxBttnDeRef
+                    If My.Settings.LarBttnFormYll < LarMinBttnDeRef Then My.Settings.LarBttnFormYll = LarMinBttnDeRef
                     Largeur_BttnDeRef = My.Settings.LarBttnFormYll
                     ' This uses the same 30..130 to 0..100 mapping as the All branch, but reads
                     ' the Yll settings.
-                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormYll - 30) / 100 * TrackBarZoomCell.Maximum))
+                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormYll - LarMinBttnDeRef) / 100 * TrackBarZoomCell.Maximum))
                     If My.Settings.EtirCellY > TrackBarEtirCell.Maximum Then My.Settings.EtirCellY = TrackBarEtirCell.Maximum
                     If My.Settings.EtirCellY < TrackBarEtirCell.Minimum Then My.Settings.EtirCellY = TrackBarEtirCell.Minimum
                     TrackBarEtirCell.Value = My.Settings.EtirCellY
