@@ -167,8 +167,7 @@ Partial Public Class Form_ANT
 
         'EcarTot --------------------
         Lbl_TitrEcarTot = New Label
-        Dim LblT = Lbl_TitrEcarTot
-        With LblT
+        With Lbl_TitrEcarTot
             .AutoSize = False
             ' Sits just under the last row. For example, with HMrg_Bord_Pln 10, 8 rows, row height
             ' 20 and gap 4, Y is 10 + 8 * 24 = 202.
