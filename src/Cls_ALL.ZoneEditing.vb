@@ -109,9 +109,9 @@ Partial Module OBase
         End Sub
         Public Sub CptVisOtt_EstCptShared()
             Zérotage = False : ModLinear = False
-            Dim Gn As Integer = Cpt_Shared()
+            Dim CptShared As Integer = Cpt_Shared()
             For i = 0 To LiDAllMax - 1
-                CptVisOtt(i) = Gn + (LLcPln(ClsBlp.DerColOtt, i).ComptT - LLcPln(DernKoall, i).ComptT)
+                CptVisOtt(i) = CptShared + (LLcPln(ClsBlp.DerColOtt, i).ComptT - LLcPln(DernKoall, i).ComptT)
             Next
         End Sub
         Public Sub CptVisOtt_Return()
@@ -120,8 +120,7 @@ Partial Module OBase
         End Sub
         Public Function VisOtt_isCompOtt(ByVal Lin As Integer) As Boolean
             ' Both sides are in minutes. Example: 7 h 30 gives 450.
-            Dim Rst As Boolean = CptVisOtt(Lin) = ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.hr * 60 + ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.mn
-            Return Rst
+            Return CptVisOtt(Lin) = ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.hr * 60 + ClsDgt.lstDgt(IdDgt_Lin(Lin)).CompOttAll.mn
         End Function
         Public Sub CptVisOtt_EstCompOtt(ByVal Lin As Integer)
             With ClsDgt.lstDgt(IdDgt_Lin(Lin))
@@ -506,7 +505,7 @@ Partial Module OBase
             Dim CptLin As Integer = 0
             Dim Numlin As Integer
             For Each EltDgtAll As Stc_Dgt In ClsDgt.lstDgt
-                Dim TyerzPrsetAjout As Boolean = False
+                Dim DgtTrouvé As Boolean = False
                 For NCol = 0 To ColMaxAll
                     'la démaarche consiste a rechercher pour chaque jour de la semaine la page blc du dgt : Dgt.GetPageBlcByDay i
                     'puis la ligne Lin : Clstab.search
@@ -514,12 +513,12 @@ Partial Module OBase
                     If Numlin > -1 Then
                         LLcPln(NCol, CptLin).Planif = True
                         ClsBlp.TabBlc(IndexOtt(NCol)).TabCll(IndexJour(NCol), Numlin).InitParLLc(LLcPln(NCol, CptLin))
-                        TyerzPrsetAjout = True
+                        DgtTrouvé = True
                     End If
                 Next
                 ' CptLin advances only for people found in at least one block, so plan rows are
                 ' packed without gaps.
-                If TyerzPrsetAjout Then CptLin += 1
+                If DgtTrouvé Then CptLin += 1
             Next
         End Sub
         Private Sub INIT_BackSol()

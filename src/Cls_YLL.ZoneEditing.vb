@@ -247,9 +247,9 @@ Partial Module OBase
             'V1.09
             Zérotage = False
             ModLinear = False
-            Dim Vaccrch As Integer = Cpt_Shared()
+            Dim CptShared As Integer = Cpt_Shared()
             For Mbr As Integer = 0 To LiDYllMax - 1
-                CptVisOtt(Mbr) = Vaccrch + LLcPln(ClsByc.DerColOtt, Mbr).ComptT - LLcPln(DernKoyll, Mbr).ComptT
+                CptVisOtt(Mbr) = CptShared + LLcPln(ClsByc.DerColOtt, Mbr).ComptT - LLcPln(DernKoyll, Mbr).ComptT
             Next
         End Sub
         Public Sub CptVisOtt_Return()
@@ -346,7 +346,7 @@ Partial Module OBase
             ' NbrColZone holds the last column index, not the count. PremKoyll 10 and DernKoyll 13
             ' give NbrColZone 3, so four columns. The previous width is kept in NbrColZonAnt for
             ' Echanger_ZoneSelect.
-            NbrColZone = CInt(DernKoyll - PremKoyll)
+            NbrColZone = DernKoyll - PremKoyll
             For Lin As Integer = 0 To LiDYllMax - 1
                 For Col As Integer = 0 To NbrColZone
                     With LLcPln(PremKoyll + Col, Lin)
@@ -364,7 +364,7 @@ Partial Module OBase
         Public Sub Couper_ZoneSelect()
             ReDim Copie_Zone(0 To DernKoyll - PremKoyll, 0 To LiDYllMax)
             NbrColZonAnt = NbrColZone
-            NbrColZone = CInt(DernKoyll - PremKoyll)
+            NbrColZone = DernKoyll - PremKoyll
             For Lin As Integer = 0 To LiDYllMax - 1
                 For Col As Integer = 0 To NbrColZone
                     With LLcPln(PremKoyll + Col, Lin)
@@ -386,7 +386,7 @@ Partial Module OBase
             ' The paste is clipped to the current selection. A 4-column clipboard pasted into a
             ' 2-column selection writes only columns 0 to 2 relative to PremKoyll.
             If PremKoyll + NbrColZone > DernKoyll Then
-                ColMaxi = CInt(DernKoyll - PremKoyll)
+                ColMaxi = DernKoyll - PremKoyll
             Else
                 ColMaxi = NbrColZone
             End If
@@ -648,26 +648,26 @@ Partial Module OBase
             End If
         End Sub
         Public Sub TabInitParPln()
-            Dim CptBib As Integer = 0
-            Dim IdBlc As Integer
-            Dim Condition As Boolean
+            Dim CptLin As Integer = 0
+            Dim Numlin As Integer
+            Dim DgtTrouvé As Boolean
             For Each ItmLstDgt As Stc_Dgt In ClsDgt.lstDgt
-                Condition = False
+                DgtTrouvé = False
                 For Col As Integer = 0 To ColMaxYll
                     ' The block is looked up only on Mondays, so its result applies to the rest of
                     ' that week.
                     If JrsPln(Col).DayOfWeek = DayOfWeek.Monday Then
-                        IdBlc = ClsByc.TabBlc(IndexOtt(Col)).Contient(ItmLstDgt)
+                        Numlin = ClsByc.TabBlc(IndexOtt(Col)).Contient(ItmLstDgt)
                     End If
-                    If IdBlc > -1 Then
-                        LLcPln(Col, CptBib).Planif = True
-                        ClsByc.TabBlc(IndexOtt(Col)).TabCll(IndexJour(Col), IdBlc).InitParLLc(LLcPln(Col, CptBib))
-                        Condition = True
+                    If Numlin > -1 Then
+                        LLcPln(Col, CptLin).Planif = True
+                        ClsByc.TabBlc(IndexOtt(Col)).TabCll(IndexJour(Col), Numlin).InitParLLc(LLcPln(Col, CptLin))
+                        DgtTrouvé = True
                     End If
                 Next
                 ' A grid line is used only by members who belong to a block, so the lines follow
                 ' lstDgt order without gaps.
-                If Condition Then CptBib = CptBib + 1
+                If DgtTrouvé Then CptLin = CptLin + 1
             Next
         End Sub
     End Class

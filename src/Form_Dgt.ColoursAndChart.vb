@@ -22,15 +22,15 @@ Partial Public Class Form_Dgt
         If ModAll Then
             ndgt = ClsAll.Lin_DgtAll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsAll.DgtLib(ndgt), Boolean)
-                DgS = CType(ClsAll.VADonc(ndgt), Boolean)
+                croissant = ClsAll.DgtLib(ndgt)
+                DgS = ClsAll.VADonc(ndgt)
             End If
         Else
             'CasYll
             ndgt = ClsYll.Lin_DgtYll(DgtId)
             If ndgt >= 0 Then
-                croissant = CType(ClsYll.DgtLib(ndgt), Boolean)
-                DgS = CType(ClsYll.VADonc(ndgt), Boolean)
+                croissant = ClsYll.DgtLib(ndgt)
+                DgS = ClsYll.VADonc(ndgt)
             End If
         End If
         Montrer_BttnCalerVAD()
@@ -206,14 +206,14 @@ Partial Public Class Form_Dgt
         If ModAll Then
             indx = ClsAll.Lin_DgtAll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsAll.DgtLib(indx), Boolean)
+                croissant = ClsAll.DgtLib(indx)
             End If
             BttnCalerVAD.Visible = My_Settings_OptaVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         Else
             'CasYll
             indx = ClsYll.Lin_DgtYll(DgtId)
             If indx >= 0 Then
-                croissant = CType(ClsYll.DgtLib(indx), Boolean)
+                croissant = ClsYll.DgtLib(indx)
             End If
             BttnCalerVAD.Visible = My_Settings_OptyVAD And croissant And EstPlanif And ClsVac.RangDerAct > -1
         End If
@@ -248,19 +248,19 @@ Partial Public Class Form_Dgt
     ''' </summary>
     Private Sub Colorer_LblVAttrib_NF_2()
 
-        Dim Ircc As Integer
+        Dim Rang As Integer
         Dim top As Label
 
-        For Ircc = 0 To ClsVac.RangDerAct
-            If IndexCombAcq(Ircc) > -1 Then
-                top = Me.LblVAttrib_NF(IndexCombAcq(Ircc))
+        For Rang = 0 To ClsVac.RangDerAct
+            If IndexCombAcq(Rang) > -1 Then
+                top = Me.LblVAttrib_NF(IndexCombAcq(Rang))
 
-                top.BackColor = ColorPoints(Ircc)
+                top.BackColor = ColorPoints(Rang)
                 top.ForeColor = Drawing.Color.Black
 
                 top = Nothing
             End If
-        Next Ircc
+        Next Rang
     End Sub
 
     'Colorer_LblVAttrib_NF
@@ -483,7 +483,7 @@ Partial Public Class Form_Dgt
             ' CoeffPersAff. With no shift rank, the previous bounds are kept.
             If ClsVac.RangDerAct > -1 Then
                 Chart1.Location = New System.Drawing.Point(BttnCalerVAD.Location.X - 4, BttnCalerVAD.Location.Y - CInt(8 * CoeffPersAff))
-                Chart1.Size = New System.Drawing.Size(CInt((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10),
+                Chart1.Size = New System.Drawing.Size((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10,
                                                   CInt((LblCptAttribués.Location.Y + LblCptAttribués.Size.Height) - BttnCalerVAD.Location.Y + Math.Round(18 * CoeffPersAff)))
             End If
         Else
@@ -625,7 +625,7 @@ Partial Public Class Form_Dgt
 
             If ClsVac.RangDerAct > -1 Then
                 Chart1.Location = New System.Drawing.Point(BttnCalerVAD.Location.X - 4, BttnCalerVAD.Location.Y - CInt(8 * CoeffPersAff))
-                Chart1.Size = New System.Drawing.Size(CInt((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10),
+                Chart1.Size = New System.Drawing.Size((PanelHebdo.Location.X + PanelHebdo.Size.Width) - BttnCalerVAD.Location.X + 10,
                                                       CInt((LblCptAttribués.Location.Y + LblCptAttribués.Size.Height) - BttnCalerVAD.Location.Y + Math.Round(18 * CoeffPersAff)))
             End If
         Else
@@ -673,7 +673,7 @@ Partial Public Class Form_Dgt
                     If ExtensVOk Then
                         Size = New System.Drawing.Size(Lar_Fiche, Hau_Fiche)
                     Else
-                        Size = New System.Drawing.Size(Lar_Fiche, CInt(Lbl_Compétences.Location.Y + 36))
+                        Size = New System.Drawing.Size(Lar_Fiche, Lbl_Compétences.Location.Y + 36)
                     End If
                 Else
                     'Affichage réduit sans PlanHebdo de cycle.
@@ -681,7 +681,7 @@ Partial Public Class Form_Dgt
                     If ExtensVOk Then
                         Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), Hau_Fiche)
                     Else
-                        Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), CInt(Lbl_Compétences.Location.Y + 36))
+                        Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), Lbl_Compétences.Location.Y + 36)
                     End If
                 End If
             Else
@@ -701,10 +701,10 @@ Partial Public Class Form_Dgt
                 ' When not planned, the height stops 46 below BttnExtensH and ExtensVOk has no
                 ' effect.
                 PanelHebdo.Visible = True
-                Size = New System.Drawing.Size(Lar_Fiche, CInt(BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46))
+                Size = New System.Drawing.Size(Lar_Fiche, BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46)
             Else
                 PanelHebdo.Visible = False
-                Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), CInt(BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46))
+                Size = New System.Drawing.Size(CInt(PanelHebdo.Location.X + BordDroit - (7 * CoeffPersAff)), BttnExtensH.Location.Y + BttnExtensH.Size.Height + 46)
             End If
 
         End If
@@ -713,9 +713,9 @@ Partial Public Class Form_Dgt
         ' measured from PanelVisOtt's X. When compact, it ends at BttnSupprDgt's right edge.
         If My.Settings.GestionDepend And ModAll Then
             If ExtensHOk Then
-                PanelDepend.Size = New System.Drawing.Size((CInt(Lar_Fiche - BordDroit) - PanelVisOtt.Location.X), PanelDepend.Size.Height)
+                PanelDepend.Size = New System.Drawing.Size(((Lar_Fiche - BordDroit) - PanelVisOtt.Location.X), PanelDepend.Size.Height)
             Else
-                PanelDepend.Size = New System.Drawing.Size(CInt(BttnSupprDgt.Location.X + BttnSupprDgt.Size.Width) - PanelDepend.Location.X, PanelDepend.Size.Height)
+                PanelDepend.Size = New System.Drawing.Size((BttnSupprDgt.Location.X + BttnSupprDgt.Size.Width) - PanelDepend.Location.X, PanelDepend.Size.Height)
             End If
         End If
 

@@ -8,7 +8,7 @@ Partial Public Class Form_LLa
     ''' the user confirms; otherwise the combo goes back to the cell's current task.
     ''' </summary>
     Private Sub ComboVac_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboVac.SelectedIndexChanged
-        Dim Wx As Integer
+        Dim IdVac As Integer
         Dim OkCompt As Boolean = False
 
         If SaisieActive = True Then
@@ -21,19 +21,19 @@ Partial Public Class Form_LLa
                         ' Item text is TextAmplitudeVac(index) followed by the task name, so the
                         ' prefix is cut off before the lookup; a 6-character prefix in a
                         ' 14-character item leaves the last 8 characters.
-                        Wx = ClsVac.Index_LstVac(ComboVac.Text.Substring(TextAmplitudeVac(ComboVac.SelectedIndex).Length, ComboVac.Text.Length - TextAmplitudeVac(ComboVac.SelectedIndex).Length))
+                        IdVac = ClsVac.Index_LstVac(ComboVac.Text.Substring(TextAmplitudeVac(ComboVac.SelectedIndex).Length, ComboVac.Text.Length - TextAmplitudeVac(ComboVac.SelectedIndex).Length))
 
                         ' Rules are only checked for an available person; for an unavailable one
                         ' any task is accepted without asking.
                         If .DDispo = True Then
-                            If ClsAll.EstOffBan(ColCellEC, LinCellEC, Wx) = False Then
-                                If ClsAll.ComptColOk_m(ColCellEC, LinCellEC, Wx) = True Then
+                            If ClsAll.EstOffBan(ColCellEC, LinCellEC, IdVac) = False Then
+                                If ClsAll.ComptColOk_m(ColCellEC, LinCellEC, IdVac) = True Then
                                     OkCompt = True
                                 End If
                             Else
                                 ' A banned task only shows the message; OkCompt stays False, so
                                 ' the user is still offered to keep it below.
-                                MonDial_Ok("", "[ " & ClsVac.lstVac(Wx).NomVac & " ] " & Ne_respecte_pas_les_règles_Txt, "", Ico_Finger)
+                                MonDial_Ok("", "[ " & ClsVac.lstVac(IdVac).NomVac & " ] " & Ne_respecte_pas_les_règles_Txt, "", Ico_Finger)
                             End If
                         Else
                             OkCompt = True
@@ -54,7 +54,7 @@ Partial Public Class Form_LLa
                                 End If
                             End If
 
-                            .IdTask = Wx
+                            .IdTask = IdVac
                             ' An available person's choice is marked as both forced and external;
                             ' for an unavailable one both are cleared.
                             .Forced = .DDispo
@@ -102,7 +102,7 @@ Partial Public Class Form_LLa
     ''' gives -20.
     ''' </summary>
     Private Sub CombExtraHr_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CombAnnexeHr.SelectedIndexChanged
-        Dim ItmX As Integer
+        Dim Hrs As Integer
         Dim OkCompt As Boolean
 
         If SaisieActive = True Then
@@ -112,15 +112,15 @@ Partial Public Class Form_LLa
                     ' either way.
                     If .Coll > 0 Then
                         If CombAnnexeHr.SelectedIndex > 13 Then
-                            ItmX = 13 - CombAnnexeHr.SelectedIndex
+                            Hrs = 13 - CombAnnexeHr.SelectedIndex
                             ' CombAnnexeMn.Text must be an integer or CInt throws.
-                            .ComptAnn = (ItmX * 60) - CInt(CombAnnexeMn.Text)
+                            .ComptAnn = (Hrs * 60) - CInt(CombAnnexeMn.Text)
                         ElseIf CombAnnexeHr.SelectedIndex < 13 Then
-                            ItmX = 12 - CombAnnexeHr.SelectedIndex
-                            .ComptAnn = (ItmX * 60) + CInt(CombAnnexeMn.Text)
+                            Hrs = 12 - CombAnnexeHr.SelectedIndex
+                            .ComptAnn = (Hrs * 60) + CInt(CombAnnexeMn.Text)
                         Else
-                            ItmX = 0
-                            .ComptAnn = (ItmX * 60) - CInt(CombAnnexeMn.Text)
+                            Hrs = 0
+                            .ComptAnn = (Hrs * 60) - CInt(CombAnnexeMn.Text)
                         End If
                     End If
                     OkCompt = ClsAll.ComptColOk_m(ColCellEC, LinCellEC, .IdTask)
@@ -153,25 +153,25 @@ Partial Public Class Form_LLa
     ''' minutes gives -150.
     ''' </summary>
     Private Sub CombExtraMn_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CombAnnexeMn.SelectedIndexChanged
-        Dim ItmX As String
-        Dim ItmY As String
+        Dim Hrs As String
+        Dim Mns As String
         Dim OkCompt As Boolean
 
         If SaisieActive = True Then
             If CombAnnexeMn.Items.Contains(CombAnnexeMn.Text) = True Then
 
-                ItmX = CombAnnexeHr.Text
-                ItmX = ItmX.Replace(" ", "")
-                ItmY = CombAnnexeMn.Text
-                ItmY = ItmY.Replace(" ", "")
+                Hrs = CombAnnexeHr.Text
+                Hrs = Hrs.Replace(" ", "")
+                Mns = CombAnnexeMn.Text
+                Mns = Mns.Replace(" ", "")
 
                 With ClsAll.LLcPln(ColCellEC, LinCellEC)
                     ' Here the guard is ColCellEC > 0, not .Coll > 0.
                     If ColCellEC > 0 Then
                         If CombAnnexeHr.SelectedIndex < 13 Then
-                            .ComptAnn = (CInt(ItmX) * 60) + CInt(ItmY)
+                            .ComptAnn = (CInt(Hrs) * 60) + CInt(Mns)
                         Else
-                            .ComptAnn = (CInt(ItmX) * 60) - CInt(ItmY)
+                            .ComptAnn = (CInt(Hrs) * 60) - CInt(Mns)
                         End If
                     End If
 
@@ -203,7 +203,7 @@ Partial Public Class Form_LLa
     ''' </summary>
     Private Sub Colorer_LblMaxJour()
 
-        If ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns < 720 Or ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns > 720 Then
+        If ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns < MaxMnsParJourForm Or ClsAll.LLcPln(ColCellEC, LinCellEC).LLcMaxMns > MaxMnsParJourForm Then
             LblDuréeLimite.BackColor = QlsClr.ThèmEnCours.BCoulFormAllBttnForced
             LblDuréeLimite.ForeColor = QlsClr.ThèmEnCours.FCoulFormAllBttnForced
 
