@@ -80,7 +80,7 @@ Partial Module BBase
                     ' The width is the name length plus 2, with a floor of 7; both are shifted by
                     ' AjustFontExcel. A 2-letter name with no adjustment gives 4, which is raised
                     ' to 7.
-                    larcll = CInt(Klsvac.LstVak(Klsvac.IdAptDansLstVak(i)).NomVac.Length) + 2 + AjustFontExcel
+                    larcll = Klsvac.LstVak(Klsvac.IdAptDansLstVak(i)).NomVac.Length + 2 + AjustFontExcel
                     If larcll < 7 + AjustFontExcel Then larcll = 7 + AjustFontExcel
                     RefAppExcel.Columns(DerColExc_PourALL + 5 + i).ColumnWidth = Math.Round(larcll * My.Settings.LarCellExcel / 12)
                     With RefAppExcel.Cells(1, DerColExc_PourALL + 5 + i)

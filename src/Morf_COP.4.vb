@@ -358,7 +358,7 @@ Partial Public Class Morf_COP
                 ' trackbar range must cover 1..46 or assigning Value throws. Math.Round rounds
                 ' halves to even, so both 150 and 250 give 20.
                 If My_Settings_SpeedADeep <= 10 Then
-                    TBarDurée.Value = CInt(My_Settings_SpeedADeep)
+                    TBarDurée.Value = My_Settings_SpeedADeep
                 ElseIf My_Settings_SpeedADeep <= 100 Then
                     TBarDurée.Value = CInt(9 + Math.Round(My_Settings_SpeedADeep / 10))
                 ElseIf My_Settings_SpeedADeep <= 1000 Then
@@ -374,7 +374,7 @@ Partial Public Class Morf_COP
                 If My_Settings_SpeedYDeep < 1 Then My_Settings_SpeedYDeep = 1
                 ' Same decade mapping as the ModAll branch, applied to the Y setting.
                 If My_Settings_SpeedYDeep <= 10 Then
-                    TBarDurée.Value = CInt(My_Settings_SpeedYDeep)
+                    TBarDurée.Value = My_Settings_SpeedYDeep
                 ElseIf My_Settings_SpeedYDeep <= 100 Then
                     TBarDurée.Value = CInt(9 + Math.Round(My_Settings_SpeedYDeep / 10))
                 ElseIf My_Settings_SpeedYDeep <= 1000 Then

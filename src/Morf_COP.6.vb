@@ -198,8 +198,8 @@ Partial Public Class Morf_COP
                 With BBase.KlsAll
                     ' PreColRet and DerColRet must be valid indexes into Hrs_Pln, and lstGnt needs
                     ' an entry for each hour value those times can have.
-                    RetJourTxt = "  " & CStr(.Hrs_Pln(.PreColRet).ToString("dd MMM")) & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.PreColRet).Hour).NomGnt & " ]  "
-                    RetMoisTxt = "  " & CStr(.Hrs_Pln(.DerColRet).ToString("dd MMM")) & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.DerColRet).Hour).NomGnt & " ]"
+                    RetJourTxt = "  " & .Hrs_Pln(.PreColRet).ToString("dd MMM") & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.PreColRet).Hour).NomGnt & " ]  "
+                    RetMoisTxt = "  " & .Hrs_Pln(.DerColRet).ToString("dd MMM") & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.DerColRet).Hour).NomGnt & " ]"
                     Lbl_ZoneRet.Text = LBase.Lbl_Du_Txt & RetJourTxt & LBase.Lbl_au_Txt & RetMoisTxt
                     ' When the cycle is partial the button is inset on both sides: 50 in one mode,
                     ' 60 in the other.
@@ -213,8 +213,8 @@ Partial Public Class Morf_COP
                 End With
             Else
                 With BBase.KlsYll
-                    RetJourTxt = "  " & CStr(.Hrs_Pln(.PreColRet).ToString("dd MMM")) & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.PreColRet).Hour).NomGnt & " ]  "
-                    RetMoisTxt = "  " & CStr(.Hrs_Pln(.DerColRet).ToString("dd MMM")) & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.DerColRet).Hour).NomGnt & " ]"
+                    RetJourTxt = "  " & .Hrs_Pln(.PreColRet).ToString("dd MMM") & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.PreColRet).Hour).NomGnt & " ]  "
+                    RetMoisTxt = "  " & .Hrs_Pln(.DerColRet).ToString("dd MMM") & "  [ " & BBase.Klsgnt.lstGnt(.Hrs_Pln(.DerColRet).Hour).NomGnt & " ]"
                     Lbl_ZoneRet.Text = LBase.Lbl_Du_Txt & RetJourTxt & LBase.Lbl_au_Txt & RetMoisTxt
                     If .CyclePartiel Then
                         BttnDefZone.Text = LBase.MorfCOP_BttnDefZone_v1_Txt

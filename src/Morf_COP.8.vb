@@ -432,10 +432,10 @@ Partial Public Class Morf_COP
 
             If ModAll Then
                 My_Settings_BifurA = UpDoBifur.Value
-                My.Settings.BifurA = CInt(My_Settings_BifurA)
+                My.Settings.BifurA = My_Settings_BifurA
             Else
                 My_Settings_BifurY = UpDoBifur.Value
-                My.Settings.BifurY = CInt(My_Settings_BifurY)
+                My.Settings.BifurY = My_Settings_BifurY
             End If
 
             Colorer_UpDoBifur()

@@ -802,8 +802,8 @@ Partial Public Class Morf_PAR
                         With Chart1
                             .BackColor = Me.BackColor
                             .ForeColor = Me.BackColor
-                            CType(.ChartAreas(0).AxisX, Axis).LabelStyle.ForeColor = Me.ForeColor
-                            CType(.ChartAreas(0).AxisY, Axis).LabelStyle.ForeColor = Me.ForeColor
+                            .ChartAreas(0).AxisX.LabelStyle.ForeColor = Me.ForeColor
+                            .ChartAreas(0).AxisY.LabelStyle.ForeColor = Me.ForeColor
                         End With
 
                     Case 14
@@ -815,8 +815,8 @@ Partial Public Class Morf_PAR
                                 .BackColor = Color.Transparent
                                 .ForeColor = Me.BackColor
                                 .ChartAreas(0).BackColor = Color.Transparent
-                                CType(.ChartAreas(0).AxisX, Axis).LabelStyle.ForeColor = Me.ForeColor
-                                CType(.ChartAreas(0).AxisY, Axis).LabelStyle.ForeColor = Me.ForeColor
+                                .ChartAreas(0).AxisX.LabelStyle.ForeColor = Me.ForeColor
+                                .ChartAreas(0).AxisY.LabelStyle.ForeColor = Me.ForeColor
                             End With
                         End If
                         If Form_AIN.TSMI_Partage.Checked Then Colorer_AllChartTask()

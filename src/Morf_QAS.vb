@@ -780,7 +780,7 @@ Public Class Morf_QAS
         If PremKoall = DernKoall Then
             LblQuotaZon.Text = LBase.PourUneCol_Txt
         Else
-            LblQuotaZon.Text = LBase.Lbl_pour_Txt & CInt(DernKoall - PremKoall + 1).ToString & LBase.COMForm_Colonnes_Txt
+            LblQuotaZon.Text = LBase.Lbl_pour_Txt & (DernKoall - PremKoall + 1).ToString & LBase.COMForm_Colonnes_Txt
         End If
     End Sub
 

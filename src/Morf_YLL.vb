@@ -123,11 +123,11 @@ Public Class Morf_YLL
         ReDim BttnLLC(ColMaxYll, LiDYllMax - 1)
         ReDim LblLLC(ColMaxYll, LiDYllMax - 1)
         ReDim LblTot(ColMaxYll)
-        DebColYll = CInt(My.Settings.DebHFocus)
+        DebColYll = My.Settings.DebHFocus
         If My.Settings.FinHFocus > ColMaxYll Then
             FinColYll = ColMaxYll
         Else
-            FinColYll = CInt(My.Settings.FinHFocus)
+            FinColYll = My.Settings.FinHFocus
         End If
         ' The first remembered cell is in the later of the first visible column and PreColOtt.
         If DebColYll > KlsYll.PreColOtt Then
@@ -736,7 +736,7 @@ Public Class Morf_YLL
         Dim colref As Integer
 
         If My.Settings.DebHFocus > 0 Then
-            colref = CInt(My.Settings.DebHFocus)
+            colref = My.Settings.DebHFocus
         Else
             colref = KlsYll.PreColOtt
         End If
