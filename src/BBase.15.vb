@@ -24,7 +24,7 @@ Partial Module BBase
             Dim TxtExc As String
             ' RepDeSession must be at least as long as Rep_RePlan, and the remainder must not be
             ' empty, or Remove or Substring throws.
-            TxtExc = RepDeSession.Remove(0, CInt(Rep_RePlan.Length.ToString))
+            TxtExc = RepDeSession.Remove(0, Rep_RePlan.Length)
             RefAppExcel.Cells(1, 1) = TxtExc.Substring(0, TxtExc.Length - 1)
             RefAppExcel.Columns(DerColExc_PourALL + 1).ColumnWidth = Math.Round(StKGntLetMax * My.Settings.LarCellExcel / 12)
             With RefAppExcel.Cells(1, DerColExc_PourALL + 1)

@@ -30,7 +30,7 @@ Partial Module BBase
 
             ' RepDeSession must be at least as long as Rep_RePlan, and keep at least one more
             ' character, or Remove or Substring below throws.
-            Str = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+            Str = RepDeSession.Remove(0, Rep_RePlan.Length)
             ' The last character of what is left is dropped before it becomes the title.
             RefAppExcel.Cells(1, 1) = Str.Substring(0, Str.Length - 1)
 

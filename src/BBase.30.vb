@@ -123,7 +123,7 @@ Partial Module BBase
                         ' RepDeSession must start with Rep_RePlan. The prefix is removed here, and
                         ' the next line drops the final character, so the remainder must hold at
                         ' least one character.
-                        Dim txtEntet As String = RepDeSession.Remove(0, Rep_RePlan.Length.ToString)
+                        Dim txtEntet As String = RepDeSession.Remove(0, Rep_RePlan.Length)
 
                         UneCellText_Csp_PDF = New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(txtEntet.Substring(0, txtEntet.Length - 1)))
                         TabPDFPln.AddCell(AjustTextToCell(UneCellText_Csp_PDF, PdfWriter_PDF, CréneauFnCell, Drawing.FontStyle.Regular, BaseColor.BLACK, TLrgCellDgt))

@@ -339,7 +339,7 @@ Partial Module BBase
                         '2 bis  boucle pour avoir les dates (en colonne)
                         Dim RangVide As String
 
-                        RangVide = OBase.RepDeSession.Remove(0, OBase.Rep_RePlan.Length.ToString)
+                        RangVide = OBase.RepDeSession.Remove(0, OBase.Rep_RePlan.Length)
 
                         Dim premgrid As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(RangVide.Substring(0, RangVide.Length - 1)))
                         ptit.AddCell(OBase.AjustTextToCell(premgrid, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
