@@ -247,7 +247,7 @@ Partial Module BBase
         ''' record.
         ''' </summary>
         Public Function Est_GntPrime(PNom As String) As Boolean
-            For NumH As Integer = 0 To 23
+            For NumH As Integer = 0 To HrsParBloc - 1
                 If String.Equals(PNom.Trim(CType(" ", Char)), NumH.ToString & MinutPrimGnt(NumH)) Then
                     Return True
                 End If
@@ -375,7 +375,7 @@ Partial Module BBase
                 FileOpen(No_FiGnt, Nom_FiGnt, OpenMode.Binary, , , Taille_StkGnt)
                 ' Slots 0 to 23 receive one record per hour, named from the hour number and
                 ' MinutPrimGnt.
-                For NumS As Integer = 0 To 23
+                For NumS As Integer = 0 To HrsParBloc - 1
                     Mng_gnt.Init(NumS.ToString & MinutPrimGnt(NumS))
                     ' ajout de l'objet dans le ficher en position calculée d'octets
                     ' par rapport au début du fichier sous +1   (PAS +0 car marche pas)

@@ -48,7 +48,7 @@ Partial Module BBase
             For JourCour = 0 To NbrDeDgt - 1
                 If (String.Compare(TabCll(0, JourCour).NomDgt.Trim(" "), OldNom.Trim(" ")) = 0) And (String.Compare(TabCll(0, JourCour).PrenomDgt.Trim(" "), OldPreNom.Trim(" ")) = 0) Then
 
-                    For i = 0 To 23
+                    For i = 0 To HrsParBloc - 1
                         With TabCll(i, JourCour)
                             ' The 24 cells are copied before Retirer is called, so their values
                             ' survive whatever Retirer does to the row.
@@ -75,7 +75,7 @@ Partial Module BBase
                     ((String.Compare(TabCll(0, JourCour).NomDgt.Trim(" "), Nouv.NomDgt) = 0) And
                     (String.Compare(TabCll(0, JourCour).PrenomDgt.Trim(" "), Nouv.PrenomDgt) = -1)) Then
 
-                        For i = 0 To 23
+                        For i = 0 To HrsParBloc - 1
                             Reprise.Init(i, JourCour + 1, RanBloc)
                             With SvTabTrav(i)
                                 TabCll(i, JourCour + 1).IniTot(Reprise, Nouv.NomDgt, Nouv.PrenomDgt, .RanGnt, .Cren, .NomVac, .Cllibérée, .CllDDispo, .CllForcée, .CllExterne, .FiltraVac, .CRespect)
@@ -86,7 +86,7 @@ Partial Module BBase
                         DgtInsereALaPos = True
                         Exit For
                     Else
-                        For i = 0 To 23
+                        For i = 0 To HrsParBloc - 1
                             PlageInit = TabCll(i, JourCour + 1).Coord.IdLin
                             TabCll(i, JourCour + 1) = TabCll(i, JourCour)
                             ' The copied cell keeps the coordinates of the slot it moves into.
@@ -102,7 +102,7 @@ Partial Module BBase
                 ' No row sorts before the new name, so the person takes row 0 after every row has
                 ' been shifted.
                 If Not (DgtInsereALaPos) Then
-                    For i = 0 To 23
+                    For i = 0 To HrsParBloc - 1
                         Reprise.Init(i, 0, RanBloc)
                         With SvTabTrav(i)
                             TabCll(i, 0).IniTot(Reprise, Nouv.NomDgt, Nouv.PrenomDgt, .RanGnt, .Cren, .NomVac, .Cllibérée, .CllDDispo, .CllForcée, .CllExterne, .FiltraVac, .CRespect)
@@ -123,7 +123,7 @@ Partial Module BBase
             ' Fixed-length strings come back from the file padded to 19 characters, so the name is
             ' trimmed before any comparison.
             NomBlc = NomBlc.Trim(" ")
-            For Idcol = 0 To 23
+            For Idcol = 0 To HrsParBloc - 1
                 For IdLin = 0 To 32
                     TabCll(Idcol, IdLin).Normer()
                 Next
@@ -135,7 +135,7 @@ Partial Module BBase
 
             Dim Idcol As Integer, IdLin As Integer
 
-            For Idcol = 0 To 23
+            For Idcol = 0 To HrsParBloc - 1
                 For IdLin = 0 To 32
                     TabCll(Idcol, IdLin).Relier(Id_Blc)
                 Next
@@ -149,7 +149,7 @@ Partial Module BBase
             Dim Idcol As Integer, IdLin As Integer
 
             Me.NomBlc = New_Blc.NomBlc
-            For Idcol = 0 To 23
+            For Idcol = 0 To HrsParBloc - 1
                 For IdLin = 0 To 32
                     TabCll(Idcol, IdLin).Régénérer_ParCll(New_Blc.TabCll(Idcol, IdLin))
                 Next
@@ -165,7 +165,7 @@ Partial Module BBase
 
             If Me.DayBloc.DayOfWeek = DayOfWeek.Saturday Then
                 If My.Settings.SamWorked = False Then
-                    For Idcol = 0 To 23
+                    For Idcol = 0 To HrsParBloc - 1
                         For IdLin = 0 To 32
                             ' On a non-worked weekend day every cell gets HrsParBloc. When the day
                             ' is worked, each cell gets its own column index. Other days are left
@@ -174,7 +174,7 @@ Partial Module BBase
                         Next
                     Next
                 Else
-                    For Idcol = 0 To 23
+                    For Idcol = 0 To HrsParBloc - 1
                         For IdLin = 0 To 32
                             TabCll(Idcol, IdLin).Init_Gnt(Idcol)
                         Next
@@ -184,13 +184,13 @@ Partial Module BBase
 
             If Me.DayBloc.DayOfWeek = DayOfWeek.Sunday Then
                 If My.Settings.DimWorked = False Then
-                    For Idcol = 0 To 23
+                    For Idcol = 0 To HrsParBloc - 1
                         For IdLin = 0 To 32
                             TabCll(Idcol, IdLin).Init_Gnt(HrsParBloc)
                         Next
                     Next
                 Else
-                    For Idcol = 0 To 23
+                    For Idcol = 0 To HrsParBloc - 1
                         For IdLin = 0 To 32
                             TabCll(Idcol, IdLin).Init_Gnt(Idcol)
                         Next
@@ -204,7 +204,7 @@ Partial Module BBase
 
             Dim Idcol As Integer, IdLin As Integer
 
-            For Idcol = 0 To 23
+            For Idcol = 0 To HrsParBloc - 1
                 For IdLin = 0 To 32
                     ' One cell whose coordinates differ from its grid position is enough to reject
                     ' the block. TestDeMAJ uses that as the sign of an old-format file.

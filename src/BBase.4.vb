@@ -280,7 +280,7 @@ Partial Module BBase
                 ' written back.
                 UnEnrgtModif = False
 
-                For SId As Integer = 0 To 23 'partie Select vers id
+                For SId As Integer = 0 To HrsParBloc - 1 'partie Select vers id
 
                     For j As Integer = 0 To LiDMax - 1  'partie vers Lid
                         NewFiltra = 0
@@ -357,7 +357,7 @@ Partial Module BBase
                 FileGet(Me.No_FiBlc, Me.BlokCour, 1 + (i - 1) * Taille_StkBlc)
                 UnEnrgtModif = False
 
-                For SId As Integer = 0 To 23 'partie Select vers id
+                For SId As Integer = 0 To HrsParBloc - 1 'partie Select vers id
 
                     For j As Integer = 0 To LiDMax - 1  'partie vers Lid
                         NewFiltra = 0

@@ -55,7 +55,6 @@ Partial Module BBase
         ''' every cell gets rank HrsParBloc instead of its hour index.
         ''' </summary>
         Public Sub Init(RangBlc As Integer, Id_Blc As Integer)
-            ' The loops fill 24 columns, so HrsParBloc must be at least 24.
             ReDim TabCll(HrsParBloc - 1, 32)
             ReDim MinMnsJournalier(32)
             ReDim MaxMnsJournalier(32)
@@ -71,7 +70,7 @@ Partial Module BBase
             StK_C.IdBlc = Id_Blc
             If (DayBloc.DayOfWeek = DayOfWeek.Saturday And Not TravailSam) Or
                 (DayBloc.DayOfWeek = DayOfWeek.Sunday And Not TravailDim) Then
-                For I As Integer = 0 To 23
+                For I As Integer = 0 To HrsParBloc - 1
                     StK_C.IdCol = I
                     For J As Integer = 0 To 32
                         StK_C.IdLin = J
@@ -79,7 +78,7 @@ Partial Module BBase
                     Next J
                 Next I
             Else
-                For I As Integer = 0 To 23
+                For I As Integer = 0 To HrsParBloc - 1
                     StK_C.IdCol = I
                     For J As Integer = 0 To 32
                         StK_C.IdLin = J
@@ -175,7 +174,7 @@ Partial Module BBase
             VacSuppress = False
             For KK As Integer = 0 To NbrDeDgt - 1
                 If TabCll(0, KK).NomDgt.Trim(" "c) = DgtRef.NomDgt And TabCll(0, KK).PrenomDgt.Trim(" "c) = DgtRef.PrenomDgt Then
-                    For I As Integer = 0 To 23
+                    For I As Integer = 0 To HrsParBloc - 1
                         If TabCll(I, KK).NomVac.Trim(" "c) = VNom.Trim(" "c) Then
                             TabCll(I, KK).NomVac = "..."
                             If Not VacSuppress Then VacSuppress = True
@@ -194,7 +193,7 @@ Partial Module BBase
         Public Function GntSuppress(Rang_G As Integer) As Boolean
 
             GntSuppress = False
-            For i As Integer = 0 To 23
+            For i As Integer = 0 To HrsParBloc - 1
                 If TabCll(i, 0).RanGnt >= Rang_G Then
                     If TabCll(i, 0).RanGnt = Rang_G Then
                         For J As Integer = 0 To NbrDeDgt - 1
@@ -222,7 +221,7 @@ Partial Module BBase
         Public Function GntAjout(Rang_G As Integer) As Boolean
 
             GntAjout = False
-            For I As Integer = 0 To 23
+            For I As Integer = 0 To HrsParBloc - 1
                 If TabCll(I, 0).RanGnt >= Rang_G Then
                     For J As Integer = 0 To NbrDeDgt - 1
                         TabCll(I, J).RanGnt += 1
@@ -248,7 +247,7 @@ Partial Module BBase
                     modifaite = (TabCll(0, KK).NomDgt.Trim(" "c) = Dnom.Trim(" "c) And TabCll(0, KK).PrenomDgt.Trim(" "c) = Dprenom.Trim(" "c))
                 End If
                 If modifaite Then
-                    For I As Integer = 0 To 23
+                    For I As Integer = 0 To HrsParBloc - 1
                         ' D'Abord maintenir IdLin
                         II = TabCll(I, KK).Coord.IdLin
                         TabCll(I, KK) = TabCll(I, KK + 1)
@@ -276,7 +275,7 @@ Partial Module BBase
                     modifaite = TabCll(0, KK).NomDgt.Trim(" "c) = NomD.Trim(" "c) And TabCll(0, KK).PrenomDgt.Trim(" "c) = PrenomD.Trim(" "c)
                 End If
                 If modifaite Then
-                    For I As Integer = 0 To 23
+                    For I As Integer = 0 To HrsParBloc - 1
                         ' D'Abord maintenir IdLin
                         II = TabCll(I, KK).Coord.IdLin
                         TabCll(I, KK) = TabCll(I, KK + 1)
@@ -332,7 +331,7 @@ Partial Module BBase
                     End If
                     StK_C.IdLin = KK + 1
                     If modifaite Then
-                        For I As Integer = 0 To 23
+                        For I As Integer = 0 To HrsParBloc - 1
                             StK_C.IdCol = I
                             ' The new row takes the hour ranks of the row above it, so each column
                             ' keeps one rank.
@@ -342,7 +341,7 @@ Partial Module BBase
                         MaxMnsJournalier(KK + 1) = 480
                         Exit For
                     Else
-                        For I As Integer = 0 To 23
+                        For I As Integer = 0 To HrsParBloc - 1
                             ' D'Abord maintenir IdLin
                             II = TabCll(I, KK + 1).Coord.IdLin
                             TabCll(I, KK + 1) = TabCll(I, KK)
@@ -356,7 +355,7 @@ Partial Module BBase
                 ' row 1, which holds the former first row when the block was not empty.
                 If Not modifaite Then
                     StK_C.IdLin = 0
-                    For I As Integer = 0 To 23
+                    For I As Integer = 0 To HrsParBloc - 1
                         StK_C.IdCol = I
                         TabCll(I, 0).Init(StK_C, DRef.NomDgt, DRef.PrenomDgt, TabCll(I, 1).RanGnt, DayBloc.AddHours(I))
                     Next I
@@ -374,7 +373,7 @@ Partial Module BBase
         ''' </summary>
         Public Sub Renommer_Vac(ByRef RefVac As Stk_Vak, NouvNom As String)
             For KK As Integer = 0 To NbrDeDgt - 1
-                For I As Integer = 0 To 23
+                For I As Integer = 0 To HrsParBloc - 1
                     If TabCll(I, KK).NomVac.Trim(" "c) = RefVac.NomVac Then
                         TabCll(I, KK).RenomVac(NouvNom)
                     End If
