@@ -56,7 +56,7 @@ Partial Module BBase
                     If My.Computer.FileSystem.FileExists(NomFiVak) Then
                         ' The task list is capped at 101 entries. Once it holds 101, no further
                         ' dependency files are imported, and the warning at 111 is shown.
-                        If Klsvac.LstVak.Count < 101 Then
+                        If Klsvac.LstVak.Count < MaxDeVac Then
                             Klsvac.Import_FromFic(NomFiVak)
                             FiVakHasChanged = True
                         Else
@@ -68,7 +68,7 @@ Partial Module BBase
 
             If ListeInv.Count > 0 Then
                 My.Settings.GestionDepend = True
-                If Klsvac.LstVak.Count = 101 Then
+                If Klsvac.LstVak.Count = MaxDeVac Then
                     MonDial_Ok(FormDGT_Liaison_Incomplète_Txt, Le_Maximum_de_vac_est_atteint_Txt, "", Ico_ExclamaRouge)
                 End If
             End If

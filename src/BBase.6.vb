@@ -486,7 +486,7 @@ Partial Module BBase
 
         Public Sub Init_OldRangAptDeTask()
             ' Both arrays need an upper bound of at least 101.
-            For I = 0 To 101
+            For I = 0 To MaxDeVac
                 OldRangAptDeTask(I) = RangAptDeTask(I)
             Next
         End Sub

@@ -257,7 +257,7 @@ Partial Module BBase
         Public Sub Init_IdAptDansLstVak()
             ' Slots 0 to 101 are reset, so RangAptDeTask needs at least 102 elements. Imports stop
             ' at 101 entries.
-            For Id = 0 To 101
+            For Id = 0 To MaxDeVac
                 RangAptDeTask(Id) = -1
             Next
             RangDerAct = -1
@@ -364,7 +364,7 @@ Partial Module BBase
                 ' the list reaches 101 entries.
                 If Not ExisteDansLstVak(VakEnLec) And
                     (Not String.IsNullOrWhiteSpace(VakEnLec.NomVac.Trim(" "))) Then
-                    If LstVak.Count < 101 Then
+                    If LstVak.Count < MaxDeVac Then
                         AjoutVacExt(VakEnLec)
                     Else
                         Exit For
