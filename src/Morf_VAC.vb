@@ -88,14 +88,14 @@ Public Class Morf_VAC
         ' LblExclus must be placed before Creer_LblH, and Creer_LblH must run before
         ' Creer_ComboBan, because each uses the position of the one before. The form stays hidden
         ' while this runs.
-        Dim lc_0_10, lc_0_26, lc_3_10, lc_3_11, lg_0_12, lm_0_4, mc_0_18 As Integer
-        Dim mo_0_7, mo_0_17 As Integer
+        Dim lc_0_10, Hau_Bttn, Lig, Lar_BttnVac, Lar_CbCren, MargeV, Col As Integer
+        Dim Hau_Cbo, Lar_Cbo As Integer
         Me.Visible = False
-        mo_0_17 = 100
-        mo_0_7 = 23
+        Lar_Cbo = 100
+        Hau_Cbo = 23
         lc_0_10 = 109
         ' One pixel taller than the arrow buttons; used as the height of every action button.
-        lc_0_26 = BttnVacSuiv.Height + 1
+        Hau_Bttn = BttnVacSuiv.Height + 1
         If My_Settings_CrenEnCom Then
             LblH_Lar = 80
         Else
@@ -108,19 +108,19 @@ Public Class Morf_VAC
         EcartH_Ban = LblH_Hau + 2
         LblReg_Lar = 120
         'Boutons
-        ComboVac.Size = New System.Drawing.Size(mo_0_17, mo_0_7)
-        BttnActiver.Size = New System.Drawing.Size(lc_0_10, lc_0_26)
-        lg_0_12 = 50
+        ComboVac.Size = New System.Drawing.Size(Lar_Cbo, Hau_Cbo)
+        BttnActiver.Size = New System.Drawing.Size(lc_0_10, Hau_Bttn)
+        Lar_CbCren = 50
         'Cadre Dépendances
         PanelDepend.Location = New System.Drawing.Point(6, 7)
         ' Width = combo + button + 5 left margin + 4 gap + 5 right margin. The height leaves 7 px
         ' above and below the button.
         PanelDepend.Size = New System.Drawing.Size(ComboVac.Size.Width + BttnActiver.Size.Width + 5 + 4 + 5, BttnActiver.Size.Height + 14)
         'Objets dans cadre dépendances
-        lm_0_4 = (PanelDepend.Size.Height - ComboVac.Size.Height) / 2
-        ComboVac.Location = New System.Drawing.Point(5, lm_0_4)
-        lm_0_4 = ((PanelDepend.Size.Height - BttnActiver.Size.Height) / 2)
-        BttnActiver.Location = New System.Drawing.Point(ComboVac.Location.X + ComboVac.Size.Width + 4, lm_0_4 + 1)
+        MargeV = (PanelDepend.Size.Height - ComboVac.Size.Height) / 2
+        ComboVac.Location = New System.Drawing.Point(5, MargeV)
+        MargeV = ((PanelDepend.Size.Height - BttnActiver.Size.Height) / 2)
+        BttnActiver.Location = New System.Drawing.Point(ComboVac.Location.X + ComboVac.Size.Width + 4, MargeV + 1)
         'Boutons de défilement PréSuiv
         BttnVacPréc.Location = New System.Drawing.Point(PanelDepend.Location.X + PanelDepend.Size.Width + 4, PanelDepend.Location.Y + BttnActiver.Location.Y)
         BttnVacSuiv.Location = New System.Drawing.Point(BttnVacPréc.Location.X + BttnVacPréc.Size.Width + 2, BttnVacPréc.Location.Y)
@@ -128,10 +128,10 @@ Public Class Morf_VAC
         MargeHPanel = 6
         MargeVPanel = 7
         'Autres boutons de contrôle de vacs
-        lc_3_11 = (PanelDepend.Size.Width + 4 + 2 * BttnVacPréc.Size.Width - BttnExtensV.Size.Width - BttnExtensH.Size.Width - 30) / 2
-        BttnSupprVac.Size = New System.Drawing.Size(lc_3_11 - 2, lc_0_26)
-        BttnAjoutVac.Size = New System.Drawing.Size(lc_3_11 - 2, lc_0_26)
-        BttnRenomVac.Size = New System.Drawing.Size(lc_3_11 + 4, lc_0_26)
+        Lar_BttnVac = (PanelDepend.Size.Width + 4 + 2 * BttnVacPréc.Size.Width - BttnExtensV.Size.Width - BttnExtensH.Size.Width - 30) / 2
+        BttnSupprVac.Size = New System.Drawing.Size(Lar_BttnVac - 2, Hau_Bttn)
+        BttnAjoutVac.Size = New System.Drawing.Size(Lar_BttnVac - 2, Hau_Bttn)
+        BttnRenomVac.Size = New System.Drawing.Size(Lar_BttnVac + 4, Hau_Bttn)
         BttnSupprVac.Location = New System.Drawing.Point(PanelDepend.Location.X + PanelDepend.Size.Width + 10 + 2 * BttnVacPréc.Size.Width, BttnVacSuiv.Location.Y)
         ' Add and Delete share one position. Montrer_VacExist never shows both: Add appears only
         ' for an unknown name and Delete only for an existing one.
@@ -140,9 +140,9 @@ Public Class Morf_VAC
         BttnExtensV.Location = New System.Drawing.Point(BttnRenomVac.Location.X + BttnRenomVac.Size.Width + 4, BttnSupprVac.Location.Y)
         BttnExtensH.Location = New System.Drawing.Point(BttnExtensV.Location.X + BttnExtensV.Size.Width + 4, BttnSupprVac.Location.Y)
         'Objets durée + Crén
-        ComboCren.Size = New System.Drawing.Size(lg_0_12, ComboCren.Size.Height)
-        CombDureeMn.Size = New System.Drawing.Size(lg_0_12, CombDureeMn.Size.Height)
-        CombDureeHr.Size = New System.Drawing.Size(lg_0_12, CombDureeHr.Size.Height)
+        ComboCren.Size = New System.Drawing.Size(Lar_CbCren, ComboCren.Size.Height)
+        CombDureeMn.Size = New System.Drawing.Size(Lar_CbCren, CombDureeMn.Size.Height)
+        CombDureeHr.Size = New System.Drawing.Size(Lar_CbCren, CombDureeHr.Size.Height)
         ' The panel spans from the left edge of PanelDepend to the right edge of BttnExtensH,
         ' matching the button row above.
         PanelCrenDur.Size = New System.Drawing.Size(BttnExtensH.Location.X + BttnExtensH.Size.Width - PanelDepend.Location.X, ComboCren.Size.Height + 2 * MargeVPanel)
@@ -182,28 +182,28 @@ Public Class Morf_VAC
             lc_0_10 += 5
         Loop While lc_0_10 <= 59
         '
-        For mc_0_18 = 0 To 1
+        For Col = 0 To 1
             ' LblH(2) and grid column 2 are created only with the same-day column on. Otherwise
             ' those entries stay Nothing.
-            Creer_LblH(mc_0_18)
+            Creer_LblH(Col)
         Next
         If My_Settings_CrenEnCom Then
             Creer_LblH(2)
         End If
-        For mc_0_18 = 3 To 4
-            Creer_LblH(mc_0_18)
+        For Col = 3 To 4
+            Creer_LblH(Col)
         Next
         'MakeComboBanCtls : 1 ComboBan et 1 LblReg par ligne, UNE Ligne par Niveau 
-        For lc_3_10 = 0 To 9
-            Creer_LblRegEx(lc_3_10)
-            For mc_0_18 = 0 To 1
-                Creer_ComboBan(lc_3_10, mc_0_18)
+        For Lig = 0 To 9
+            Creer_LblRegEx(Lig)
+            For Col = 0 To 1
+                Creer_ComboBan(Lig, Col)
             Next
             If My_Settings_CrenEnCom Then
-                Creer_ComboBan(lc_3_10, 2)
+                Creer_ComboBan(Lig, 2)
             End If
-            For mc_0_18 = 3 To 4
-                Creer_ComboBan(lc_3_10, mc_0_18)
+            For Col = 3 To 4
+                Creer_ComboBan(Lig, Col)
             Next
         Next
         ' Scaling comes last so the controls created above are scaled too.
@@ -340,26 +340,26 @@ Public Class Morf_VAC
     ''' - (4 × 96 + 8 + 90), and label 4 sits at start + 392 = right edge - 90.
     ''' </summary>
     Private Sub Creer_LblH(ByVal i As Integer)
-        Dim lc_2_19, lc_2_20, lc_3_11, lc_3_10 As Integer
-        lc_2_19 = 0
+        Dim DecalX, X_Deb, EcartL_Col2, Col As Integer
+        DecalX = 0
         If My_Settings_CrenEnCom Then
-            lc_2_20 = BttnExtensH.Location.X + BttnExtensH.Size.Width - (5 * EcartL_LblH + LblH_Lar)
+            X_Deb = BttnExtensH.Location.X + BttnExtensH.Size.Width - (5 * EcartL_LblH + LblH_Lar)
         Else
-            lc_3_11 = 8
-            lc_2_20 = BttnExtensH.Location.X + BttnExtensH.Size.Width - (4 * EcartL_LblH + lc_3_11 + LblH_Lar)
+            EcartL_Col2 = 8
+            X_Deb = BttnExtensH.Location.X + BttnExtensH.Size.Width - (4 * EcartL_LblH + EcartL_Col2 + LblH_Lar)
         End If
         LblH(i) = New Label
         With LblH(i)
             ' The offset adds one step per column up to and including i, which is why the start
             ' lies one step left of the first label.
-            For lc_3_10 = 0 To i
-                If (lc_3_10 <> 2) Or My_Settings_CrenEnCom Then
-                    lc_2_19 += EcartL_LblH
+            For Col = 0 To i
+                If (Col <> 2) Or My_Settings_CrenEnCom Then
+                    DecalX += EcartL_LblH
                 Else
-                    lc_2_19 += lc_3_11
+                    DecalX += EcartL_Col2
                 End If
             Next
-            .Location = New System.Drawing.Point(lc_2_20 + lc_2_19, LblExclus.Location.Y - 4)
+            .Location = New System.Drawing.Point(X_Deb + DecalX, LblExclus.Location.Y - 4)
             .Size = New System.Drawing.Size(LblH_Lar, LblH_Hau)
             .Font = New Font("Microsoft Sans Serif", 10, System.Drawing.FontStyle.Bold)
             .TextAlign = ContentAlignment.MiddleCenter
@@ -396,24 +396,24 @@ Public Class Morf_VAC
     ''' value stays available.
     ''' </summary>
     Private Sub RefreshComboBan(ByVal i As Integer, ByVal j As Integer)
-        Dim Lc_2_28, lc_3_10, mc_0_18 As Integer
-        Dim Lb_2_11 As Boolean
+        Dim Lc_2_28, IdVak, Lig As Integer
+        Dim DéjàUtilisée As Boolean
         ComboBan(i, j).Items.Clear()
         ComboBan(i, j).Items.Add("...")
         'Ajout des noms de vacs
         Lc_2_28 = Klsvac.LstVak.Count - 1
-        For lc_3_10 = 1 To Lc_2_28
-            Lb_2_11 = False
-            For mc_0_18 = 0 To 9
-                If i <> mc_0_18 Then
-                    If VacId.Papos(mc_0_18).AJmoins(j).CteVac = Klsvac.LstVak(lc_3_10).NomVac Then
-                        Lb_2_11 = True
+        For IdVak = 1 To Lc_2_28
+            DéjàUtilisée = False
+            For Lig = 0 To 9
+                If i <> Lig Then
+                    If VacId.Papos(Lig).AJmoins(j).CteVac = Klsvac.LstVak(IdVak).NomVac Then
+                        DéjàUtilisée = True
                         Exit For
                     End If
                 End If
             Next
-            If Not Lb_2_11 Then
-                ComboBan(i, j).Items.Add(Klsvac.LstVak(lc_3_10).NomVac)
+            If Not DéjàUtilisée Then
+                ComboBan(i, j).Items.Add(Klsvac.LstVak(IdVak).NomVac)
             End If
         Next
     End Sub
@@ -423,18 +423,18 @@ Public Class Morf_VAC
     ''' </summary>
     Public Sub RefreshAllComboBans()
         SaisieActive = False
-        For lc_3_10 = 0 To 9
+        For Lig = 0 To 9
             For i = 0 To 1
                 If (i <> 2) Or My_Settings_CrenEnCom Then
-                    RefreshComboBan(lc_3_10, i)
+                    RefreshComboBan(Lig, i)
                 End If
             Next
             If My_Settings_CrenEnCom Then
-                RefreshComboBan(lc_3_10, 2)
+                RefreshComboBan(Lig, 2)
             End If
             For i = 3 To 4
                 If (i <> 2) Or My_Settings_CrenEnCom Then
-                    RefreshComboBan(lc_3_10, i)
+                    RefreshComboBan(Lig, i)
                 End If
             Next
         Next
@@ -448,11 +448,11 @@ Public Class Morf_VAC
     ''' </summary>
     Public Function RéciproquExist(ByVal VacBan As String,
                                    ByVal RanBan As Integer) As Boolean
-        Dim lc_2_15, lc_2_16 As Integer
-        lc_2_15 = Klsvac.Index_LstVak(VacBan)
-        If lc_2_15 > -1 Then
-            For lc_2_16 = 0 To 9
-                If Klsvac.LstVak(lc_2_15).Papos(lc_2_16).AJmoins(4 - RanBan).CteVac = VacId.NomVac Then
+        Dim IdVacBan, Lig As Integer
+        IdVacBan = Klsvac.Index_LstVak(VacBan)
+        If IdVacBan > -1 Then
+            For Lig = 0 To 9
+                If Klsvac.LstVak(IdVacBan).Papos(Lig).AJmoins(4 - RanBan).CteVac = VacId.NomVac Then
                     Return True
                 End If
             Next
@@ -467,22 +467,22 @@ Public Class Morf_VAC
         ' mirrored column of the task chosen now, close the gaps in column j, then store, save and
         ' redisplay. Nothing happens unless the name in ComboVac is one of its items and VacId is
         ' in the list.
-        Dim lc_2_15, lc_2_17, mc_0_18 As Integer
-        Dim lg_2_5 As String
-        lc_2_17 = 0
+        Dim IdAutreVac, LigCour, Lig As Integer
+        Dim AncVac As String
+        LigCour = 0
         If ComboVac.Items.Contains(ComboVac.Text) And Klsvac.ExisteDansLstVak(VacId) Then
             ' Keep the old value, because it names the task whose mirrored entry must be cleared.
-            lg_2_5 = VacId.Papos(i).AJmoins(j).CteVac
+            AncVac = VacId.Papos(i).AJmoins(j).CteVac
             VacId.Papos(i).AJmoins(j).CteVac = ComboBan(i, j).Text.Trim(" ")
-            If lg_2_5 <> "..." Then
-                If RéciproquExist(lg_2_5, j) Then
-                    lc_2_15 = Klsvac.Index_LstVak(lg_2_5)
-                    If lc_2_15 > -1 Then
-                        For mc_0_18 = 0 To 9
-                            If Klsvac.LstVak(lc_2_15).Papos(mc_0_18).AJmoins(4 - j).CteVac = VacId.NomVac Then
+            If AncVac <> "..." Then
+                If RéciproquExist(AncVac, j) Then
+                    IdAutreVac = Klsvac.Index_LstVak(AncVac)
+                    If IdAutreVac > -1 Then
+                        For Lig = 0 To 9
+                            If Klsvac.LstVak(IdAutreVac).Papos(Lig).AJmoins(4 - j).CteVac = VacId.NomVac Then
                                 ' Only the first matching row is cleared. RefreshComboBan keeps a
                                 ' name to one row per column.
-                                Klsvac.LstVak(lc_2_15).Papos(mc_0_18).AJmoins(4 - j).CteVac = "..."
+                                Klsvac.LstVak(IdAutreVac).Papos(Lig).AJmoins(4 - j).CteVac = "..."
                                 Exit For
                             End If
                         Next
@@ -491,13 +491,13 @@ Public Class Morf_VAC
             End If
             If VacId.Papos(i).AJmoins(j).CteVac <> "..." Then
                 If Not RéciproquExist(VacId.Papos(i).AJmoins(j).CteVac, j) Then
-                    lc_2_15 = Klsvac.Index_LstVak(VacId.Papos(i).AJmoins(j).CteVac)
-                    If lc_2_15 > -1 Then
-                        For mc_0_18 = 0 To 9
+                    IdAutreVac = Klsvac.Index_LstVak(VacId.Papos(i).AJmoins(j).CteVac)
+                    If IdAutreVac > -1 Then
+                        For Lig = 0 To 9
                             ' If the other task has no empty slot in that column, nothing is
                             ' written and the exclusion stays one-sided.
-                            If Klsvac.LstVak(lc_2_15).Papos(mc_0_18).AJmoins(4 - j).CteVac = "..." Then
-                                Klsvac.LstVak(lc_2_15).Papos(mc_0_18).AJmoins(4 - j).CteVac = VacId.NomVac
+                            If Klsvac.LstVak(IdAutreVac).Papos(Lig).AJmoins(4 - j).CteVac = "..." Then
+                                Klsvac.LstVak(IdAutreVac).Papos(Lig).AJmoins(4 - j).CteVac = VacId.NomVac
                                 Exit For
                             End If
                         Next
@@ -506,22 +506,22 @@ Public Class Morf_VAC
             End If
             ' Moves filled slots up so column j has no gaps. For example, A, ..., B, ... becomes
             ' A, B, ..., .... The loop stops once no filled slot remains below an empty one.
-            Do While lc_2_17 < 9
-                If VacId.Papos(lc_2_17).AJmoins(j).CteVac = "..." Then
-                    For mc_0_18 = (lc_2_17 + 1) To 9
-                        If VacId.Papos(mc_0_18).AJmoins(j).CteVac <> "..." Then
-                            VacId.Papos(lc_2_17).AJmoins(j).CteVac = VacId.Papos(mc_0_18).AJmoins(j).CteVac
-                            VacId.Papos(mc_0_18).AJmoins(j).CteVac = "..."
-                            lc_2_17 += 1
+            Do While LigCour < 9
+                If VacId.Papos(LigCour).AJmoins(j).CteVac = "..." Then
+                    For Lig = (LigCour + 1) To 9
+                        If VacId.Papos(Lig).AJmoins(j).CteVac <> "..." Then
+                            VacId.Papos(LigCour).AJmoins(j).CteVac = VacId.Papos(Lig).AJmoins(j).CteVac
+                            VacId.Papos(Lig).AJmoins(j).CteVac = "..."
+                            LigCour += 1
                             Exit For
                         Else
-                            If mc_0_18 = 9 Then
+                            If Lig = 9 Then
                                 Exit Do
                             End If
                         End If
                     Next
                 Else
-                    lc_2_17 += 1
+                    LigCour += 1
                 End If
             Loop
             With Klsvac
@@ -639,11 +639,11 @@ Public Class Morf_VAC
     Private Sub Init_ComboDureeHr()
         ' Off while the combos are filled, so the writes do not reach the change handlers.
         SaisieActive = False
-        Dim lc_2_11 As Integer
+        Dim NbHr As Integer
         With VacId
             CombDureeHr.Items.Clear()
-            For lc_2_11 = 0 To .NCren
-                CombDureeHr.Items.Add(lc_2_11.ToString)
+            For NbHr = 0 To .NCren
+                CombDureeHr.Items.Add(NbHr.ToString)
             Next
             CombDureeHr.Text = .Duree.hr
             CombDureeMn.Text = .Duree.mn
@@ -668,13 +668,13 @@ Public Class Morf_VAC
     ''' handlers.
     ''' </summary>
     Public Sub Init_ComboVac()
-        Dim lc_2_22 As Integer
+        Dim IdVak As Integer
 
         SaisieActive = False
         With Klsvac
             ComboVac.Items.Clear()
-            For lc_2_22 = 0 To .LstVak.Count - 1
-                ComboVac.Items.Add(.LstVak(lc_2_22).NomVac)
+            For IdVak = 0 To .LstVak.Count - 1
+                ComboVac.Items.Add(.LstVak(IdVak).NomVac)
             Next
             ComboVac.Text = VacId.NomVac.Trim(" ")
         End With
@@ -688,11 +688,11 @@ Public Class Morf_VAC
     ''' is active, and errors are swallowed.
     ''' </summary>
     Public Sub Rafraichir_ChartHrs()
-        Dim lr_2_9 As DateTime
-        Dim lc_2_18 As TimeSpan
-        Dim lc_2_13 As Integer
-        Dim lq_0_8 As Stc_Mhr
-        lr_2_9 = Nothing
+        Dim DateZéro As DateTime
+        Dim LongBarre As TimeSpan
+        Dim Rang As Integer
+        Dim Reste As Stc_Mhr
+        DateZéro = Nothing
         If Klsvac.RangDerAct > -1 Then
             Try
                 Chart1.PaletteCustomColors = CoulTâches
@@ -702,10 +702,10 @@ Public Class Morf_VAC
                     ' Ranks are taken in reverse, so points are added from the last active task to
                     ' the first. Points(i) is the point just added because the series was cleared
                     ' first.
-                    lc_2_13 = Klsvac.RangDerAct - i
-                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(lc_2_13))
-                        lc_2_18 = New TimeSpan(0, 1, 0, 0)
-                        Chart1.Series(0).Points.AddXY(.NomVac, lr_2_9.Add(lc_2_18))
+                    Rang = Klsvac.RangDerAct - i
+                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(Rang))
+                        LongBarre = New TimeSpan(0, 1, 0, 0)
+                        Chart1.Series(0).Points.AddXY(.NomVac, DateZéro.Add(LongBarre))
                         With Chart1.Series(0)
                             .Points(i).Color = Color.Transparent
                         End With
@@ -714,12 +714,12 @@ Public Class Morf_VAC
                 'Série 1
                 Chart1.Series(1).Points.Clear()
                 For i = 0 To Klsvac.RangDerAct
-                    lc_2_13 = Klsvac.RangDerAct - i
-                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(lc_2_13))
-                        lc_2_18 = New TimeSpan(0, .Duree.hr, .Duree.mn, 0)
-                        Chart1.Series(1).Points.AddXY(.NomVac, lr_2_9.Add(lc_2_18))
+                    Rang = Klsvac.RangDerAct - i
+                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(Rang))
+                        LongBarre = New TimeSpan(0, .Duree.hr, .Duree.mn, 0)
+                        Chart1.Series(1).Points.AddXY(.NomVac, DateZéro.Add(LongBarre))
                         With Chart1.Series(1)
-                            .Points(i).Color = ColorPoints(lc_2_13)
+                            .Points(i).Color = ColorPoints(Rang)
                         End With
                         Chart1.Series(1).Points(i).ToolTip = MhrEnString(.Duree)
                     End With
@@ -727,12 +727,12 @@ Public Class Morf_VAC
                 'Série 2 
                 Chart1.Series(2).Points.Clear()
                 For i = 0 To Klsvac.RangDerAct
-                    lc_2_13 = Klsvac.RangDerAct - i
-                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(lc_2_13))
+                    Rang = Klsvac.RangDerAct - i
+                    With Klsvac.LstVak(Klsvac.IdAptDansLstVak(Rang))
                         ' Remainder = NCren hours, converted to minutes, minus the duration.
-                        lq_0_8 = Soustract(MnsEnMhr(.NCren * 60), .Duree)
-                        lc_2_18 = New TimeSpan(0, lq_0_8.hr, lq_0_8.mn, 0)
-                        Chart1.Series(2).Points.AddXY(.NomVac, lr_2_9.Add(lc_2_18))
+                        Reste = Soustract(MnsEnMhr(.NCren * 60), .Duree)
+                        LongBarre = New TimeSpan(0, Reste.hr, Reste.mn, 0)
+                        Chart1.Series(2).Points.AddXY(.NomVac, DateZéro.Add(LongBarre))
                         With Chart1.Series(2)
                             .Points(i).Color = Color.White
                         End With
@@ -755,38 +755,38 @@ Public Class Morf_VAC
     ''' </summary>
     Public Sub Dimensionner()
         '-- Init des variables
-        Dim lg_2_7, lc_2_16, lm_2_14 As Integer
+        Dim IntLarg, IntHaut, MargeBas As Integer
         ' Bottom margin, scaled with the layout: 54 px at coefficient 1.
-        lm_2_14 = CInt(54 * CoeffTaskAff)
+        MargeBas = CInt(54 * CoeffTaskAff)
         If ExtensVOk Then
             '-- Extension V
             '-Déterminer l'extension horizontale : Largeur:IntLarg, Cloé:XCloé
             If Klsvac.RangDerAct > -1 And ExtensHOk Then
                 Rafraichir_ChartHrs()
-                lg_2_7 = Chart1.Location.X + Chart1.Size.Width - 36
+                IntLarg = Chart1.Location.X + Chart1.Size.Width - 36
             Else
-                lg_2_7 = BttnExtensH.Location.X + BttnExtensH.Size.Width
+                IntLarg = BttnExtensH.Location.X + BttnExtensH.Size.Width
             End If
             '-Déterminer l'extension verticale : Hauteur:IntHaut, Cloé:YCloé
             If PremRegExist() And VacId.NivBanOp < 9 Then
-                lc_2_16 = ComboBan(0, 0).Location.Y + ComboBan(0, 0).Size.Height + (VacId.NivBanOp + 1) * EcartH_Ban + lm_2_14
+                IntHaut = ComboBan(0, 0).Location.Y + ComboBan(0, 0).Size.Height + (VacId.NivBanOp + 1) * EcartH_Ban + MargeBas
             Else
-                lc_2_16 = ComboBan(0, 0).Location.Y + ComboBan(0, 0).Size.Height + VacId.NivBanOp * EcartH_Ban + lm_2_14
+                IntHaut = ComboBan(0, 0).Location.Y + ComboBan(0, 0).Size.Height + VacId.NivBanOp * EcartH_Ban + MargeBas
             End If
             '-Redémender Hauteur:IntHaut en fonction du chart : IF > IF=chart.height
             If Klsvac.RangDerAct > -1 And ExtensHOk Then
-                If ((Chart1.Location.Y + Chart1.Size.Height + lm_2_14) - 16 * CoeffTaskAff) > lc_2_16 Then
-                    lc_2_16 = CInt(Chart1.Location.Y + Chart1.Size.Height + lm_2_14 - 16 * CoeffTaskAff)
+                If ((Chart1.Location.Y + Chart1.Size.Height + MargeBas) - 16 * CoeffTaskAff) > IntHaut Then
+                    IntHaut = CInt(Chart1.Location.Y + Chart1.Size.Height + MargeBas - 16 * CoeffTaskAff)
                 End If
             End If
             '-Redimensionner d'après Largeur:IntLarg, Hauteur:IntHaut
-            Me.Size = New System.Drawing.Size(lg_2_7 + 26, lc_2_16)
+            Me.Size = New System.Drawing.Size(IntLarg + 26, IntHaut)
         Else
             '-- Extension H
             '-Déterminer l'extension horizontale : Largeur:IntLarg, Cloé:XCloé
-            lg_2_7 = PanelCrenDur.Location.X + PanelCrenDur.Size.Width
+            IntLarg = PanelCrenDur.Location.X + PanelCrenDur.Size.Width
             '-Redimensionner d'après Largeur:IntLarg, Hauteur:IntHaut
-            Me.Size = New System.Drawing.Size(lg_2_7 + 26, PanelDepend.Location.Y + lm_2_14 + 26 + 8 * CoeffTaskAff)
+            Me.Size = New System.Drawing.Size(IntLarg + 26, PanelDepend.Location.Y + MargeBas + 26 + 8 * CoeffTaskAff)
         End If
         '-Redéfinir le sens des flèches d'extension d'après IExtensOk 
         If ExtensHOk Then
@@ -813,18 +813,18 @@ Public Class Morf_VAC
     ''' unless the same-day column is on.
     ''' </summary>
     Public Function PremRegExist() As Boolean
-        Dim mc_1_0 As Integer
-        Dim Lb_2_11 As Boolean
-        Lb_2_11 = False
-        For mc_1_0 = 0 To 4
-            If (mc_1_0 <> 2) Or My_Settings_CrenEnCom Then
-                If Not Lb_2_11 Then
-                    Lb_2_11 = VacId.Papos(0).AJmoins(mc_1_0).CteVac <> "..."
+        Dim Col As Integer
+        Dim Existe As Boolean
+        Existe = False
+        For Col = 0 To 4
+            If (Col <> 2) Or My_Settings_CrenEnCom Then
+                If Not Existe Then
+                    Existe = VacId.Papos(0).AJmoins(Col).CteVac <> "..."
                 End If
             End If
 
         Next
-        Return Lb_2_11
+        Return Existe
     End Function
     ''' <summary>
     ''' Changes Enabled only when the lock state actually changes, but always records the requested
@@ -890,15 +890,15 @@ Public Class Morf_VAC
                 End If
                 For mc_1_0 = 1 To 9
                     LblRegEx(mc_1_0).Visible = (mc_1_0 <= .NivBanOp)
-                    For lg_2_11 = 0 To 4
-                        If (lg_2_11 <> 2) Or My_Settings_CrenEnCom Then
-                            ComboBan(mc_1_0, lg_2_11).Text = .Papos(mc_1_0).AJmoins(lg_2_11).CteVac
+                    For Col = 0 To 4
+                        If (Col <> 2) Or My_Settings_CrenEnCom Then
+                            ComboBan(mc_1_0, Col).Text = .Papos(mc_1_0).AJmoins(Col).CteVac
                             If PremisBanNonVide Then
                                 ' Combos are visible up to row NivBanOp + 1: the rows in use plus
                                 ' one empty row for the next rule.
-                                ComboBan(mc_1_0, lg_2_11).Visible = (mc_1_0 <= .NivBanOp + 1)
+                                ComboBan(mc_1_0, Col).Visible = (mc_1_0 <= .NivBanOp + 1)
                             Else
-                                ComboBan(mc_1_0, lg_2_11).Visible = False
+                                ComboBan(mc_1_0, Col).Visible = False
                             End If
                         End If
                     Next
@@ -977,25 +977,25 @@ Public Class Morf_VAC
     ''' Rename needs any non-blank name. For an unknown name the whole exclusion grid is hidden.
     ''' </summary>
     Private Sub Montrer_VacExist()
-        Dim mc_1_0 As Integer
-        Dim mb_2_7 As Boolean
-        mb_2_7 = ComboVac.Items.Contains(ComboVac.Text.Trim(" "))
-        BttnSupprVac.Visible = mb_2_7 And (Klsvac.LstVak.Count > 2)
-        BttnAjoutVac.Visible = Not mb_2_7 And Not String.IsNullOrWhiteSpace(ComboVac.Text.Trim(" "))
+        Dim Lig As Integer
+        Dim VacExiste As Boolean
+        VacExiste = ComboVac.Items.Contains(ComboVac.Text.Trim(" "))
+        BttnSupprVac.Visible = VacExiste And (Klsvac.LstVak.Count > 2)
+        BttnAjoutVac.Visible = Not VacExiste And Not String.IsNullOrWhiteSpace(ComboVac.Text.Trim(" "))
         BttnRenomVac.Visible = Not String.IsNullOrWhiteSpace(ComboVac.Text.Trim(" "))
-        BttnActiver.Visible = mb_2_7
-        LblDuree.Visible = mb_2_7
-        CombDureeHr.Visible = mb_2_7
-        LblDureeHr.Visible = mb_2_7
-        CombDureeMn.Visible = mb_2_7
-        LblCren.Visible = mb_2_7
-        ComboCren.Visible = mb_2_7
-        If Not mb_2_7 Then
-            For mc_1_0 = 0 To 9
-                LblRegEx(mc_1_0).Visible = mb_2_7
-                For lg_2_11 = 0 To 4
-                    If (lg_2_11 <> 2) Or My_Settings_CrenEnCom Then
-                        ComboBan(mc_1_0, lg_2_11).Visible = mb_2_7
+        BttnActiver.Visible = VacExiste
+        LblDuree.Visible = VacExiste
+        CombDureeHr.Visible = VacExiste
+        LblDureeHr.Visible = VacExiste
+        CombDureeMn.Visible = VacExiste
+        LblCren.Visible = VacExiste
+        ComboCren.Visible = VacExiste
+        If Not VacExiste Then
+            For Lig = 0 To 9
+                LblRegEx(Lig).Visible = VacExiste
+                For Col = 0 To 4
+                    If (Col <> 2) Or My_Settings_CrenEnCom Then
+                        ComboBan(Lig, Col).Visible = VacExiste
                     End If
 
                 Next
@@ -1171,12 +1171,12 @@ Public Class Morf_VAC
     ''' the list at the new Id_Vac.
     ''' </summary>
     Private Sub BttnAjoutVac_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BttnAjoutVac.Click
-        Dim lb_2_11 As Boolean = False
+        Dim AnalyseEnCours As Boolean = False
         If Not SolEnCours() Then
             If MorfGnt IsNot Nothing Then
-                lb_2_11 = MorfGnt.TestEnCours
+                AnalyseEnCours = MorfGnt.TestEnCours
             End If
-            If Not lb_2_11 Then
+            If Not AnalyseEnCours Then
                 If Klsvac.LstVak.Count < 101 Then
                     If Not Klsvac.ExisteDansLstVak(VacId) Then
                         Klsvac.AjoutVac(VacId)
@@ -1218,7 +1218,7 @@ Public Class Morf_VAC
     ''' tell whether it changed.
     ''' </summary>
     Private Sub IniTailleFont_BttnAllLLc()
-        Dim lc_1_0, lc_1_2 As Integer
+        Dim IdPlusLarge, LarMax As Integer
         Dim Lq_1_2 As Size
         OldTailleFontAllBttnLLc = TailleFontAllBttnLLc
         TailleFontAllBttnLLc = 2
@@ -1227,17 +1227,17 @@ Public Class Morf_VAC
             .TextAlign = ContentAlignment.MiddleCenter
             .FlatStyle = Windows.Forms.FlatStyle.Flat
             .AutoSizeMode = AutoSizeMode.GrowAndShrink
-            lc_1_0 = 0
-            lc_1_2 = 0
+            IdPlusLarge = 0
+            LarMax = 0
             .Font = New Font("century", 10, FontStyle.Regular)
-            For mc_1_0 = 1 To Klsvac.LstVak.Count - 1
-                .Text = Klsvac.LstVak(mc_1_0).NomVac
-                If .PreferredSize.Width > lc_1_2 Then
-                    lc_1_2 = .PreferredSize.Width
-                    lc_1_0 = mc_1_0
+            For IdVak = 1 To Klsvac.LstVak.Count - 1
+                .Text = Klsvac.LstVak(IdVak).NomVac
+                If .PreferredSize.Width > LarMax Then
+                    LarMax = .PreferredSize.Width
+                    IdPlusLarge = IdVak
                 End If
             Next
-            .Text = Klsvac.LstVak(lc_1_0).NomVac
+            .Text = Klsvac.LstVak(IdPlusLarge).NomVac
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
             Lq_1_2 = New Size(BttnAllLLc_Lar, BttnAllLLc_Hau)
             .Size = Lq_1_2
@@ -1258,7 +1258,7 @@ Public Class Morf_VAC
     ''' sizes start at 4.
     ''' </summary>
     Private Sub IniTailleFont_BttnYllLLc()
-        Dim Lc_1_0, Lc_1_2 As Integer
+        Dim IdPlusLarge, LarMax As Integer
         Dim Lq_1_2 As Size
         OldTailleFontYllBttnLLc = TailleFontYllBttnLLc
         TailleFontYllBttnLLc = 4
@@ -1267,19 +1267,19 @@ Public Class Morf_VAC
             .TextAlign = ContentAlignment.MiddleCenter
             .FlatStyle = Windows.Forms.FlatStyle.Flat
             .AutoSizeMode = AutoSizeMode.GrowAndShrink
-            Lc_1_0 = 0
-            Lc_1_2 = 0
+            IdPlusLarge = 0
+            LarMax = 0
             .Font = New Font("century", 10, FontStyle.Regular)
-            For mc_1_0 = 1 To Klsvac.LstVak.Count - 1
-                If Klsvac.LstVak(mc_1_0).EstActivée Then
-                    .Text = Klsvac.LstVak(mc_1_0).NomVac
-                    If .PreferredSize.Width > Lc_1_2 Then
-                        Lc_1_2 = .PreferredSize.Width
-                        Lc_1_0 = mc_1_0
+            For IdVak = 1 To Klsvac.LstVak.Count - 1
+                If Klsvac.LstVak(IdVak).EstActivée Then
+                    .Text = Klsvac.LstVak(IdVak).NomVac
+                    If .PreferredSize.Width > LarMax Then
+                        LarMax = .PreferredSize.Width
+                        IdPlusLarge = IdVak
                     End If
                 End If
             Next
-            .Text = Klsvac.LstVak(Lc_1_0).NomVac
+            .Text = Klsvac.LstVak(IdPlusLarge).NomVac
             .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
             Lq_1_2 = New Size(BttnYllLLc_Lar, BttnYllLLc_Hau)
             .Size = Lq_1_2
@@ -1399,29 +1399,29 @@ Public Class Morf_VAC
     ''' </summary>
     Private Sub BttnReNomVac_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnRenomVac.Click
         'Vérifs préliminaires 
-        Dim lc_2_15 As Integer
-        Dim lm_2_16 As String
+        Dim IdVak As Integer
+        Dim AncNom As String
         Dim LstOldVacs As New List(Of Stk_Vak)
-        Dim lb_2_11, lb_2_13 As Boolean
-        lb_2_13 = False
+        Dim ÉtaitActivée, AnalyseEnCours As Boolean
+        AnalyseEnCours = False
         If Not SolEnCours() Then
             If MorfGnt IsNot Nothing Then
-                lb_2_13 = MorfGnt.TestEnCours
+                AnalyseEnCours = MorfGnt.TestEnCours
             End If
-            If Not lb_2_13 Then
+            If Not AnalyseEnCours Then
                 With Klsvac
                     If Not .ExisteDansLstVak(VacId) Then
                         If MonDial_OkCancel(LBase.Veuillez_confirmer_Txt, LBase.COMForm_BttnRenom_Txt & "  [ " & .LstVak(.Id_Vac).NomVac & " ]", "", Ico_ExclamOrange) Then
                             AttentePopUp(Nouvelle_désignation_Txt, MISE_A_JOUR_DES_DONNEES_Txt, "", OBase.Ico_Engrenage, 3)
                             'Sauvegarde OldVacs Ostat
-                            lb_2_11 = VacId.EstActivée
-                            If lb_2_11 Then
+                            ÉtaitActivée = VacId.EstActivée
+                            If ÉtaitActivée Then
                                 LstOldVacs.Clear()
-                                For lc_2_15 = 0 To .LstVak.Count - 1
-                                    LstOldVacs.Add(.LstVak(lc_2_15))
+                                For IdVak = 0 To .LstVak.Count - 1
+                                    LstOldVacs.Add(.LstVak(IdVak))
                                 Next
                                 .Init_OldRangAptDeTask()
-                                lm_2_16 = .LstVak(.Id_Vac).NomVac
+                                AncNom = .LstVak(.Id_Vac).NomVac
                             End If
                             '-Renommer le VacId dans les cycs
                             .RenommerBans(.LstVak(.Id_Vac), VacId.NomVac)
@@ -1443,10 +1443,10 @@ Public Class Morf_VAC
                             'Indiquer que les Colonnes STAT doivent être actualisés (SubWithNoLig)
                             KlsAll.AllDependMustbeCalled = True
                             KlsAll.ZonDependMustbeCalled = True
-                            If lb_2_11 Then
+                            If ÉtaitActivée Then
                                 'Init « LstFlqVac », puis « IdAptDeTask »  si non actives 
-                                KlsBlq.Filtronisation_Renom(LstOldVacs, lm_2_16, VacId.NomVac)
-                                KlsByk.Filtronisation_Renom(LstOldVacs, lm_2_16, VacId.NomVac)
+                                KlsBlq.Filtronisation_Renom(LstOldVacs, AncNom, VacId.NomVac)
+                                KlsByk.Filtronisation_Renom(LstOldVacs, AncNom, VacId.NomVac)
                             End If
                             '--------------------------------------------------------------
                             Rafraichir_Max()
@@ -1476,25 +1476,25 @@ Public Class Morf_VAC
     ''' </summary>
     Private Sub BttnSupprVac_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnSupprVac.Click
         'Vérifs préliminaires 
-        Dim lc_2_15 As Integer
-        Dim lm_2_16 As String = ""
+        Dim IdVak As Integer
+        Dim AncNom As String = ""
         Dim LstOldVacs As New List(Of Stk_Vak)
-        Dim lb_2_11, lb_2_13 As Boolean
-        lb_2_13 = False
+        Dim ÉtaitActivée, AnalyseEnCours As Boolean
+        AnalyseEnCours = False
         If Not SolEnCours() Then
             If MorfGnt IsNot Nothing Then
-                lb_2_13 = MorfGnt.TestEnCours
+                AnalyseEnCours = MorfGnt.TestEnCours
             End If
-            If Not lb_2_13 Then
+            If Not AnalyseEnCours Then
                 With Klsvac
                     If (.LstVak.Count > 2) And (.Index_LstVak(ComboVac.Text) > -1) Then
                         If MonDial_OkCancel("", LBase.COMForm_SuppressDe_Txt & " [ " & ComboVac.Text & " ].", LBase.Veuillez_confirmer_Txt, OBase.Ico_ExclamaRouge) Then
                             '-Sauvegarder OldVac.IdVac  les autres objets synchrones
-                            lb_2_11 = VacId.EstActivée
-                            If lb_2_11 Then
+                            ÉtaitActivée = VacId.EstActivée
+                            If ÉtaitActivée Then
                                 LstOldVacs.Clear()
-                                For lc_2_15 = 0 To .LstVak.Count - 1
-                                    LstOldVacs.Add(.LstVak(lc_2_15))
+                                For IdVak = 0 To .LstVak.Count - 1
+                                    LstOldVacs.Add(.LstVak(IdVak))
                                 Next
                                 .Init_OldRangAptDeTask()
                             End If
@@ -1509,7 +1509,7 @@ Public Class Morf_VAC
                             .Enreg_FiVac()
                             .BanEnExc()
                             .Init_IdAptDansLstVak()
-                            If lb_2_11 Then
+                            If ÉtaitActivée Then
                                 KlsBlq.Filtronisation_Suppress(LstOldVacs)
                                 KlsByk.Filtronisation_Suppress(LstOldVacs)
                             End If
@@ -1572,7 +1572,7 @@ Public Class Morf_VAC
     End Sub
     '===============================================================================
     Public Sub Colorer_Me()
-        Dim mc_1_0 As Integer
+        Dim Lig As Integer
         If My.Settings.WhitBG Then
             If ModAll Then
                 Me.BackgroundImage = OBase.BGList(My.Settings.NoBGa)
@@ -1581,9 +1581,9 @@ Public Class Morf_VAC
             End If
             Me.BackgroundImageLayout = ImageLayout.Stretch
             LblExclus.ForeColor = Color.Black
-            For mc_1_0 = 0 To 9
-                If LblRegEx(mc_1_0) IsNot Nothing Then
-                    LblRegEx(mc_1_0).ForeColor = Color.Black
+            For Lig = 0 To 9
+                If LblRegEx(Lig) IsNot Nothing Then
+                    LblRegEx(Lig).ForeColor = Color.Black
                 End If
             Next
         Else
@@ -1596,9 +1596,9 @@ Public Class Morf_VAC
                 Me.ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModY
             End If
             LblExclus.ForeColor = Me.ForeColor
-            For mc_1_0 = 0 To 9
-                If LblRegEx(mc_1_0) IsNot Nothing Then
-                    LblRegEx(mc_1_0).ForeColor = Me.ForeColor
+            For Lig = 0 To 9
+                If LblRegEx(Lig) IsNot Nothing Then
+                    LblRegEx(Lig).ForeColor = Me.ForeColor
                 End If
             Next
         End If
@@ -1620,7 +1620,7 @@ Public Class Morf_VAC
     ''' LblH(2) exists only with the same-day column, hence the check; it takes the form's colours.
     ''' </summary>
     Private Sub Rafraichir_ThèmeModA()
-        Dim mc_1_0 As Integer
+        Dim Col As Integer
         With PanelCrenDur
             .BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAPanelDurEtCren
             .ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAPanelDurEtCren
@@ -1637,23 +1637,23 @@ Public Class Morf_VAC
             .BackColor = PanelCrenDur.BackColor
             .ForeColor = PanelCrenDur.ForeColor
         End With
-        For mc_1_0 = 0 To 4
-            If mc_1_0 > 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJPlus
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJPlus
-            ElseIf mc_1_0 < 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJmoins
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJmoins
+        For Col = 0 To 4
+            If Col > 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJPlus
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJPlus
+            ElseIf Col < 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJmoins
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJmoins
             Else
                 If My_Settings_CrenEnCom Then
-                    LblH(mc_1_0).BackColor = Color.Transparent
-                    LblH(mc_1_0).ForeColor = Me.ForeColor
+                    LblH(Col).BackColor = Color.Transparent
+                    LblH(Col).ForeColor = Me.ForeColor
                 End If
             End If
         Next
     End Sub
     Private Sub Rafraichir_ThèmeModY()
-        Dim mc_1_0 As Integer
+        Dim Col As Integer
         With PanelCrenDur
             .BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYPanelDurEtCren
             .ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYPanelDurEtCren
@@ -1671,17 +1671,17 @@ Public Class Morf_VAC
             .ForeColor = PanelCrenDur.ForeColor
         End With
 
-        For mc_1_0 = 0 To 4
-            If mc_1_0 > 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJPlus
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJPlus
-            ElseIf mc_1_0 < 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJmoins
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJmoins
+        For Col = 0 To 4
+            If Col > 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJPlus
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJPlus
+            ElseIf Col < 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJmoins
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJmoins
             Else
                 If My_Settings_CrenEnCom Then
-                    LblH(mc_1_0).BackColor = Color.Transparent
-                    LblH(mc_1_0).ForeColor = Me.ForeColor
+                    LblH(Col).BackColor = Color.Transparent
+                    LblH(Col).ForeColor = Me.ForeColor
                 End If
             End If
         Next
@@ -1730,17 +1730,17 @@ Public Class Morf_VAC
                 LblH(4).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJPlus
                 LblH(4).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJPlus
         End Select
-        For mc_1_0 = 0 To 4
-            If mc_1_0 > 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJPlus
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJPlus
-            ElseIf mc_1_0 < 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJmoins
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJmoins
+        For Col = 0 To 4
+            If Col > 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJPlus
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJPlus
+            ElseIf Col < 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModAJmoins
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModAJmoins
             Else
                 If My_Settings_CrenEnCom Then
-                    LblH(mc_1_0).BackColor = Color.Transparent
-                    LblH(mc_1_0).ForeColor = Me.ForeColor
+                    LblH(Col).BackColor = Color.Transparent
+                    LblH(Col).ForeColor = Me.ForeColor
                 End If
             End If
         Next
@@ -1783,17 +1783,17 @@ Public Class Morf_VAC
                 LblH(4).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJPlus
                 LblH(4).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJPlus
         End Select
-        For mc_1_0 = 0 To 4
-            If mc_1_0 > 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJPlus
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJPlus
-            ElseIf mc_1_0 < 2 Then
-                LblH(mc_1_0).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJmoins
-                LblH(mc_1_0).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJmoins
+        For Col = 0 To 4
+            If Col > 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJPlus
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJPlus
+            ElseIf Col < 2 Then
+                LblH(Col).BackColor = QlsClr.ThèmEnCours.BCoulFormVacModYJmoins
+                LblH(Col).ForeColor = QlsClr.ThèmEnCours.FCoulFormVacModYJmoins
             Else
                 If My_Settings_CrenEnCom Then
-                    LblH(mc_1_0).BackColor = Color.Transparent
-                    LblH(mc_1_0).ForeColor = Me.ForeColor
+                    LblH(Col).BackColor = Color.Transparent
+                    LblH(Col).ForeColor = Me.ForeColor
                 End If
             End If
         Next
@@ -2111,13 +2111,13 @@ Public Class Morf_VAC
     ''' success the hours list is rebuilt for the new range.
     ''' </summary>
     Private Sub ComboCren_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles ComboCren.SelectedIndexChanged
-        Dim mc_1_0 As Integer
+        Dim NouvCren As Integer
         If SaisieActive Then
             If Klsvac.ExisteDansLstVak(VacId) Then
-                mc_1_0 = ComboCren.Text
+                NouvCren = ComboCren.Text
                 If ModAll Then
-                    If KlsAll.CrenOk_AllPrs(VacId.NomVac, mc_1_0) Then
-                        VacId.NCren = mc_1_0
+                    If KlsAll.CrenOk_AllPrs(VacId.NomVac, NouvCren) Then
+                        VacId.NCren = NouvCren
                         Valider_Compteurs()
                         Rafraichir_ChartHrs()
                         Init_ComboDureeHr()
@@ -2127,8 +2127,8 @@ Public Class Morf_VAC
                         SaisieActive = True
                     End If
                 Else 'ModYll
-                    If KlsYll.CrenOk_AllPrs(VacId.NomVac, mc_1_0) Then
-                        VacId.NCren = mc_1_0
+                    If KlsYll.CrenOk_AllPrs(VacId.NomVac, NouvCren) Then
+                        VacId.NCren = NouvCren
                         Valider_Compteurs()
                         Rafraichir_ChartHrs()
                         Init_ComboDureeHr()
@@ -2160,42 +2160,42 @@ Public Class Morf_VAC
     ''' old list and ranks are copied first for the filters.
     ''' </summary>
     Private Sub BttnActiver_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnActiver.Click
-        Dim lc_2_15 As Integer
+        Dim IdVak As Integer
         Dim LstOldVacs As New List(Of Stk_Vak)
-        Dim lb_2_11, lb_2_12, lb_2_13 As Boolean
+        Dim ChartBasculé, ChgtPermis, AnalyseEnCours As Boolean
 
-        lb_2_12 = True
-        lb_2_13 = False
+        ChgtPermis = True
+        AnalyseEnCours = False
         If Not SolEnCours() Then
             If MorfGnt IsNot Nothing Then
-                lb_2_13 = MorfGnt.TestEnCours
+                AnalyseEnCours = MorfGnt.TestEnCours
             End If
-            If Not lb_2_13 Then
+            If Not AnalyseEnCours Then
                 If VacId.NbrAffect <= 99 Then
                     LstOldVacs.Clear()
 
-                    For lc_2_15 = 0 To Klsvac.LstVak.Count - 1
-                        LstOldVacs.Add(Klsvac.LstVak(lc_2_15))
+                    For IdVak = 0 To Klsvac.LstVak.Count - 1
+                        LstOldVacs.Add(Klsvac.LstVak(IdVak))
                     Next
                     Klsvac.Init_OldRangAptDeTask()
                     With VacId
                         If .EstActivée Then
-                            lb_2_12 = Not Klsgnt.EstVacRequise(VacId.NomVac)
-                            If lb_2_12 Then
+                            ChgtPermis = Not Klsgnt.EstVacRequise(VacId.NomVac)
+                            If ChgtPermis Then
                                 .SupprimAff(RepDeSession)
                             End If
                             ' Deactivating the only active task hides the chart, and activating
                             ' the first one shows it.
-                            If lb_2_12 And Klsvac.RangDerAct = 0 Then
-                                lb_2_11 = True
+                            If ChgtPermis And Klsvac.RangDerAct = 0 Then
+                                ChartBasculé = True
                                 ExtensHOk = False
                             End If
                         Else
-                            lb_2_12 = Klsvac.RangDerAct < 19
-                            If lb_2_12 Then
+                            ChgtPermis = Klsvac.RangDerAct < 19
+                            If ChgtPermis Then
                                 .AjouterAff(NomSessEnCours, RepDeSession)
                                 If Klsvac.RangDerAct = -1 Then
-                                    lb_2_11 = True
+                                    ChartBasculé = True
                                     ExtensHOk = True
                                 End If
                             Else
@@ -2203,7 +2203,7 @@ Public Class Morf_VAC
                             End If
                         End If
                     End With
-                    If lb_2_12 Then
+                    If ChgtPermis Then
                         With Klsvac
                             .LstVak(.Id_Vac) = VacId
                             .Init_IdAptDansLstVak()
