@@ -396,13 +396,12 @@ Public Class Morf_VAC
     ''' value stays available.
     ''' </summary>
     Private Sub RefreshComboBan(ByVal i As Integer, ByVal j As Integer)
-        Dim Lc_2_28, IdVak, Lig As Integer
+        Dim IdVak, Lig As Integer
         Dim DéjàUtilisée As Boolean
         ComboBan(i, j).Items.Clear()
         ComboBan(i, j).Items.Add("...")
         'Ajout des noms de vacs
-        Lc_2_28 = Klsvac.LstVak.Count - 1
-        For IdVak = 1 To Lc_2_28
+        For IdVak = 1 To Klsvac.LstVak.Count - 1
             DéjàUtilisée = False
             For Lig = 0 To 9
                 If i <> Lig Then
@@ -1219,7 +1218,6 @@ Public Class Morf_VAC
     ''' </summary>
     Private Sub IniTailleFont_BttnAllLLc()
         Dim IdPlusLarge, LarMax As Integer
-        Dim Lq_1_2 As Size
         OldTailleFontAllBttnLLc = TailleFontAllBttnLLc
         TailleFontAllBttnLLc = 2
         With BttnMaVac
@@ -1239,8 +1237,7 @@ Public Class Morf_VAC
             Next
             .Text = Klsvac.LstVak(IdPlusLarge).NomVac
             .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
-            Lq_1_2 = New Size(BttnAllLLc_Lar, BttnAllLLc_Hau)
-            .Size = Lq_1_2
+            .Size = New Size(BttnAllLLc_Lar, BttnAllLLc_Hau)
             While .PreferredSize.Width <= My.Settings.LarBttnFormAll
                 TailleFontAllBttnLLc = TailleFontAllBttnLLc + 1
                 .Font = New Font("century", TailleFontAllBttnLLc, FontStyle.Regular)
@@ -1259,7 +1256,6 @@ Public Class Morf_VAC
     ''' </summary>
     Private Sub IniTailleFont_BttnYllLLc()
         Dim IdPlusLarge, LarMax As Integer
-        Dim Lq_1_2 As Size
         OldTailleFontYllBttnLLc = TailleFontYllBttnLLc
         TailleFontYllBttnLLc = 4
         With BttnMaVac
@@ -1281,8 +1277,7 @@ Public Class Morf_VAC
             Next
             .Text = Klsvac.LstVak(IdPlusLarge).NomVac
             .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
-            Lq_1_2 = New Size(BttnYllLLc_Lar, BttnYllLLc_Hau)
-            .Size = Lq_1_2
+            .Size = New Size(BttnYllLLc_Lar, BttnYllLLc_Hau)
             While .PreferredSize.Width <= My.Settings.LarBttnFormYll
                 TailleFontYllBttnLLc = TailleFontYllBttnLLc + 1
                 .Font = New Font("century", TailleFontYllBttnLLc, FontStyle.Regular)
