@@ -1176,7 +1176,7 @@ Public Class Morf_VAC
                 AnalyseEnCours = MorfGnt.TestEnCours
             End If
             If Not AnalyseEnCours Then
-                If Klsvac.LstVak.Count < 101 Then
+                If Klsvac.LstVak.Count < MaxDeVac Then
                     If Not Klsvac.ExisteDansLstVak(VacId) Then
                         Klsvac.AjoutVac(VacId)
                         VacId = Klsvac.LstVak(Klsvac.Id_Vac)
