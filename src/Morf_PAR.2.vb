@@ -380,8 +380,8 @@ Partial Public Class Morf_PAR
     Private ParamModule As Boolean
     Private Lar_BttnAll As Integer = 130
     Private MargeRad As Integer = 25
-    Private LblJrs(6) As Label
-    Private BttnPrs(6) As Button
+    Private LblJrs(JrsParSem - 1) As Label
+    Private BttnPrs(JrsParSem - 1) As Button
 
     Private Ecart_CptTot As Integer = 20
     Private Lar_CptTot As Integer = 100

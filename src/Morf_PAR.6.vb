@@ -232,7 +232,7 @@ Partial Public Class Morf_PAR
         ' DayOfWeek gives Sunday as 0; mapping it to 7 numbers the week Monday = 1 to Sunday = 7.
         If NumIn = 0 Then NumIn = 7
 
-        For NumJr = 0 To 6
+        For NumJr = 0 To JrsParSem - 1
 
             If ModAll Then
                 '!DayOfWeek de Lun à Dim donne 1 à 7
