@@ -233,22 +233,22 @@ Partial Module BBase
             Dim fontTextTracking As Single = 15 'juste un reperage de la largeur
             Dim fontTextTrAmin As Single = 10 'pour les text inscrits dedans
 
-            Dim datint As Date = Now 'date et heure precise au moment du lancement de "prepara fichier"
+            Dim DateLancement As Date = Now 'date et heure precise au moment du lancement de "prepara fichier"
             ' Landscape A4 with 5-point margins.
             Dim adoc As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4.Rotate(), 5, 5, 5, 5)
-            Dim SavFiledi As New SaveFileDialog
+            Dim DlgEnreg As New SaveFileDialog
 
             Dim Koall1, KooAll2 As Integer
-            Dim fi As String
+            Dim NomFic As String
 
             'premAll est une var globale (ds Mod: BBase) qui donne la première currcol en cours
             'DernAll = derniAre colonne à traiter, dans le cadre du planning tot.(affichage au complet des visée-attribuées)
 
-            SavFiledi.Filter = LBase.Form_AIN_PdfFilter_Txt
-            SavFiledi.DefaultExt = "pdf"
-            SavFiledi.InitialDirectory = OBase.RepDeDocPDF
+            DlgEnreg.Filter = LBase.Form_AIN_PdfFilter_Txt
+            DlgEnreg.DefaultExt = "pdf"
+            DlgEnreg.InitialDirectory = OBase.RepDeDocPDF
 
-            SavFiledi.FileName = LBase.Form_AIN_MenuPlanning_txt.Substring(0, 4) + datint.ToString("_yy-MM-dd_HH-mm-ss")
+            DlgEnreg.FileName = LBase.Form_AIN_MenuPlanning_txt.Substring(0, 4) + DateLancement.ToString("_yy-MM-dd_HH-mm-ss")
 
             If My.Settings.SelTout Then
                 Koall1 = PreColOtt
@@ -259,24 +259,24 @@ Partial Module BBase
             End If
 
 
-            If SavFiledi.ShowDialog() = DialogResult.OK Then
+            If DlgEnreg.ShowDialog() = DialogResult.OK Then
 
-                fi = SavFiledi.FileName
-                If Not My.Computer.FileSystem.FileExists(fi.Trim(" ")) Then
+                NomFic = DlgEnreg.FileName
+                If Not My.Computer.FileSystem.FileExists(NomFic.Trim(" ")) Then
                     Dim FileStream As System.IO.FileStream = Nothing
                     Try
 
-                        If String.IsNullOrEmpty(fi) Then
-                            datint = Now
-                            SavFiledi.FileName = LBase.Form_AIN_MenuPlanning_txt.Substring(0, 4) + datint.ToString("_yy-MM-dd_HH-mm-ss")
+                        If String.IsNullOrEmpty(NomFic) Then
+                            DateLancement = Now
+                            DlgEnreg.FileName = LBase.Form_AIN_MenuPlanning_txt.Substring(0, 4) + DateLancement.ToString("_yy-MM-dd_HH-mm-ss")
                         Else
-                            Dim namNoExt As String = System.IO.Path.GetFileNameWithoutExtension(fi)
+                            Dim namNoExt As String = System.IO.Path.GetFileNameWithoutExtension(NomFic)
                             If namNoExt.Length > 15 Then namNoExt = namNoExt.Substring(0, 15)
-                            If fi.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then fi = fi.Substring(0, fi.Length - 4)
+                            If NomFic.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase) Then NomFic = NomFic.Substring(0, NomFic.Length - 4)
                         End If
 
 
-                        FileStream = New System.IO.FileStream(fi + ".pdf", IO.FileMode.Create)
+                        FileStream = New System.IO.FileStream(NomFic + ".pdf", IO.FileMode.Create)
                         Dim pdfWrite As iTextSharp.text.pdf.PdfWriter = iTextSharp.text.pdf.PdfWriter.GetInstance(adoc, FileStream)
 
 
@@ -286,16 +286,16 @@ Partial Module BBase
                         'côté gauche, UNE case avec le nom de l'individu - côté droit, UNE case pour le last ecart. 
 
                         'rem première ligne: semaine + combo tribus
-                        Dim blabla As iTextSharp.text.Font = iTextSharp.text.FontFactory.GetFont("Helvetica", 9)
-                        Dim categ_yo As New iTextSharp.text.Paragraph(" " + LBase.Form_AIN_MenuPlanning_txt + "  :  " + KlsBlq.CombOtText(KlsBlq.IdCombOttEnCours) + ".", blabla)
-                        categ_yo.Alignment = iTextSharp.text.Element.ALIGN_CENTER
-                        adoc.Add(categ_yo)
+                        Dim PoliceTitre As iTextSharp.text.Font = iTextSharp.text.FontFactory.GetFont("Helvetica", 9)
+                        Dim ParaTitre As New iTextSharp.text.Paragraph(" " + LBase.Form_AIN_MenuPlanning_txt + "  :  " + KlsBlq.CombOtText(KlsBlq.IdCombOttEnCours) + ".", PoliceTitre)
+                        ParaTitre.Alignment = iTextSharp.text.Element.ALIGN_CENTER
+                        adoc.Add(ParaTitre)
 
                         'deuxieme ligne, vide, petite
                         Dim Petit As iTextSharp.text.Font = iTextSharp.text.FontFactory.GetFont("Helvetica", 4)
-                        Dim cla As New iTextSharp.text.Paragraph(" ", Petit)
-                        cla.SpacingBefore = 6
-                        adoc.Add(cla)
+                        Dim ParaVide As New iTextSharp.text.Paragraph(" ", Petit)
+                        ParaVide.SpacingBefore = 6
+                        adoc.Add(ParaVide)
 
                         Dim nbrcol As Integer
                         Dim i As Integer
@@ -305,8 +305,8 @@ Partial Module BBase
                         '2 colonnes en plus: case des noms et case des totaux (prem et der)
 
                         '1- creer le PdfTable, mais d'abord son tableau de Widths (Largeurs)
-                        Dim ptit As iTextSharp.text.pdf.PdfPTable = New iTextSharp.text.pdf.PdfPTable(nbrcol)
-                        ptit.WidthPercentage = 95
+                        Dim TablePdf As iTextSharp.text.pdf.PdfPTable = New iTextSharp.text.pdf.PdfPTable(nbrcol)
+                        TablePdf.WidthPercentage = 95
 
                         Dim tableWidths(nbrcol - 1) As Single
 
@@ -325,24 +325,24 @@ Partial Module BBase
 
                         'Calculs de largeurs
 
-                        Dim ajustilium As Single = adoc.PageSize.Width
+                        Dim LarPage As Single = adoc.PageSize.Width
                         ' Turns each relative width into points on the page: share of the total ×
                         ' landscape A4 width × 95 %. Example: 7 + 28 × 3.18 + 4 ≈ 100 units, so DifEnter ≈
                         ' 0.07 × 842 × 0.95 ≈ 56.0 points; AjustTextToCell gets these to fit the
                         ' text.
-                        Dim largeurdeptt As Single = tableWidths(0) + ((nbrcol - 2) * tableWidths(1)) + tableWidths(nbrcol - 1)
-                        Dim DifEnter As Single = (tableWidths(0) / largeurdeptt) * ajustilium * ptit.WidthPercentage / 100
-                        Dim DifListe As Single = (tableWidths(1) / largeurdeptt) * ajustilium * ptit.WidthPercentage / 100
-                        Dim DifFinal As Single = (tableWidths(nbrcol - 1) / largeurdeptt) * ajustilium * ptit.WidthPercentage / 100
+                        Dim SommeLargeurs As Single = tableWidths(0) + ((nbrcol - 2) * tableWidths(1)) + tableWidths(nbrcol - 1)
+                        Dim DifEnter As Single = (tableWidths(0) / SommeLargeurs) * LarPage * TablePdf.WidthPercentage / 100
+                        Dim DifListe As Single = (tableWidths(1) / SommeLargeurs) * LarPage * TablePdf.WidthPercentage / 100
+                        Dim DifFinal As Single = (tableWidths(nbrcol - 1) / SommeLargeurs) * LarPage * TablePdf.WidthPercentage / 100
 
-                        ptit.SetWidths(tableWidths)
+                        TablePdf.SetWidths(tableWidths)
                         '2 bis  boucle pour avoir les dates (en colonne)
-                        Dim RangVide As String
+                        Dim NomSession As String
 
-                        RangVide = OBase.RepDeSession.Remove(0, OBase.Rep_RePlan.Length)
+                        NomSession = OBase.RepDeSession.Remove(0, OBase.Rep_RePlan.Length)
 
-                        Dim premgrid As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(RangVide.Substring(0, RangVide.Length - 1)))
-                        ptit.AddCell(OBase.AjustTextToCell(premgrid, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                        Dim CellSession As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(NomSession.Substring(0, NomSession.Length - 1)))
+                        TablePdf.AddCell(OBase.AjustTextToCell(CellSession, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
 
 
                         ' A date header starts only where i Mod EcarKren = 0 and spans EcarKren
@@ -351,8 +351,8 @@ Partial Module BBase
                         For i = Koall1 To KooAll2
                             If i Mod BBase.EcarKren = 0 Then
                                 Dim setfont As New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7)
-                                Dim premdate As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Hrs_Pln(i).ToString("dddd dd MMMM"), setfont))
-                                With premdate
+                                Dim CellDate As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Hrs_Pln(i).ToString("dddd dd MMMM"), setfont))
+                                With CellDate
                                     .Colspan = BBase.EcarKren
                                     .HorizontalAlignment = iTextSharp.text.Element.ALIGN_CENTER
                                     .VerticalAlignment = iTextSharp.text.Element.ALIGN_MIDDLE
@@ -361,19 +361,19 @@ Partial Module BBase
                                 ' DayOfWeek counts from Sunday = 0, so Sunday, Tuesday, Thursday
                                 ' and Saturday are white and the other days grey.
                                 If Hrs_Pln(i).DayOfWeek Mod 2 = 0 Then
-                                    premdate.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                                    CellDate.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                 Else
-                                    premdate.BackgroundColor = iTextSharp.text.BaseColor.LightGray
+                                    CellDate.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                 End If
-                                ptit.AddCell(premdate)
+                                TablePdf.AddCell(CellDate)
                             End If
                         Next i
 
-                        Dim daptint As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Objectifs_Txt))
-                        ptit.AddCell(OBase.AjustTextToCell(daptint, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
+                        Dim CellObjectifs As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Objectifs_Txt))
+                        TablePdf.AddCell(OBase.AjustTextToCell(CellObjectifs, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
 
 
-                        ptit.AddCell("")
+                        TablePdf.AddCell("")
                         'icones pour voir le personnel au plan
                         For i = Koall1 To KooAll2
                             'or la col de lstprs et de lstJr sont parallèles!
@@ -393,25 +393,25 @@ Partial Module BBase
                                 End If
                             End If
 
-                            ptit.AddCell(OBase.AjustTextToCell(Prs, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifListe))
+                            TablePdf.AddCell(OBase.AjustTextToCell(Prs, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifListe))
                         Next i
 
-                        ptit.AddCell("")
+                        TablePdf.AddCell("")
 
                         Dim rglig As Integer
-                        Dim pptt As String
+                        Dim Initiale As String
                         'Les titres et boucle du planning
                         For rglig = 0 To OBase.LiDAllMax - 1
                             ' An empty first name gives an empty initial.
-                            pptt = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt, 1)
+                            Initiale = Microsoft.VisualBasic.Strings.Left(Klsdgt.lstDgt(IdDgt_Lin(rglig)).PrenomDgt, 1)
 
-                            Dim titi_tit As String = Klsdgt.lstDgt(IdDgt_Lin(rglig)).NomDgt
+                            Dim NomTronqué As String = Klsdgt.lstDgt(IdDgt_Lin(rglig)).NomDgt
                             ' Names longer than 20 characters keep their first 20.
-                            If titi_tit.Length > 20 Then titi_tit = titi_tit.Substring(0, 20)
-                            Dim Pmadam As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(pptt + ". " + titi_tit))
-                            Pmadam.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                            If NomTronqué.Length > 20 Then NomTronqué = NomTronqué.Substring(0, 20)
+                            Dim CellNom As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Initiale + ". " + NomTronqué))
+                            CellNom.BackgroundColor = iTextSharp.text.BaseColor.WHITE
 
-                            ptit.AddCell(OBase.AjustTextToCell(Pmadam, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                            TablePdf.AddCell(OBase.AjustTextToCell(CellNom, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
 
                             'maintenant envoyer l'adresse LLC de CHAQUE cellule (text, et background)
 
@@ -420,109 +420,109 @@ Partial Module BBase
                                     ' Slots holding the empty task print as blank cells but keep
                                     ' the day shading.
                                     If .IdTask = Klsvac.Id_TouVa Then
-                                        Dim PoloCeTV As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(""))
+                                        Dim CellVide As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(""))
 
                                         If Hrs_Pln(sli).DayOfWeek Mod 2 = 0 Then '0= dimanche
-                                            PoloCeTV.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                                            CellVide.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                         Else
-                                            PoloCeTV.BackgroundColor = iTextSharp.text.BaseColor.LightGray
+                                            CellVide.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                         End If
-                                        ptit.AddCell(OBase.AjustTextToCell(PoloCeTV, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
+                                        TablePdf.AddCell(OBase.AjustTextToCell(CellVide, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
 
                                     Else
-                                        Dim polochee As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Klsvac.LstVak(.IdTask).NomVac))
+                                        Dim CellTâche As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(Klsvac.LstVak(.IdTask).NomVac))
                                         If Hrs_Pln(sli).DayOfWeek Mod 2 = 0 Then '0= dimanche
-                                            polochee.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                                            CellTâche.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                         Else
-                                            polochee.BackgroundColor = iTextSharp.text.BaseColor.LightGray
+                                            CellTâche.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                         End If
 
-                                        ptit.AddCell(OBase.AjustTextToCell(polochee, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
+                                        TablePdf.AddCell(OBase.AjustTextToCell(CellTâche, pdfWrite, fontTextTracking, iTextSharp.text.Font.BOLD, iTextSharp.text.BaseColor.BLACK, DifListe))
                                     End If
 
                                 End With
 
                             Next sli
 
-                            Dim testcounter As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(OBase.MnsEnString(CptVisOtt(rglig))))
-                            testcounter.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                            Dim CellCompteur As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(OBase.MnsEnString(CptVisOtt(rglig))))
+                            CellCompteur.BackgroundColor = iTextSharp.text.BaseColor.WHITE
 
-                            ptit.AddCell(OBase.AjustTextToCell(testcounter, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
+                            TablePdf.AddCell(OBase.AjustTextToCell(CellCompteur, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
 
                             'le premier label
 
                             If DgtRen(rglig) Then
                                 If Zérotage Then
-                                    Dim ecartnonzéro As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Rel_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
-                                    ecartnonzéro.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
-                                    ptit.AddCell(OBase.AjustTextToCell(ecartnonzéro, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                                    Dim CellEcart As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Rel_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
+                                    CellEcart.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
+                                    TablePdf.AddCell(OBase.AjustTextToCell(CellEcart, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
                                 Else
-                                    Dim ecartnonzéro As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
-                                    ecartnonzéro.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
-                                    ptit.AddCell(OBase.AjustTextToCell(ecartnonzéro, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                                    Dim CellEcart As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
+                                    CellEcart.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
+                                    TablePdf.AddCell(OBase.AjustTextToCell(CellEcart, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
                                 End If
                             Else
                                 If Zérotage Then
-                                    Dim ecartnonzéro As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Rel_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
-                                    ecartnonzéro.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
-                                    ptit.AddCell(OBase.AjustTextToCell(ecartnonzéro, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                                    Dim CellEcart As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Rel_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
+                                    CellEcart.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
+                                    TablePdf.AddCell(OBase.AjustTextToCell(CellEcart, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
                                 Else
-                                    Dim ecartnonzéro As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
-                                    ecartnonzéro.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
-                                    ptit.AddCell(OBase.AjustTextToCell(ecartnonzéro, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                                    Dim CellEcart As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.Excel_Ecart_Txt + " =  " + OBase.MnsEnString(0 - EcarDe_VisOtt(rglig))))
+                                    CellEcart.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
+                                    TablePdf.AddCell(OBase.AjustTextToCell(CellEcart, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
                                 End If
                             End If
 
 
                             For lcol As Integer = Koall1 To KooAll2
-                                Dim iluzion As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(MorfAll.LblLLC(lcol, rglig).Text))
+                                Dim CellLLC As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(MorfAll.LblLLC(lcol, rglig).Text))
                                 If Hrs_Pln(lcol).DayOfWeek Mod 2 = 0 Then '0= dimanche
-                                    iluzion.BackgroundColor = iTextSharp.text.BaseColor.WHITE
+                                    CellLLC.BackgroundColor = iTextSharp.text.BaseColor.WHITE
                                 Else
-                                    iluzion.BackgroundColor = iTextSharp.text.BaseColor.LightGray
+                                    CellLLC.BackgroundColor = iTextSharp.text.BaseColor.LightGray
                                 End If
 
-                                ptit.AddCell(OBase.AjustTextToCell(iluzion, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, Coul_LblPDF(lcol), DifListe))
+                                TablePdf.AddCell(OBase.AjustTextToCell(CellLLC, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, Coul_LblPDF(lcol), DifListe))
 
                             Next lcol
 
-                            Dim loserfini As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(OBase.MnsEnString(Cpt_AttOtt(rglig))))
+                            Dim CellAtt As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(OBase.MnsEnString(Cpt_AttOtt(rglig))))
                             If DgtRen(rglig) Then
-                                loserfini.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
-                                ptit.AddCell(OBase.AjustTextToCell(loserfini, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
+                                CellAtt.BackgroundColor = iTextSharp.text.BaseColor.YELLOW
+                                TablePdf.AddCell(OBase.AjustTextToCell(CellAtt, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
                             Else
-                                loserfini.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
-                                ptit.AddCell(OBase.AjustTextToCell(loserfini, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
+                                CellAtt.BackgroundColor = iTextSharp.text.BaseColor.ORANGE
+                                TablePdf.AddCell(OBase.AjustTextToCell(CellAtt, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifFinal))
                             End If
                         Next rglig
 
                         'derniere ligne: les totaux
-                        Dim tot_tot As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.COMForm_Total_Txt + " =  " + Lbl_EcarTot))
-                        ptit.AddCell(OBase.AjustTextToCell(tot_tot, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
+                        Dim CellTotal As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(LBase.COMForm_Total_Txt + " =  " + Lbl_EcarTot))
+                        TablePdf.AddCell(OBase.AjustTextToCell(CellTotal, pdfWrite, fontTextTrAmin, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifEnter))
                         For lcol As Integer = Koall1 To KooAll2
-                            Dim final_tot As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(MorfAll.LblTot(lcol).Text))
+                            Dim CellTotCol As New iTextSharp.text.pdf.PdfPCell(New iTextSharp.text.Phrase(MorfAll.LblTot(lcol).Text))
                             If Klsgnt.lstGnt(IdGnt_Col(lcol)).ModAVoW Then
                                 If Klsgnt.lstGnt(IdGnt_Col(lcol)).FacultatiMax < PrsPln(lcol).Count Then
-                                    final_tot.BackgroundColor = iTextSharp.text.BaseColor.PINK
+                                    CellTotCol.BackgroundColor = iTextSharp.text.BaseColor.PINK
                                 Else
-                                    final_tot.BackgroundColor = iTextSharp.text.BaseColor.CYAN
+                                    CellTotCol.BackgroundColor = iTextSharp.text.BaseColor.CYAN
                                 End If
                             Else
                                 If PrsPln(lcol).Count = 0 Then
-                                    final_tot.BackgroundColor = iTextSharp.text.BaseColor.CYAN
+                                    CellTotCol.BackgroundColor = iTextSharp.text.BaseColor.CYAN
                                 Else
-                                    final_tot.BackgroundColor = iTextSharp.text.BaseColor.PINK
+                                    CellTotCol.BackgroundColor = iTextSharp.text.BaseColor.PINK
                                 End If
                             End If
 
-                            ptit.AddCell(OBase.AjustTextToCell(final_tot, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifListe))
+                            TablePdf.AddCell(OBase.AjustTextToCell(CellTotCol, pdfWrite, fontTextTracking, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK, DifListe))
 
                         Next lcol
-                        ptit.AddCell("")  'cellule blanche pour la fin
+                        TablePdf.AddCell("")  'cellule blanche pour la fin
 
                         ' The table is added only once it is complete; Close writes the document
                         ' out to the stream.
-                        adoc.Add(ptit)
+                        adoc.Add(TablePdf)
                         adoc.Close()
 
                     Catch ex As Exception
