@@ -849,35 +849,35 @@ Public Class Morf_LLa
         End With
     End Sub
     ''' <summary>
-    ''' Rows come from the group's requirement list PrsReq, and Lstyy is a private copy of this
+    ''' Rows come from the group's requirement list PrsReq, and LstPrsPln is a private copy of this
     ''' column's PrsPln. Removing matches from the copy leaves KlsAll untouched.
     ''' </summary>
     Public Sub Rafraichir_LblQrs()
         SaisieActive = False
 
-        ' Il y avait le soucis avec yy.
-        Dim yy As Integer, PreIdTask As Integer = -1, IdTask As Integer
-        Dim Lstyy As List(Of Int32) = New List(Of Int32)
-        Lstyy.Clear()
+        ' Il y avait le soucis avec IdGnt.
+        Dim IdGnt As Integer, PreIdTask As Integer = -1, IdTask As Integer
+        Dim LstPrsPln As List(Of Int32) = New List(Of Int32)
+        LstPrsPln.Clear()
         For No As Int32 = 0 To KlsAll.PrsPln(ColCellEC).Count - 1
-            Lstyy.Add(KlsAll.PrsPln(ColCellEC)(No))
+            LstPrsPln.Add(KlsAll.PrsPln(ColCellEC)(No))
         Next
 
-        yy = KlsAll.IdGnt_Col(ColCellEC)
+        IdGnt = KlsAll.IdGnt_Col(ColCellEC)
         LbLFiltraV.Visible = Not KlsAll.LLcPln(ColCellEC, LinCellEC).Forced And KlsAll.LLcPln(ColCellEC, LinCellEC).DDispo And KlsAll.LLcPln(ColCellEC, LinCellEC).LLibre
         ' An out-of-range group index is clamped to the last group rather than failing.
-        If yy >= Klsgnt.lstGnt.Count Then
-            yy = Klsgnt.lstGnt.Count - 1
+        If IdGnt >= Klsgnt.lstGnt.Count Then
+            IdGnt = Klsgnt.lstGnt.Count - 1
         End If
-        With Klsgnt.lstGnt(yy)
+        With Klsgnt.lstGnt(IdGnt)
             For NoAptReq As Integer = 0 To .NbrDeReq - 1
                 Lblqrs(NoAptReq).Visible = True
                 Lblqrs(NoAptReq).Text = .PrsReq(NoAptReq).NomReq
                 IdTask = Klsvac.Index_LstVak(.PrsReq(NoAptReq).NomReq)
                 ' Forcer les VAC filtrées en premiers suivis par les pers. situés hors groupe... 
-                If Lstyy.Contains(IdTask) Then
+                If LstPrsPln.Contains(IdTask) Then
                     Colorer_NormQrs_Nok(NoAptReq)
-                    Lstyy.Remove(IdTask)
+                    LstPrsPln.Remove(IdTask)
                 Else
                     ' Forced/NVS.
                     Colorer_NormQrs_Ok(NoAptReq)
@@ -907,7 +907,7 @@ Public Class Morf_LLa
             Next
             ' With 5 requirement rows of height 20, the bottom is BttnAPourv bottom + 34 + 5 * 24
             ' = BttnAPourv bottom + 154.
-            Hmrg_Bord_Lbl = BttnAPourv.Location.Y + BttnAPourv.Size.Height + 34 + Klsgnt.lstGnt(yy).NbrDeReq * (Lblqrs(0).Size.Height + 4)
+            Hmrg_Bord_Lbl = BttnAPourv.Location.Y + BttnAPourv.Size.Height + 34 + Klsgnt.lstGnt(IdGnt).NbrDeReq * (Lblqrs(0).Size.Height + 4)
         End With
         SaisieActive = True
     End Sub
