@@ -373,16 +373,16 @@ StayInSelectYll:
         SaisieActive = False
         Libre = False 'initialisation
 
-        Dim TstTmp As Boolean
+        Dim EstAcquise As Boolean
         If OBase.ModAll Then
-            TstTmp = DgtId.VakApt(No).AcqPourPln
+            EstAcquise = DgtId.VakApt(No).AcqPourPln
         Else
-            TstTmp = DgtId.VakApt(No).AcqPourCyc
+            EstAcquise = DgtId.VakApt(No).AcqPourCyc
         End If
 
         ' Rows not acquired for the current mode leave their label exactly as it was, text and
         ' colours included.
-        If TstTmp Then
+        If EstAcquise Then
 
 
             IdVAD = Klsvac.IdAptDansLstVak(No)
