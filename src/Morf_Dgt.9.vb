@@ -218,9 +218,9 @@ Partial Public Class Morf_Dgt
                 SaisieActive = True
             End If
 
-            Dim Ouy As Boolean = RangD > -1 And KLSdgt.lstDgt.Count > 1 And My.Settings.ModEdiTeam
-            If Ouy <> BttnSupprDgt.Visible Then
-                BttnSupprDgt.Visible = Ouy
+            Dim MontrerSuppr As Boolean = RangD > -1 And KLSdgt.lstDgt.Count > 1 And My.Settings.ModEdiTeam
+            If MontrerSuppr <> BttnSupprDgt.Visible Then
+                BttnSupprDgt.Visible = MontrerSuppr
             End If
         End If
     End Sub
@@ -239,10 +239,10 @@ Partial Public Class Morf_Dgt
 
             ' Deleting becomes available only when the typed name and first name match an existing
             ' person.
-            Dim Ouy As Integer = KLSdgt.Index_LstDgt(ComboNomDgt.Text, TxtPrenomDgt.Text)
-            Dim Any As Boolean = Ouy > -1 And KLSdgt.lstDgt.Count > 1 And My.Settings.ModEdiTeam
-            If Any <> BttnSupprDgt.Visible Then
-                BttnSupprDgt.Visible = Any
+            Dim RangD As Integer = KLSdgt.Index_LstDgt(ComboNomDgt.Text, TxtPrenomDgt.Text)
+            Dim MontrerSuppr As Boolean = RangD > -1 And KLSdgt.lstDgt.Count > 1 And My.Settings.ModEdiTeam
+            If MontrerSuppr <> BttnSupprDgt.Visible Then
+                BttnSupprDgt.Visible = MontrerSuppr
             End If
         End If
     End Sub
