@@ -526,26 +526,26 @@ Partial Module BBase
                 Dim NivDeAgrega As Integer = 0
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
                     NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
-                    For Tru As Integer = 0 To LstSol.Count - 1
+                    For IdSol As Integer = 0 To LstSol.Count - 1
                         ' Without the aggregation or mix options, an equal score goes after all
                         ' existing equal scores.
-                        If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
-                            IdexPos = Tru
+                        If SomEcarDeVisOtt < LstSol(IdSol).TotEcarot Then
+                            IdexPos = IdSol
                             Exit For
-                        ElseIf SomEcarDeVisOtt = LstSol(Tru).TotEcarot Then
-                            If NivDeAgrega >= LstSol(Tru).NivAgregaMix Then
-                                IdexPos = Tru
+                        ElseIf SomEcarDeVisOtt = LstSol(IdSol).TotEcarot Then
+                            If NivDeAgrega >= LstSol(IdSol).NivAgregaMix Then
+                                IdexPos = IdSol
                                 Exit For
                             End If
                         End If
-                    Next Tru
+                    Next IdSol
                 Else
-                    For Tru As Integer = 0 To LstSol.Count - 1
-                        If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
-                            IdexPos = Tru
+                    For IdSol As Integer = 0 To LstSol.Count - 1
+                        If SomEcarDeVisOtt < LstSol(IdSol).TotEcarot Then
+                            IdexPos = IdSol
                             Exit For
                         End If
-                    Next Tru
+                    Next IdSol
                 End If
 
                 ' Every stored solution moves the depth marker to the last column, whether or not
@@ -591,26 +591,26 @@ Partial Module BBase
         End Sub
 
         Public Function Contains_DeepSolComb(ByRef LstOfComb As List(Of BigInteger)) As Boolean
-            Dim Tami As Boolean
-            Dim Tamp As List(Of BigInteger)
+            Dim Identique As Boolean
+            Dim SolStockée As List(Of BigInteger)
             ' This is a linear scan over every stored combination, comparing column keys in order.
             ' Its cost grows with each unique deep solution kept.
-            For tru As Integer = 0 To LstDeepSolComb.Count - 1
-                Tami = True
-                Tamp = LstDeepSolComb(tru)
-                For Lin As Integer = 0 To Tamp.Count - 1
-                    If LstOfComb(Lin) = Tamp(Lin) Then Continue For
-                    Tami = False
+            For IdSol As Integer = 0 To LstDeepSolComb.Count - 1
+                Identique = True
+                SolStockée = LstDeepSolComb(IdSol)
+                For Lin As Integer = 0 To SolStockée.Count - 1
+                    If LstOfComb(Lin) = SolStockée(Lin) Then Continue For
+                    Identique = False
                     Exit For
                 Next Lin
-                Tamp = Nothing
-                If Tami Then Return True
-            Next tru
+                SolStockée = Nothing
+                If Identique Then Return True
+            Next IdSol
             Return False
         End Function
 
         Private Sub StockerDeepSol()
-            Dim Tru As Integer
+            Dim IdSol As Integer
             Dim NewSolComb As List(Of BigInteger) = New List(Of BigInteger)
             CréerDeepSolComb(NewSolComb)
             ' A deep solution already seen is dropped before NumDeSolFound, the stagnation timer
@@ -653,21 +653,21 @@ Partial Module BBase
                 Dim NivDeAgrega As Integer = 0
                 If My_Settings_Opt_Agrégat Or My_Settings_Opt_Mélange Then
                     NivDeAgrega = AgrégaMixtion(PremKoall, DernKoall, My_Settings_Opt_Agrégat, My_Settings_Opt_Mélange)
-                    For Tru = 0 To LstSol.Count - 1
-                        If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
-                            IdexPos = Tru
+                    For IdSol = 0 To LstSol.Count - 1
+                        If SomEcarDeVisOtt < LstSol(IdSol).TotEcarot Then
+                            IdexPos = IdSol
                             Exit For
-                        ElseIf SomEcarDeVisOtt = LstSol(Tru).TotEcarot Then
-                            If NivDeAgrega >= LstSol(Tru).NivAgregaMix Then
-                                IdexPos = Tru
+                        ElseIf SomEcarDeVisOtt = LstSol(IdSol).TotEcarot Then
+                            If NivDeAgrega >= LstSol(IdSol).NivAgregaMix Then
+                                IdexPos = IdSol
                                 Exit For
                             End If
                         End If
                     Next
                 Else
-                    For Tru = 0 To LstSol.Count - 1
-                        If SomEcarDeVisOtt < LstSol(Tru).TotEcarot Then
-                            IdexPos = Tru
+                    For IdSol = 0 To LstSol.Count - 1
+                        If SomEcarDeVisOtt < LstSol(IdSol).TotEcarot Then
+                            IdexPos = IdSol
                             Exit For
                         End If
                     Next

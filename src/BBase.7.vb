@@ -9,7 +9,7 @@ Partial Module BBase
         '_________________________________________________________________________________________________________________
 
         Public Function ActivéeDansRepExt(ByVal VNom As String) As Boolean
-            Dim HTruc As String, NomTousV As String
+            Dim RepDep As String, NomTousV As String
 
             Dim LstDep As New List(Of Stk_Aff)	'Parents
 
@@ -29,12 +29,12 @@ Partial Module BBase
             Next
 
             For Each ItDep As Stk_Aff In LstDep
-                HTruc = ItDep.MyRep_RePlan
+                RepDep = ItDep.MyRep_RePlan
                 ' This is the file name Copie_FiVac writes in its own folder.
-                NomTousV = HTruc & "TList2L" & Extens_FiVak
+                NomTousV = RepDep & "TList2L" & Extens_FiVak
                 ' The current folder is skipped because LstVak already holds its entries.
-                If Not HTruc = Rep_RePlan Then
-                    If ActivéeDans_SonRep_RePlan(VNom, NomTousV, HTruc) Then Return True
+                If Not RepDep = Rep_RePlan Then
+                    If ActivéeDans_SonRep_RePlan(VNom, NomTousV, RepDep) Then Return True
                 End If
             Next
 
