@@ -2271,8 +2271,8 @@ Public Class Morf_LLa
 
         '  ================> [ Controls not supported by Undo/Redo : CheckPolyvac ] <================    
 
-        Dim Kern As Integer
-        Kern = 0
+        Dim NewFiltra As Integer
+        NewFiltra = 0
         If SaisieActive Then
             If KlsAll.InTheSolEnCours(ColCellEC) Then
                 SaisieActive = False
@@ -2297,12 +2297,12 @@ Public Class Morf_LLa
                             Index_Vac = Klsvac.Index_LstVak(.PrsReq(NoPrs).NomReq)
                             If KlsAll.LLcPln(ColCellEC, LinCellEC).Filtrée(Index_Vac) And Not Index_Vac = Pre_Vac Then
                                 If Klsdgt.lstDgt(KlsAll.IdDgt_Lin(LinCellEC)).AptEst_AcqForPln(Index_Vac) Then
-                                    Kern += 2 ^ Klsvac.RangAptDeTask(Index_Vac)
+                                    NewFiltra += 2 ^ Klsvac.RangAptDeTask(Index_Vac)
                                 End If
                             End If
                             Pre_Vac = Index_Vac
                         Next
-                        KlsAll.LLcPln(ColCellEC, LinCellEC).FiltraV = Kern
+                        KlsAll.LLcPln(ColCellEC, LinCellEC).FiltraV = NewFiltra
                     End With
                 End If
                 If SaveBloc() Then RefreshAll_LLcEnCours()

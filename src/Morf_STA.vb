@@ -479,18 +479,18 @@ Public Class Morf_STA
 #Region "Rafraichir Affect"
 
     ''' <summary>
-    ''' A Lin of -1 means the digit has no zoning line, so all four counts are zeroed. ZapN maps the
+    ''' A Lin of -1 means the digit has no zoning line, so all four counts are zeroed. IdVak maps the
     ''' display row to its index in the vacation list.
     ''' </summary>
     Public Sub Rafraichir_VAttribs(ByVal No As Integer)
         Dim Lin As Integer = BBase.KlsAll.Lin_DgtZon(DgtId)
-        Dim ZapN As Integer = BBase.Klsvac.IdAptDansLstVak(No)
+        Dim IdVak As Integer = BBase.Klsvac.IdAptDansLstVak(No)
 
         If Lin > -1 Then
-            NbrVAttrib(No) = BBase.KlsAll.VAttrib_nonFor_SurZon_verZ(Lin, ZapN)
-            NbrVAttribInd(No) = BBase.KlsAll.VAttribInd_SurZon_verZ(Lin, ZapN)
-            NbrVAttribExt(No) = BBase.KlsAll.VAttribExt_SurZon_verZ(Lin, ZapN)
-            NbrVAttribFor(No) = BBase.KlsAll.VAttrib_For_SurZon_verZ(Lin, ZapN)
+            NbrVAttrib(No) = BBase.KlsAll.VAttrib_nonFor_SurZon_verZ(Lin, IdVak)
+            NbrVAttribInd(No) = BBase.KlsAll.VAttribInd_SurZon_verZ(Lin, IdVak)
+            NbrVAttribExt(No) = BBase.KlsAll.VAttribExt_SurZon_verZ(Lin, IdVak)
+            NbrVAttribFor(No) = BBase.KlsAll.VAttrib_For_SurZon_verZ(Lin, IdVak)
 
         Else
             NbrVAttrib(No) = 0

@@ -587,7 +587,7 @@ Partial Module BBase
 
         Private Function KolLimateur(ByVal Col As Integer) As Single
             Dim RapQuo As Single = 1.0F
-            Dim Toux As Single = 0.0F
+            Dim SommeEcarts As Single = 0.0F
             ' Fraction of columns still ahead of Col. Example: PremKoyll = 0, DernKoyll = 9, Col =
             ' 4 gives 5 / 10 = 0.5. The "/" here is floating-point division.
             RapQuo = CSng((OBase.DernKoyll - Col) / (OBase.DernKoyll - OBase.PremKoyll + 1))
@@ -597,20 +597,20 @@ Partial Module BBase
                         ' Adds up how far each active person's current availability is from the
                         ' share expected at this point of the range. A lower total means
                         ' availability is being used up more evenly.
-                        Toux += Abs(VacAdispo(i, Klsvac.IdAptDansLstVak(j)) - (RapQuo * VacAdispoDeb(i, Klsvac.IdAptDansLstVak(j))))
+                        SommeEcarts += Abs(VacAdispo(i, Klsvac.IdAptDansLstVak(j)) - (RapQuo * VacAdispoDeb(i, Klsvac.IdAptDansLstVak(j))))
                     Next
                 End If
             Next
-            Return Toux
+            Return SommeEcarts
         End Function
 
         Private Function TouKolLimateur(ByVal Col As Integer, ByRef KolGotRef As Stk_Lgr) As Single
             ' Applies KolGotRef, measures, then restores it. Both calls must stay paired and in
             ' this order, or VacAdispo drifts for later columns.
             DecVacDis(KolGotRef)
-            Dim Toux As Single = KolLimateur(Col)
+            Dim SommeEcarts As Single = KolLimateur(Col)
             IncVacDis(KolGotRef)
-            Return Toux
+            Return SommeEcarts
         End Function
 
 
