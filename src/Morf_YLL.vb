@@ -2248,7 +2248,7 @@ Public Class Morf_YLL
 
     Public Sub Afficher_Compteurs()
         Dim ComptLLc As Integer
-        Dim Maja As Boolean
+        Dim FinDeGroupe As Boolean
         Dim TotalJour As Integer
         Dim col As Integer
         Dim lin As Integer
@@ -2256,10 +2256,10 @@ Public Class Morf_YLL
         For col = DebColYll To FinColYll
             Select Case TypeCompt
                 Case 2
-                    ' In mode 2, Maja marks the last column of each group. Those cells show their
+                    ' In mode 2, FinDeGroupe marks the last column of each group. Those cells show their
                     ' counter even when they hold Klsvac.Id_TouVa, and Colorer_LblLLc paints them
                     ' red.
-                    Maja = (col Mod EcarKren = EcarKren - 1)
+                    FinDeGroupe = (col Mod EcarKren = EcarKren - 1)
             End Select
             CptTot(col) = 0
             TotalJour = 0
@@ -2294,7 +2294,7 @@ Public Class Morf_YLL
                     End Select
 
                 End With
-                If Not Maja And KlsYll.LLcPln(col, lin).IdTask = Klsvac.Id_TouVa Then
+                If Not FinDeGroupe And KlsYll.LLcPln(col, lin).IdTask = Klsvac.Id_TouVa Then
                     LblLLC(col, lin).Text = ""
                 Else
                     LblLLC(col, lin).Text = MnsEnStringLit(ComptLLc)
@@ -2332,7 +2332,7 @@ Public Class Morf_YLL
 
     Public Sub Afficher_ComptTry()
         Dim ComptTry As Integer
-        Dim Maja As Boolean
+        Dim FinDeGroupe As Boolean
         Dim TotalJour As Integer
         Dim col As Integer
         Dim lin As Integer
@@ -2340,7 +2340,7 @@ Public Class Morf_YLL
         For col = DebColYll To FinColYll
             Select Case TypeCompt
                 Case 2
-                    Maja = (col Mod EcarKren = EcarKren - 1)
+                    FinDeGroupe = (col Mod EcarKren = EcarKren - 1)
             End Select
             CptTot(col) = 0
             TotalJour = 0
@@ -2368,7 +2368,7 @@ Public Class Morf_YLL
 
                     ' Same display rule as Afficher_Compteurs, applied to the trial solution and
                     ' its counters.
-                    If .SolTry.KolPln(col, lin) = Klsvac.Id_TouVa And Not Maja Then
+                    If .SolTry.KolPln(col, lin) = Klsvac.Id_TouVa And Not FinDeGroupe Then
                         LblLLC(col, lin).Text = ""
                     Else
                         LblLLC(col, lin).Text = MnsEnStringLit(ComptTry)
