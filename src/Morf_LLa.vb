@@ -1392,8 +1392,8 @@ Public Class Morf_LLa
     ''' </summary>
     Private Function AptEstBloq(No As Integer) As Boolean
         ' No : Index Bttn Apt.
-        Dim YYGnt As Integer = KlsAll.IdGnt_Col(ColCellEC)
-        With Klsgnt.lstGnt(YYGnt)
+        Dim IdGnt As Integer = KlsAll.IdGnt_Col(ColCellEC)
+        With Klsgnt.lstGnt(IdGnt)
             For NoPos As Integer = 0 To .NbrDeReq - 1
                 If Lblqrs(NoPos).Text = BttnApt(No).Text Then
                     Return CheckApt(NoPos).Checked

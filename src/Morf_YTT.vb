@@ -394,16 +394,16 @@ Public Class Morf_YTT
     End Sub
 
     Private Sub Creer_GroupCpt()
-        Dim YYc As Integer
+        Dim PosY As Integer
         For Lin = 0 To LiDYllMax - 1
             ' Rows share a fixed pitch of BttnYllLLc_Hau + SautLblYll. The reached-time label sits
-            ' at YYc, and the target boxes sit just above it.
-            YYc = HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll)
+            ' at PosY, and the target boxes sit just above it.
+            PosY = HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll)
             UpDoHr_CptVis(Lin) = New NumericUpDown
             With UpDoHr_CptVis(Lin)
                 ' Size.Height here is still the default height of the new control, because its
                 ' Size is only assigned on the next line.
-                .Location = New System.Drawing.Point(2 * CoeffAff, YYc - 2 - UpDoHr_CptVis(Lin).Size.Height)
+                .Location = New System.Drawing.Point(2 * CoeffAff, PosY - 2 - UpDoHr_CptVis(Lin).Size.Height)
                 .Size = New Size(MLarUpDoHr, BttnYllLLc_Hau)
                 .Name = "UpDoHr_CptVis" & Lin
                 .Font = New Drawing.Font("Courier New", TailleFont9, FontStyle.Regular)
@@ -437,7 +437,7 @@ Public Class Morf_YTT
             AddHandler UpDoMn_CptVis(Lin).ValueChanged, New System.EventHandler(AddressOf UpDoMn_CptVis_Change)
             Lbl_CptAtt(Lin) = New Label
             With Lbl_CptAtt(Lin)
-                .Location = New Point(2, YYc)
+                .Location = New Point(2, PosY)
                 ' The width comes from BttnSelecTout, so Creer_GroupHaut must run before this
                 ' method.
                 .Size = New Size(BttnSelecTout.Size.Width - 2, LblLLC_Hau)
@@ -822,13 +822,13 @@ Public Class Morf_YTT
         ' sizes.
         Me.Visible = False
         Me.Size = New Size(LarFormATT, HauFormYLL) : Me.MaximumSize = New Size(LarFormATT, HauFormYLL) : Me.MinimumSize = New Size(LarFormATT, HauFormYLL)
-        Dim YYc As Object
+        Dim PosY As Object
         For Lin = 0 To LiDYllMax - 1
-            YYc = 1 + HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll)
-            UpDoHr_CptVis(Lin).Location = New System.Drawing.Point(2, YYc - 2 - UpDoHr_CptVis(Lin).Size.Height)
+            PosY = 1 + HMrg_Bord_Pln + BttnYllLLc_Hau + Lin * (BttnYllLLc_Hau + SautLblYll)
+            UpDoHr_CptVis(Lin).Location = New System.Drawing.Point(2, PosY - 2 - UpDoHr_CptVis(Lin).Size.Height)
             LblHr(Lin).Location = New Point(3 + MLarUpDoHr, UpDoHr_CptVis(Lin).Location.Y)
             UpDoMn_CptVis(Lin).Location = New System.Drawing.Point(4 + MLarUpDoHr + LarLblHr, UpDoHr_CptVis(Lin).Location.Y)
-            Lbl_CptAtt(Lin).Location = New Point(2, YYc)
+            Lbl_CptAtt(Lin).Location = New Point(2, PosY)
             ' In reduced layout the reached-time labels are hidden and the target boxes stay.
             Lbl_CptAtt(Lin).Visible = Not My.Settings.FormYllReduct
         Next
