@@ -2054,12 +2054,12 @@ Partial Module BBase
                             If MonDial_OuiNon("", VoulezVous_Maintenir_Txt, "", Ico_Question) Then MAJ_LLCLL = True
                         End If
                     Else
-                        Dim RaisonTxxt As String = "[ " & Klsvac.LstVak(NouVid).NomVac & " ] " & N_est_pas_requise_Txt & Hrs_Pln(Col).ToString("dddd d MMMM yyyy.")
+                        Dim MsgNonReq As String = "[ " & Klsvac.LstVak(NouVid).NomVac & " ] " & N_est_pas_requise_Txt & Hrs_Pln(Col).ToString("dddd d MMMM yyyy.")
                         If Klsdgt.lstDgt(IdDgt_Lin(Lin)).AptEst_AcqForCyc(NouVid) Then
-                            MonDial_Ok("", RaisonTxxt, "", EmOrang)
+                            MonDial_Ok("", MsgNonReq, "", EmOrang)
                         Else
-                            Dim Raison2txt As String = "[ " & Klsvac.LstVak(NouVid).NomVac & " ] " & Ne_convient_pas_pour_Txt & Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt & " " & Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt & "."
-                            MonDial_Ok("", RaisonTxxt, Raison2txt, EmoRouge)
+                            Dim MsgInad As String = "[ " & Klsvac.LstVak(NouVid).NomVac & " ] " & Ne_convient_pas_pour_Txt & Klsdgt.lstDgt(IdDgt_Lin(Lin)).PrenomDgt & " " & Klsdgt.lstDgt(IdDgt_Lin(Lin)).NomDgt & "."
+                            MonDial_Ok("", MsgNonReq, MsgInad, EmoRouge)
                         End If
                         EstOffBan(Col, Lin, NouVid)
                         ComptColOk_m(Col, Lin, NouVid)
