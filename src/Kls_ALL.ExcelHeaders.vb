@@ -24,7 +24,7 @@ Partial Module BBase
             Dim TxtExc As String
             ' RepDeSession must be at least as long as Rep_RePlan, and the remainder must not be
             ' empty, or Remove or Substring throws.
-            TxtExc = RepDeSession.Remove(0, CInt(Rep_RePlan.Length.ToString))
+            TxtExc = RepDeSession.Remove(0, Rep_RePlan.Length)
             RefAppExcel.Cells(1, 1) = TxtExc.Substring(0, TxtExc.Length - 1)
             RefAppExcel.Columns(DerColExc_PourALL + 1).ColumnWidth = Math.Round(StKGntLetMax * My.Settings.LarCellExcel / 12)
             With RefAppExcel.Cells(1, DerColExc_PourALL + 1)
@@ -80,7 +80,7 @@ Partial Module BBase
                     ' The width is the name length plus 2, with a floor of 7; both are shifted by
                     ' AjustFontExcel. A 2-letter name with no adjustment gives 4, which is raised
                     ' to 7.
-                    larcll = CInt(Klsvac.LstVak(Klsvac.IdAptDansLstVak(i)).NomVac.Length) + 2 + AjustFontExcel
+                    larcll = Klsvac.LstVak(Klsvac.IdAptDansLstVak(i)).NomVac.Length + 2 + AjustFontExcel
                     If larcll < 7 + AjustFontExcel Then larcll = 7 + AjustFontExcel
                     RefAppExcel.Columns(DerColExc_PourALL + 5 + i).ColumnWidth = Math.Round(larcll * My.Settings.LarCellExcel / 12)
                     With RefAppExcel.Cells(1, DerColExc_PourALL + 5 + i)

@@ -9,7 +9,7 @@ Partial Module BBase
         '_________________________________________________________________________________________________________________
 
         Public Function ActivéeDansRepExt(ByVal VNom As String) As Boolean
-            Dim HTruc As String, NomTousV As String
+            Dim RepDep As String, NomTousV As String
 
             Dim LstDep As New List(Of Stk_Aff)	'Parents
 
@@ -29,12 +29,12 @@ Partial Module BBase
             Next
 
             For Each ItDep As Stk_Aff In LstDep
-                HTruc = ItDep.MyRep_RePlan
+                RepDep = ItDep.MyRep_RePlan
                 ' This is the file name Copie_FiVac writes in its own folder.
-                NomTousV = HTruc & "TList2L" & Extens_FiVak
+                NomTousV = RepDep & "TList2L" & Extens_FiVak
                 ' The current folder is skipped because LstVak already holds its entries.
-                If Not HTruc = Rep_RePlan Then
-                    If ActivéeDans_SonRep_RePlan(VNom, NomTousV, HTruc) Then Return True
+                If Not RepDep = Rep_RePlan Then
+                    If ActivéeDans_SonRep_RePlan(VNom, NomTousV, RepDep) Then Return True
                 End If
             Next
 
@@ -257,7 +257,7 @@ Partial Module BBase
         Public Sub Init_IdAptDansLstVak()
             ' Slots 0 to 101 are reset, so RangAptDeTask needs at least 102 elements. Imports stop
             ' at 101 entries.
-            For Id = 0 To 101
+            For Id = 0 To MaxDeVac
                 RangAptDeTask(Id) = -1
             Next
             RangDerAct = -1
@@ -364,7 +364,7 @@ Partial Module BBase
                 ' the list reaches 101 entries.
                 If Not ExisteDansLstVak(VakEnLec) And
                     (Not String.IsNullOrWhiteSpace(VakEnLec.NomVac.Trim(" "))) Then
-                    If LstVak.Count < 101 Then
+                    If LstVak.Count < MaxDeVac Then
                         AjoutVacExt(VakEnLec)
                     Else
                         Exit For
