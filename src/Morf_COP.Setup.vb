@@ -140,7 +140,7 @@ Partial Public Class Morf_COP
         ModYPartielEnCours = BBase.KlsYll.CyclePartiel
 
         ' NumericUpDown.Maximum is a Decimal, so 1,000,000,000 fits without overflow.
-        UpDoMaxSolChe.Maximum = 1000000000
+        UpDoMaxSolChe.Maximum = LimMaxDeSolChe
         UpDoMaxSolRet.Maximum = 1000
 
         Old_UpDoMaxSolChe = CLng(0)

@@ -636,14 +636,14 @@ Partial Public Class Morf_PAR
             My.Settings.MaxDeComb = VLimC
             ' The per-column limit is always a hundred times the stored maximum, so 500 gives
             ' 50000; BttnDéfComb_Click keeps the same ratio.
-            LimDeCombParKoll = My.Settings.MaxDeComb * 100
+            LimDeCombParKoll = My.Settings.MaxDeComb * MultiComb
             Rafraichir_LblValComb(VLimC)
         End If
     End Sub
 
     Private Sub BttnDéfComb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnDéfComb.Click
         My.Settings.MaxDeComb = 500
-        LimDeCombParKoll = My.Settings.MaxDeComb * 100
+        LimDeCombParKoll = My.Settings.MaxDeComb * MultiComb
         Actu_TrackBarComb()
         Rafraichir_LblValComb(My.Settings.MaxDeComb)
     End Sub

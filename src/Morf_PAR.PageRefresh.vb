@@ -83,13 +83,13 @@ Partial Public Class Morf_PAR
                     ' The stored width is clamped to 30..130 before use, because any value outside
                     ' that range would put the trackbar value outside 0..100 and make the
                     ' assignment throw.
-                    If My.Settings.LarBttnFormAll > 130 Then My.Settings.LarBttnFormAll = 130
-                    If My.Settings.LarBttnFormAll < 30 Then My.Settings.LarBttnFormAll = 30
+                    If My.Settings.LarBttnFormAll > LarMaxBttnDeRef Then My.Settings.LarBttnFormAll = LarMaxBttnDeRef
+                    If My.Settings.LarBttnFormAll < LarMinBttnDeRef Then My.Settings.LarBttnFormAll = LarMinBttnDeRef
                     Largeur_BttnDeRef = My.Settings.LarBttnFormAll
                     ' Maps the clamped width 30..130 onto 0..Maximum. With Maximum = 100, a width
                     ' of 80 gives (80 - 30) / 100 * 100 = 50. Fix truncates, so 30 gives 0 and 130
                     ' gives 100. The divisor 100 is the width range 130 - 30, not Maximum.
-                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormAll - 30) / 100 * TrackBarZoomCell.Maximum))
+                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormAll - LarMinBttnDeRef) / 100 * TrackBarZoomCell.Maximum))
 
                     ' TrackBar.Value throws ArgumentOutOfRangeException outside Minimum..Maximum,
                     ' so the saved stretch is pulled into range and written back to the setting
@@ -98,10 +98,10 @@ Partial Public Class Morf_PAR
                     If My.Settings.EtirCellA < TrackBarEtirCell.Minimum Then My.Settings.EtirCellA = TrackBarEtirCell.Minimum
                     TrackBarEtirCell.Value = My.Settings.EtirCellA
                 Else
-                    If My.Settings.LarBttnFormYll > 130 Then My.Settings.LarBttnFormYll = 130
-                    If My.Settings.LarBttnFormYll < 30 Then My.Settings.LarBttnFormYll = 30
+                    If My.Settings.LarBttnFormYll > LarMaxBttnDeRef Then My.Settings.LarBttnFormYll = LarMaxBttnDeRef
+                    If My.Settings.LarBttnFormYll < LarMinBttnDeRef Then My.Settings.LarBttnFormYll = LarMinBttnDeRef
                     Largeur_BttnDeRef = My.Settings.LarBttnFormYll
-                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormYll - 30) / 100 * TrackBarZoomCell.Maximum))
+                    TrackBarZoomCell.Value = CInt(Fix((My.Settings.LarBttnFormYll - LarMinBttnDeRef) / 100 * TrackBarZoomCell.Maximum))
 
                     If My.Settings.EtirCellY > TrackBarEtirCell.Maximum Then My.Settings.EtirCellY = TrackBarEtirCell.Maximum
                     If My.Settings.EtirCellY < TrackBarEtirCell.Minimum Then My.Settings.EtirCellY = TrackBarEtirCell.Minimum

@@ -227,8 +227,8 @@ Partial Public Class Morf_PAR
         If My.Settings.MaxDeComb < 1 Then
             My.Settings.MaxDeComb = 1
         End If
-        If My.Settings.MaxDeComb > 50000 Then
-            My.Settings.MaxDeComb = 50000
+        If My.Settings.MaxDeComb > LimMaxDeComb Then
+            My.Settings.MaxDeComb = LimMaxDeComb
         End If
 
         ' Slider positions: 1-10 map one to one, then each decade adds nine steps. 100 gives 19,

@@ -190,7 +190,7 @@ Partial Public Class Morf_PAR
             End While
             T -= 1
             Largeur_BttnDeRef = .PreferredSize.Width
-            If Largeur_BttnDeRef > 130 Then Largeur_BttnDeRef = 130
+            If Largeur_BttnDeRef > LarMaxBttnDeRef Then Largeur_BttnDeRef = LarMaxBttnDeRef
             Hauteur_BttnDeRef = .PreferredSize.Height
             Return T
         End With
@@ -204,7 +204,7 @@ Partial Public Class Morf_PAR
         If SaisieActive Then
             ' Maps the trackbar linearly onto 30 to 130 px. Example: Maximum 100 and value 50
             ' gives 30 + 50 = 80.
-            Largeur_BttnDeRef = CInt(30 + 100 * Me.TrackBarZoomCell.Value / Me.TrackBarZoomCell.Maximum)
+            Largeur_BttnDeRef = CInt(LarMinBttnDeRef + 100 * Me.TrackBarZoomCell.Value / Me.TrackBarZoomCell.Maximum)
             TailleFont_BttnDeRef = NewTailleFont_BttnDeRef(Largeur_BttnDeRef)
             Me.BttnLLcDeRefVis.Font = New Font("century", CSng(TailleFont_BttnDeRef), FontStyle.Regular)
             ' The stretch percentage widens the preview, plus 2 px. Example: width 80 and stretch
