@@ -16,15 +16,15 @@ Partial Public Class Form_AIN
                 FormCop.construire()
                 If ModAll Then
                     If FormAll IsNot Nothing Then
-                        Location = New Point(0, FormAll.Size.Height)
+                        FormCop.Location = New Point(0, FormAll.Size.Height)
                     Else
-                        Location = New Point(0, 10)
+                        FormCop.Location = New Point(0, 10)
                     End If
                 Else
                     If FormYll IsNot Nothing Then
-                        Location = New Point(0, FormYll.Size.Height)
+                        FormCop.Location = New Point(0, FormYll.Size.Height)
                     Else
-                        Location = New Point(0, 10)
+                        FormCop.Location = New Point(0, 10)
                     End If
                 End If
             End If

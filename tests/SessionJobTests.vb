@@ -158,6 +158,12 @@ Public Class SessionJobTests
                    Finally
                        OBase.FormCop.CheckVariSol.Checked = Avant
                    End Try
+                   ' Closed, then opened again by its first click: the window goes under the model, the main window stays.
+                   Dim Principal = OBase.FormParent.Location
+                   OBase.FormCop.Close()
+                   Menu("ParamètresDeRecherche_Click")
+                   Assert.Equal(Principal, OBase.FormParent.Location)
+                   Assert.Equal(OBase.FormYll.Size.Height, OBase.FormCop.Location.Y)
                End Sub)
     End Sub
 
