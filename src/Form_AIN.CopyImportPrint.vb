@@ -421,13 +421,18 @@ Partial Public Class Form_AIN
         Dim result = dialog.ShowDialog()
         If result = DialogResult.OK Then
             DossDep = dialog.SelectedPath
+            ' A failed save shows the error and Excel is still closed below.
+            Try
+                XApp.ActiveWorkbook.SaveAs(DossDep & "\" & NomDuFichier)
+                MsgBox("Classeur enregistré dans le dossier  : " & Environment.NewLine & DossDep, MsgBoxStyle.Information, "")
+            Catch ex As Exception
+                MonDial_Ok(FormANT_Bttn_Che_v1_Txt + ".", Form_AIN_ConversERROR, "", Ico_ExclamaRouge)
+            End Try
         Else
             MsgBox("Aucun dossier n'a été sélectionné", MsgBoxStyle.Exclamation, "")
         End If
 
 
-        XApp.ActiveWorkbook.SaveAs(DossDep & "\" & NomDuFichier)
-        MsgBox("Classeur enregistré dans le dossier  : " & Environment.NewLine & DossDep, MsgBoxStyle.Information, "")
         XApp.Workbooks.Close()
         XApp.Application.DisplayAlerts = True
         XApp.Visible = False

@@ -74,4 +74,24 @@ Public Class ExportTests
         Assert.Contains(Feuille.Split({ControlChars.Tab, ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries),
                         Function(C) C.Trim().EndsWith("BERNARD"))
     End Sub
+
+    ''' <summary>
+    ''' The workbook of Excel cell types: with its folder dialog cancelled it is not saved in the drive root, and a
+    ''' save into a folder that is gone shows the error dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub CellTypesWorkbook_CancelledOrFailedSave_IsNotSaved()
+        Const Racine = "C:\\Types Cellules Excel.xlsx"
+        Ui.Run(Sub()
+                   If File.Exists(Racine) Then File.Delete(Racine)
+                   ' Posted now, this runs in the folder dialog's own loop, before Ui answers it.
+                   OBase.FormParent.BeginInvoke(Sub() Application.OpenForms.Cast(Of Form).Last(Function(F) F.Modal).DialogResult = DialogResult.Cancel)
+                   Cliquer("Cellules_Excel_TSMI_Click")
+                   Assert.False(File.Exists(Racine))
+                   Ui.Vus.Clear()
+                   Ui.Fichier = Path.Combine(Path.GetTempPath(), "Parti_" & Guid.NewGuid().ToString("N").Substring(0, 6))
+                   Cliquer("Cellules_Excel_TSMI_Click")
+                   Assert.Contains(Ui.Vus, Function(V) V.StartsWith(LBase.FormANT_Bttn_Che_v1_Txt & "."))
+               End Sub)
+    End Sub
 End Class
