@@ -60,17 +60,17 @@ Public Structure Stc_Capt
                 ' moved window only from the message loop), so the screen copy sees the new layout.
                 FormALE.Refresh() ' Dimatage complet de la Form---------------------- ???
                 FormAll.Refresh()
-                FormATT.Refresh() : Application.DoEvents()
+                FormATT?.Refresh() : Application.DoEvents()
 
                 ' Width is the three panes side by side plus 2 pixels. Height is FormAll alone
                 ' plus Marge. Example: 100 + 600 + 300 + 2 = 1002 wide, and 500 + 4 = 504 high.
-                ImaForm = New Bitmap(FormATT.Width + FormAll.Width + FormALE.Width + 2, FormAll.Height + Marge,
+                ImaForm = New Bitmap(If(FormATT?.Width, 0) + FormAll.Width + FormALE.Width + 2, FormAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
                 ' CopyFromScreen reads screen coordinates, so LaFE_Pos is measured from the
                 ' top-left of the screen, not from FormAll. The block (the three Size values added)
                 ' is cut to the bitmap and to the screen: only what the screen holds is copied.
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormALE.Size + FormAll.Size + FormATT.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormALE.Size + FormAll.Size + If(FormATT?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
 
                 ' FormALE is closed whether this method opened it or it was already open.
                 FormALE.Close()
@@ -83,10 +83,10 @@ Public Structure Stc_Capt
 
             Else ' On ne reduit pas
 
-                ImaForm = New Bitmap(FormANT.Width + FormAll.Width + FormATT.Width + 2, FormAll.Height + Marge,
+                ImaForm = New Bitmap(FormANT.Width + FormAll.Width + If(FormATT?.Width, 0) + 2, FormAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormANT.Size + FormAll.Size + FormATT.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormANT.Size + FormAll.Size + If(FormATT?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
 
             FormAll.Text = TompoTit
@@ -170,12 +170,12 @@ Public Structure Stc_Capt
                 MorfAll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If MorfAtt IsNot Nothing Then : MorfAtt.Location = New Point(MorfAll.Location.X + MorfAll.Size.Width, MorfAll.Location.Y) : End If
                 MorfALE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                MorfAll.Refresh() : MorfAtt.Refresh() : Application.DoEvents()
+                MorfAll.Refresh() : MorfAtt?.Refresh() : Application.DoEvents()
 
-                ImaForm = New Bitmap(MorfALE.Width + MorfAll.Width + MorfAtt.Width + 2, MorfAll.Height + Marge,
+                ImaForm = New Bitmap(MorfALE.Width + MorfAll.Width + If(MorfAtt?.Width, 0) + 2, MorfAll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfALE.Size + MorfAll.Size + MorfAtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfALE.Size + MorfAll.Size + If(MorfAtt?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
 
                 MorfALE.Close()
                 MorfAnt.Visible = True
@@ -184,10 +184,10 @@ Public Structure Stc_Capt
 
             Else ' Pas de reduc de taille...
 
-                ImaForm = New Bitmap(MorfAnt.Width + MorfAll.Width + MorfAtt.Width + 2,
+                ImaForm = New Bitmap(MorfAnt.Width + MorfAll.Width + If(MorfAtt?.Width, 0) + 2,
                                      MorfAll.Height + Marge, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfAnt.Size + MorfAll.Size + MorfAtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfAnt.Size + MorfAll.Size + If(MorfAtt?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfAll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail
@@ -258,12 +258,12 @@ Public Structure Stc_Capt
                 FormYll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If FormYTT IsNot Nothing Then : FormYTT.Location = New Point(FormYll.Location.X + FormYll.Size.Width, FormYll.Location.Y) : End If
                 FormYLE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                FormYll.Refresh() : FormYTT.Refresh() : Application.DoEvents()
+                FormYll.Refresh() : FormYTT?.Refresh() : Application.DoEvents()
 
-                ImaForm = New Bitmap(FormYLE.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
+                ImaForm = New Bitmap(FormYLE.Width + FormYll.Width + If(FormYTT?.Width, 0) + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYLE.Size + FormYll.Size + FormYTT.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYLE.Size + FormYll.Size + If(FormYTT?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
 
                 FormYLE.Close()
                 FormYNT.Visible = True
@@ -273,10 +273,10 @@ Public Structure Stc_Capt
 
             Else ' Pas de cahce..
 
-                ImaForm = New Bitmap(FormYNT.Width + FormYll.Width + FormYTT.Width + 2, FormYll.Height + Marge,
+                ImaForm = New Bitmap(FormYNT.Width + FormYll.Width + If(FormYTT?.Width, 0) + 2, FormYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYNT.Size + FormYll.Size + FormYTT.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, FormYNT.Size + FormYll.Size + If(FormYTT?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             FormYll.Text = TompoTit
 
@@ -352,12 +352,12 @@ Public Structure Stc_Capt
                 MorfYll.Location = New Point(102, 0) ' Ajustement du format des Forms  Attention coorddoneés dans clc... ? ******
                 If MorfYtt IsNot Nothing Then : MorfYtt.Location = New Point(MorfYll.Location.X + MorfYll.Size.Width, MorfYll.Location.Y) : End If
                 MorfYLE.Refresh() ' Dimatage complet de la Form---------------------- ???
-                MorfYll.Refresh() : MorfYtt.Refresh() : Application.DoEvents()
+                MorfYll.Refresh() : MorfYtt?.Refresh() : Application.DoEvents()
 
-                ImaForm = New Bitmap(MorfYLE.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
+                ImaForm = New Bitmap(MorfYLE.Width + MorfYll.Width + If(MorfYtt?.Width, 0) + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYLE.Size + MorfYll.Size + MorfYtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYLE.Size + MorfYll.Size + If(MorfYtt?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
 
                 MorfYLE.Close()
                 MorfYnt.Visible = True
@@ -366,10 +366,10 @@ Public Structure Stc_Capt
 
             Else ' Pas de reduc de taille
 
-                ImaForm = New Bitmap(MorfYnt.Width + MorfYll.Width + MorfYtt.Width + 2, MorfYll.Height + Marge,
+                ImaForm = New Bitmap(MorfYnt.Width + MorfYll.Width + If(MorfYtt?.Width, 0) + 2, MorfYll.Height + Marge,
                                      System.Drawing.Imaging.PixelFormat.Format32bppArgb) ' So + antialisaing
                 GraForm = Graphics.FromImage(ImaForm) ' parent peut être n'imp., seulement une form MDI impliquée
-                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYnt.Size + MorfYll.Size + MorfYtt.Size, ImaForm), CopyPixelOperation.SourceCopy)
+                GraForm.CopyFromScreen(LaFE_Pos, LaFP_Pos, BlocVisible(LaFE_Pos, MorfYnt.Size + MorfYll.Size + If(MorfYtt?.Size, Size.Empty), ImaForm), CopyPixelOperation.SourceCopy)
             End If ' Fin de cette tentative de raboutage d'imag
             MorfYll.Text = TompoTit
             If ForPrint Then ' Dans un Print, on alloue automat un nom generique dans le rep de travail

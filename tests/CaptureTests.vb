@@ -67,11 +67,16 @@ Public Class CaptureTests
                        Dim Dossier = OBase.RepDeCaptation.Replace("\"c, "/"c)
                        Dim Grille = If(Hebdo, CType(BBase.MorfAll, Form), OBase.FormAll).Controls.Find("Jour" & OBase.DebColAll, True).Single()
                        Dim Liste = If(Hebdo, CType(BBase.MorfAnt, Form), OBase.FormANT)
-                       ' Chaque item une fois, ses deux formes (liste cachée ou non) partagées entre les modes.
-                       For Each Item In If(Hebdo, {"CapturPlannSR", "CapturCycle"}, {"CapturPlann", "CapturCycleSR"})
+                       ' Chaque item une fois, ses deux formes (liste cachée ou non) partagées entre les modes ; le
+                       ' second item du planning, le volet de droite fermé comme Ctrl+F4 le ferme.
+                       For Each Item In If(Hebdo, {"CapturPlannSR", "CapturPlann", "CapturCycle"}, {"CapturPlann", "CapturPlannSR", "CapturCycleSR"})
                            If Item.StartsWith("CapturCycle") Then
                                Grille = PoserDansLeModèle(Hebdo)
                                Liste = If(Hebdo, CType(BBase.MorfYnt, Form), OBase.FormYNT)
+                           End If
+                           If Item = If(Hebdo, "CapturPlann", "CapturPlannSR") Then
+                               Ui.Appel(If(Hebdo, CType(BBase.MorfAtt, Form), OBase.FormATT), "ProcessCmdKey", New Message(), Keys.Control Or Keys.F4)
+                               Assert.True(If(Hebdo, CType(BBase.MorfAtt, Form), OBase.FormATT) Is Nothing)
                            End If
                            Dim Nom = Item & If(Hebdo, "H", "M") & ".png", Place = Liste.Location
                            Application.DoEvents() ' la grille se peint avant que le menu soit choisi
