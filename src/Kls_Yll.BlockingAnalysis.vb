@@ -101,8 +101,8 @@ Partial Module BBase
         ''' must keep the same length.
         ''' </summary>
         Public Sub SupprBackUp()
-            ' AndAlso binds looser than And, so the range test runs only when LstBackSol exists.
-            If LstBackSol Is Nothing = False AndAlso IdBackEnCours >= 0 And IdBackEnCours < LstBackSol.Count Then
+            ' The range test runs only when LstBackSol exists.
+            If LstBackSol Is Nothing = False AndAlso IdBackEnCours >= 0 AndAlso IdBackEnCours < LstBackSol.Count Then
                 LstBackSol.RemoveAt(IdBackEnCours)
                 BackLib.RemoveAt(IdBackEnCours)
                 NumDeBackSol.RemoveAt(IdBackEnCours)
