@@ -388,8 +388,8 @@ Partial Public Class Form_ANT
                 For L As Integer = 0 To LiDAllMax - 1
                     Cpt_VIndiOtt(L) = .Compt_VacIndisp(L)
                     ' Visible counts are lowered by the unavailable shifts for the search.
-                    ' RestitutionDeSol adds the same Cpt_VIndiOtt back, but only on its
-                    ' non-blocked branch and only if they were taken off here.
+                    ' RestitutionDeSol adds the same Cpt_VIndiOtt back, blocked or not, and
+                    ' only if they were taken off here.
                     .CptVisOtt(L) -= Cpt_VIndiOtt(L)
                 Next
             End If
@@ -419,6 +419,13 @@ Partial Public Class Form_ANT
             .TacheDeFond_Close()
             .AffichExt = Old_AffichExt
             Déverrouillage()
+            .RESTIT_LLcNoDisp()
+            If CptIndispOtes Then
+                CptIndispOtes = False
+                For L As Integer = 0 To LiDAllMax - 1
+                    .CptVisOtt(L) += Cpt_VIndiOtt(L)
+                Next
+            End If
             If .ColBloquée Then
                 ChronoAllStop()
                 Bttn_Sol.Visible = False
@@ -426,13 +433,6 @@ Partial Public Class Form_ANT
                 Bttn_SolSuiv.Visible = False
                 If FormCop Is Nothing = False Then FormCop.RestitFormDéfaut()
             Else
-                .RESTIT_LLcNoDisp()
-                If CptIndispOtes Then
-                    CptIndispOtes = False
-                    For L As Integer = 0 To LiDAllMax - 1
-                        .CptVisOtt(L) += Cpt_VIndiOtt(L)
-                    Next
-                End If
                 RESTIT_LstSolFromBack()
             End If
             If FormCop IsNot Nothing Then

@@ -191,6 +191,45 @@ Public Class SearchTests
     End Sub
 
     ''' <summary>
+    ''' A planning search that ends blocked: BERNARD, the only one holding M, is on leave on the
+    ''' first Monday (made unavailable in the cell window, M kept in it), so that Monday has no
+    ''' combination. The leave counted (AfficheCP) is taken off the counts while the search runs;
+    ''' once it has ended blocked, the counts and the leave cell are as they were before.
+    ''' </summary>
+    <Fact>
+    Public Sub PlanningSearch_EndingBlocked_GivesTheCountsAndTheLeaveBack()
+        Dim Avant, Après As Integer(), Bloquée As Boolean, Tâche As String = Nothing
+        Ui.Run(Sub()
+                   Préparer("H16PlanningBloque", True)
+                   Planifier()
+                   With OBase.ClsAll
+                       Dim L = Enumerable.Range(0, OBase.LiDAllMax).First(Function(i) OBase.ClsDgt.lstDgt(.IdDgt_Lin(i)).NomDgt.Trim = "BERNARD")
+                       Dim C = Enumerable.Range(OBase.ClsBlp.PreColOtt, OBase.ClsBlp.DerColOtt - OBase.ClsBlp.PreColOtt + 1).First(Function(k) .JrsPln(k).DayOfWeek = DayOfWeek.Monday)
+                       ' The cell made the current one, as a left click makes it, then a click with the
+                       ' right button (which starts no drag) shows the cell window.
+                       OBase.ColCellEC = C : OBase.LinCellEC = L
+                       Dim Cellule = Ui.Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(C, L)
+                       Cellule.Focus()
+                       GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Cellule, {New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0)})
+                       Ui.Champ(Of CheckBox)(OBase.FormLLa, "CheckDDispo").Checked = False
+                       Dim Liste = Ui.Champ(Of ComboBox)(OBase.FormLLa, "ComboVac")
+                       Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "M"))
+                       Assert.True(.AfficheCP)
+                       Assert.False(.LLcPln(C, L).DDispo)
+                       Avant = .CptVisOtt.Take(OBase.LiDAllMax).ToArray()
+                       Ui.Appel(OBase.FormATT, "BttnSelecTout_Clicked")
+                       Chercher(OBase.FormANT, Function() Not .TachEnCours)
+                       Bloquée = .ColBloquée
+                       Après = .CptVisOtt.Take(OBase.LiDAllMax).ToArray()
+                       Tâche = OBase.ClsVac.lstVac(.LLcPln(C, L).IdTask).NomVac.Trim
+                   End With
+               End Sub)
+        Assert.True(Bloquée)
+        Assert.Equal(Avant, Après)
+        Assert.Equal("M", Tâche)
+    End Sub
+
+    ''' <summary>
     ''' The distribution: with Distribution ticked the search first asks for the counts and opens
     ''' the distribution window; its button sets each one's count of M from the cycle found, and
     ''' the search then keeps to it: of the four Mondays, BERNARD takes as many as his count.
