@@ -461,6 +461,11 @@ Partial Public Class Morf_ANT
 
             Déverrouillage()
 
+            .RESTIT_LLcNoDisp()
+            If CptIndispOtes Then
+                CptIndispOtes = False
+                For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) += Cpt_VIndiOtt(Jr) : Next
+            End If
             If .ColBloquée Then
                 KhronoAllStop()         ' On a décliqué la couleur de la date dans le clock de FormAll
                 Bttn_Sol.Visible = False
@@ -468,11 +473,6 @@ Partial Public Class Morf_ANT
                 Bttn_SolSuiv.Visible = False
                 If MorfCop IsNot Nothing Then MorfCop.RestitMorfDéfaut()
             Else
-                .RESTIT_LLcNoDisp()
-                If CptIndispOtes Then
-                    CptIndispOtes = False
-                    For Jr As Integer = 0 To LiDAllMax - 1 : .CptVisOtt(Jr) += Cpt_VIndiOtt(Jr) : Next
-                End If
                 RESTIT_LstSolFromBack()
             End If
 
