@@ -192,7 +192,7 @@ Public Class SearchTests
 
     ''' <summary>
     ''' A planning search that ends blocked: BERNARD, the only one holding M, is on leave on the
-    ''' first Monday (made unavailable in the cell window, M kept in it), so that Monday has no
+    ''' first Monday (made unavailable in the cell window, CP chosen there), so that Monday has no
     ''' combination. The leave counted (AfficheCP) is taken off the counts while the search runs;
     ''' once it has ended blocked, the counts and the leave cell are as they were before.
     ''' </summary>
@@ -213,7 +213,7 @@ Public Class SearchTests
                        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Cellule, {New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0)})
                        Ui.Champ(Of CheckBox)(OBase.FormLLa, "CheckDDispo").Checked = False
                        Dim Liste = Ui.Champ(Of ComboBox)(OBase.FormLLa, "ComboVac")
-                       Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "M"))
+                       Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "CP"))
                        Assert.True(.AfficheCP)
                        Assert.False(.LLcPln(C, L).DDispo)
                        Avant = .CptVisOtt.Take(OBase.LiDAllMax).ToArray()
@@ -226,7 +226,7 @@ Public Class SearchTests
                End Sub)
         Assert.True(Bloquée)
         Assert.Equal(Avant, Après)
-        Assert.Equal("M", Tâche)
+        Assert.Equal("CP", Tâche)
     End Sub
 
     ''' <summary>
