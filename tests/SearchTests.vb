@@ -210,7 +210,7 @@ Public Class SearchTests
                        OBase.ColCellEC = C : OBase.LinCellEC = L
                        Dim Cellule = Ui.Champ(Of Button(,))(OBase.FormAll, "BttnLLC")(C, L)
                        Cellule.Focus()
-                       GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Cellule, {New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0)})
+                       Ui.Appel(Cellule, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
                        Ui.Champ(Of CheckBox)(OBase.FormLLa, "CheckDDispo").Checked = False
                        Dim Liste = Ui.Champ(Of ComboBox)(OBase.FormLLa, "ComboVac")
                        Liste.SelectedIndex = Liste.Items.Cast(Of String).ToList().FindIndex(Function(T) T.Split("="c).Any(Function(P) P.Trim() = "CP"))
